@@ -1,0 +1,357 @@
+Imports System.IO
+Imports System.Math
+Imports System.Reflection
+Partial Public Class SongWriterIII
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents PautaPictureBox As System.Windows.Forms.PictureBox
+    Public WithEvents MemóriaPauta As DataGridView
+    Public WithEvents DataShow As DataGridView
+    Private WithEvents BitMapPauta As Bitmap
+    Private WithEvents GoOnSup As Button
+    Private WithEvents GoBackSup As Button
+    Private WithEvents GoOnInf As Button
+    Private WithEvents GoBackInf As Button
+    Private WithEvents ManualClearBtn As Button
+    Private WithEvents ManualRedrawBtn As Button
+    Private WithEvents ManualReset As Button
+    Private WithEvents SusOrBemois As Button
+    Private WithEvents BemoisOrSus As Button
+    Private WithEvents LabelNewNote As Label
+    Private WithEvents FlNotePanel As FlowLayoutPanel
+    Private WithEvents InfoNoteLaBel As Label
+    Private WithEvents frmProgressBar As Form
+    Private WithEvents MyProgressBar As ProgressBar
+    Private WithEvents Bonecada As Form
+    Private WithEvents BonecoFlLayPanel As FlowLayoutPanel
+
+    Private Sub SongWriter_Load(ByVal sender As Object, ByVal e As EventArgs)
+        ' Any runtime error in the steps below jumps to label 1; the steps after it are not run.
+        On Error GoTo 1
+        Me.Name = "SongWriter"
+        ' A count mismatch only warns; loading goes on.
+        If IconsCollection.Count <> IconNames.Count Then
+            MsgBox("A colecção de itens " & IconsCollection.Count & " e a matriz com os seus  nomes divergem " & IconNames.Count)
+        End If
+        AllowTransparency = True
+        Application.EnableVisualStyles()
+        ' The form is kept hidden while its controls are built.
+        Visible = False
+        IsMdiContainer = False
+
+        ' The progress form has to exist before ProBarProgression and MyProgressBar are used
+        ' below.
+        ContruçãoDaProgressBarEmNovoForm(sender, e)
+
+        Dim b As Boolean = False
+        frmProgressBar.PerformAutoScale()
+        ProBarProgression(sender, e)
+
+        ImplementaçãoDeMenuStrip()
+        MyProgressBar.PerformStep()
+
+        ConfiguraçãoDoFormPrincipal()
+        ' This reads MainMenuStrip.Height, so the menu strip has to be built first.
+        PainelDeDeslizamentoHorizontalSuperior()
+        PainelDeDeslizamentoHorizontalInferior()
+        ProBarProgression(sender, e)
+        frmProgressBar.PerformAutoScale()
+
+        ConstruçãoDeVáriosObjectos()
+        ProBarProgression(sender, e)
+        ConstruçãoDoMotorPrincipal()
+        VisualizaçãoDoMotorPrincipal()
+        ProBarProgression(sender, e)
+
+        CreateMusicalKeyBoard()
+        CreateChordsKeyBoard()
+        CreateOctaveButtons()
+        CreateChordsButtons()
+        ProBarProgression(sender, e)
+
+        CreateComboBoxSoloInstruments()
+        CreateComboBoxChordsInstruments()
+        CreateButtonsSwicht()
+        ProBarProgression(sender, e)
+
+        CreatePanelPautaWithPictureBox()
+        ProBarProgression(sender, e)
+        ConstruindoMemóriaPautaComSustenidos()
+        AdicionandoLinhasMemóriaPautaComBemóis()
+        ProBarProgression(sender, e)
+
+        MostroárioMusical()
+        ProBarProgression(sender, e)
+
+        ComandosParaGerirEscritaNaPauta()
+        LoadTooltips()
+
+        ' Device ID -1 selects the Windows MIDI mapper; the output handle is returned in hMidiOut.
+        NativeMethodsIII.midiOutOpen(hMidiOut, -1, 0, 0, 0)
+
+        ApresentaçãoBoolean = True
+        ApresentaçõesNaRichtextBox()
+        ProBarProgression(sender, e)
+
+        ' The main form becomes visible only when the bar has reached Maximum; otherwise it stays
+        ' hidden and the progress form stays open.
+        If MyProgressBar.Value >= MyProgressBar.Maximum Then
+            MyProgressBar.Dispose()
+            frmProgressBar.Close()
+            Me.ResumeLayout(False)
+            Me.Visible = True
+            CountLoops = 1
+            Me.VerticalScroll.Value = 0
+        End If
+        Exit Sub
+1:      MsgBox("Erro detectado no Load do projecto :    " & ErrorToString())
+    End Sub
+
+
+    Private Sub SongWriter_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        ' A held key repeats KeyDown; the key stays in ListKeyPress until KeyUp removes it, so
+        ' each press sounds only once.
+        If ListKeyPress.Contains(e.KeyCode) Then Exit Sub
+        ' Keys with no entry in Key are ignored.
+        If Key(e.KeyCode) = 0 Then Exit Sub
+
+        If ModeKeysDown = "Solo" Or ModeKeysDown = "" Then
+            DesignaçãoDaNotaPianoSup(KeySolo(e.KeyCode))
+            ' Each written note moves the upper staff position 20 px to the right.
+            CoordenadaXSup = CoordenadaXSup + 20
+            ObtençãoCoordenadaYSup(NotaSolo, CoordenadaXSup)
+
+            PlayMusicalNote(KeySolo(e.KeyCode), VolumeKey, Octave)
+
+        ElseIf ModeKeysDown = "Chords" Then
+
+            Dim L As Integer
+            Dim k As Integer
+            ' The last chord label with the grey 150,150,150 background wins; if none is grey,
+            ' KeyChordsName keeps its previous value.
+            For k = 1 To 11
+                If DirectCast(lblChords(k), Label).BackColor = Color.FromArgb(150, 150, 150) Then
+                    L = k
+                    KeyChordsName = DirectCast(lblChords(L), Label).Text
+                End If
+            Next
+
+            ' "Chors =0" means no chord is selected, so the key plays a single note on the lower
+            ' keyboard instead.
+            If KeyChordsName <> "" And KeyChordsName <> "Chors =0" Then
+
+                VerifyChordsExist = True
+                lblChordsWithKey_KeyDown(sender, e)
+
+            ElseIf KeyChordsName <> "" And KeyChordsName = "Chors =0" Then
+
+                VerifyChordsExist = False
+
+                DesignaçãoDaNotaPianoInf(KeyChords(e.KeyCode))
+                CoordenadaXInf = CoordenadaXInf + 20
+                ObtençãoCoordenadaYInf(NotaChords, CoordenadaXInf)
+
+                PlayMusicalChords(KeyChords(e.KeyCode), VolumeKey, Octave)
+            Else
+                MsgBox("New Mystery... ")
+
+            End If
+        End If
+        ListKeyPress.Add(e.KeyCode)
+    End Sub
+
+    Private Sub SongWriter_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Dim k As Integer
+
+        If ModeKeysDown = "Solo" Then
+            OffMusicalNote(KeySolo(e.KeyCode), Octave)
+
+            ListKeyPress.Remove(e.KeyCode)
+            ' Puts the released key back to white or black; any error while doing so is ignored.
+            Try
+                If numKeysWhite.Contains(Msg.Note) And KeySolo(e.KeyCode) > 0 Then
+                    DirectCast(lblMuscKey(Msg.Note), Label).BackColor = Color.White
+                ElseIf numKeysBlack.Contains(Msg.Note) And KeySolo(e.KeyCode) > 0 Then
+                    DirectCast(lblMuscKey(Msg.Note), Label).BackColor = Color.Black
+                End If
+
+            Catch ex As Exception
+            End Try
+
+        ElseIf ModeKeysDown = "Chords" Then
+
+            Dim DK As Integer
+            For DK = 1 To 11
+                If DirectCast(lblChords(DK), Label).BackColor = Color.FromArgb(150, 150, 150) Then
+                    k = DK
+                    KeyChordsName = DirectCast(lblChords(k), Label).Text
+                End If
+            Next
+
+            If KeyChordsName <> "" And KeyChordsName <> "Chors =0" Then
+                VerifyChordsExist = True
+                lblChordsWithKey_KeyUp(sender, e)
+            ElseIf Not VerifyChordsExist Then
+                OffMusicalNoteChords(KeyChords(e.KeyCode), Octave)
+            Else : MsgBox("New ....Mystery")
+
+            End If
+
+            ListKeyPress.Remove(e.KeyCode)
+            Try
+                If numKeysWhite.Contains(Msg.NoteChords) And KeyChords(e.KeyCode) > 0 Then
+                    DirectCast(lblChordscKey(Msg.NoteChords), Label).BackColor = Color.White
+                ElseIf numKeysBlack.Contains(Msg.NoteChords) And KeyChords(e.KeyCode) > 0 Then
+                    DirectCast(lblChordscKey(Msg.NoteChords), Label).BackColor = Color.Black
+                End If
+            Catch ex As Exception
+            End Try
+        End If
+
+    End Sub
+
+
+    Sub ConfiguraçãoDoFormPrincipal()
+        Dim AppName As String = Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)
+        Dim AppNameAndVersion As String = AppName & "   " & RevisionX & "  By Pedro Marques   "
+
+        AutoScroll = True
+        VerticalScroll.Enabled = True
+        HorizontalScroll.Visible = False
+        ' The form sees key events before the focused control, so the computer keyboard plays
+        ' notes whatever has focus.
+        KeyPreview = True
+
+        BackColor = Color.FromArgb(40, 40, 40)
+        Size = New Point(840, 575)
+        Text = AppNameAndVersion
+        MaximizeBox = False
+        FormBorderStyle = FormBorderStyle.FixedSingle
+        ' Centres the form and lifts it 50 px. Example: on a 1920x1080 screen, X = (1920-840)/2 =
+        ' 540 and Y = CInt((1080-575)/2) - 50 = 252 - 50 = 202.
+        SetBounds((Screen.PrimaryScreen.Bounds.Width - Width) / 2, CInt((Screen.PrimaryScreen.Bounds.Height - Height) / 2) - 50, Width, Height)
+        VerticalScroll.Value = 0
+    End Sub
+
+    Public Function GetAssemblyFileVersion(ByVal MyVersion As String) As String
+
+        Dim myass As [Assembly] = [Assembly].GetExecutingAssembly()
+        Dim myAttributes As Object() = myass.GetCustomAttributes(False)
+        Dim attrib As [Attribute]
+        For Each attrib In myAttributes
+            If TypeOf attrib Is AssemblyFileVersionAttribute Then
+                Dim avAttrib As AssemblyFileVersionAttribute = TryCast(attrib, AssemblyFileVersionAttribute)
+                ' The value passed in is never read; it is overwritten here.
+                MyVersion = avAttrib.Version
+                Return MyVersion
+            End If
+        Next
+        ' Only the first AssemblyFileVersionAttribute is used; without one the call throws instead
+        ' of returning the argument.
+        Throw New System.Reflection.TargetInvocationException(New KeyNotFoundException("Cannot find custom attribute 'AssemblyFileVersionAttribute'"))
+    End Function
+
+    Sub PainelDeDeslizamentoHorizontalSuperior()
+        With FlLayPanel2
+            .AutoScroll = True
+            .VerticalScroll.Visible = False
+            .HorizontalScroll.Enabled = True
+            .HorizontalScroll.Visible = True
+            .HorizontalScroll.SmallChange = 100
+            .HorizontalScroll.LargeChange = 200
+            .HorizontalScroll.Maximum = 10000
+            .HorizontalScroll.Minimum = 0
+            .BorderStyle = BorderStyle.FixedSingle
+            .Location = New Point(5, Me.MainMenuStrip.Height)
+            .Size = New Point(800, 200)
+            .FlowDirection = FlowDirection.TopDown
+            .BackColor = Color.FromArgb(10, 10, 10)
+            .Visible = False
+        End With
+        Me.Controls.Add(FlLayPanel2)
+
+        FlLayPanel2.Contains(PautaRichTextBox)
+        With PautaRichTextBox
+            .Clear()
+            .BackColor = Color.Aquamarine
+            .Height = AlturaDaPauta
+            ' 8000 px wide, so the staff text runs far past the 800 px panel and is reached by
+            ' horizontal scrolling.
+            .Width = 8000
+            .Location = FlLayPanel2.Location
+            .ScrollBars = RichTextBoxScrollBars.None
+            .BorderStyle = BorderStyle.None
+            .SelectionIndent = 1
+            .Visible = False
+        End With
+        FlLayPanel2.Controls.Add(PautaRichTextBox)
+
+        With CodeRichTextBox
+            .BackColor = Color.PaleGoldenrod
+            .Clear()
+            .Width = 800
+            .Height = 200
+            .Location = New Point(5 - Me.HorizontalScroll.Value, 25 - Me.VerticalScroll.Value)
+            .Font = New Font("Arial", 8, FontStyle.Bold)
+            .ForeColor = Color.FromArgb(120, 120, 120)
+            .BorderStyle = BorderStyle.FixedSingle
+            .Multiline = True
+            .Copy()
+            .Paste()
+            .ReadOnly = False
+            .SelectionIndent = 30  'Left margin 
+            .SelectionHangingIndent = 3
+            .SelectionRightIndent = 15  'Right margin
+            .ScrollBars = RichTextBoxScrollBars.Both
+            .AllowDrop = True
+            .EnableAutoDragDrop = True
+            .Visible = True
+            .DetectUrls = True
+        End With
+        FlLayPanel2.Controls.Add(CodeRichTextBox)
+
+        With BonecoFlLayPanel
+            .AutoScroll = True
+            .VerticalScroll.Visible = False
+            .HorizontalScroll.Enabled = True
+            .HorizontalScroll.Visible = True
+            .HorizontalScroll.SmallChange = 100
+            .HorizontalScroll.LargeChange = 200
+            .HorizontalScroll.Maximum = 10000
+            .HorizontalScroll.Minimum = 0
+            .BorderStyle = BorderStyle.FixedSingle
+            .Location = New Point(5, Me.MainMenuStrip.Height)
+            .Size = New Point(800, 200)
+            .FlowDirection = FlowDirection.TopDown
+            .BackColor = Color.FromArgb(10, 10, 10)
+            .Visible = False
+        End With
+        Me.Controls.Add(BonecoFlLayPanel)
+
+        BonecoFlLayPanel.Contains(BonecoLabel(BonecosCount))
+        For i = 0 To BonecosCount - 1
+            BonecoLabel(i) = New Label
+            With BonecoLabel(i)
+                If i >= 0 Then
+                    .Location = New Point(128 * (i - 1) + 5, 230)
+                Else
+                    .Location = New Point(5, 230)
+                End If
+                .Size = BonecoSize
+                .Tag = i
+                .Image = CType(BonecoList(i).Clone(), Image)
+                ' BonecoCollection is indexed from 1 here, while BonecoList and BonecoLabel are
+                ' indexed from 0.
+                .Name = BonecoCollection.Item(i + 1).ToString
+                .BackColor = Color.Transparent
+                .BorderStyle = BorderStyle.Fixed3D
+                .AutoEllipsis = True
+                .Handle.Equals(BonecoLabel(i))
+            End With
+            BonecoFlLayPanel.Controls.Add(BonecoLabel(i))
+            ' Every figure label shares one handler; Tag holds its index.
+            AddHandler BonecoLabel(i).MouseDown, AddressOf BonecoFlLayPanel_MouseDown
+        Next
+    End Sub
+
+End Class
