@@ -372,6 +372,23 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Names the figure whose length is nearest the press. The marks of module Teclas fall at 128
+    ''' times a power of two: 128 for the quartifusa, the last of IconsTeclasCollection, up to 16384
+    ''' for the semibreve, its first. DesvioTemporal is the press over the figure's length, and a
+    ''' figure is recognised only within 0.6 to 1.5 of it.
+    ''' </summary>
+    Private Sub PesquisarNota(ByVal Duração As Integer)
+        Dim Figura As Integer = 0
+        ' The nearest mark on a doubling scale: the boundary between two marks is their geometric mean.
+        Do While Figura < IconsTeclasCollection.Count - 1 AndAlso Duração > 128 * 2 ^ Figura * Math.Sqrt(2)
+            Figura += 1
+        Loop
+        DesvioTemporal = Duração / (128 * 2 ^ Figura)
+        Marcar = DesvioTemporal > 0.6 And DesvioTemporal < 1.5
+        Indíce = IconsTeclasCollection.Count - Figura
+    End Sub
+
+    ''' <summary>
     ''' A pressed label captures the mouse, so moves keep arriving here after the pointer leaves it.
     ''' That capture is what lets a drag slide across keys.
     ''' </summary>

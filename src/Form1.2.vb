@@ -85,7 +85,7 @@ LoadTooltipError:
 
 
     ' BTN SUSTENIDOS OU BEMOIS NOS ACIDENTES DAS NOTAS
-    Private Sub SusOrBemois_Click(sender As Object, e As MouseEventArgs)
+    Private Sub SusOrBemois_Click(sender As Object, e As MouseEventArgs) Handles SusOrBemois.MouseClick
         ' A click while the button is hidden changes nothing.
         If SusOrBemois.Visible = True Then
             ttip10.SetToolTip(SusOrBemois, "Choose Sustenidos for your music ")
@@ -100,7 +100,7 @@ LoadTooltipError:
     End Sub
 
 
-    Private Sub BemoisOrSus_Click(sender As Object, e As MouseEventArgs)
+    Private Sub BemoisOrSus_Click(sender As Object, e As MouseEventArgs) Handles BemoisOrSus.MouseClick
         If BemoisOrSus.Visible = True Then
             ttip11.SetToolTip(BemoisOrSus, "Choose Bemóis for your music ")
             BemoisOrSus.Text = "b"

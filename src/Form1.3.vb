@@ -368,11 +368,8 @@ FindErro:        MsgBox("Detectado Erro na Sub AdicionandoLinhasMemóriaPautaCom
         BMPgoNextInf = New Bitmap(My.Resources.GoOnInf, New Size(40, 25)) 'variavel para atribuir á Imagem Nr.1  
         BMPgoBackInf = New Bitmap(My.Resources.GoBackInf, New Size(40, 25))
 
-        ' These Dim names are locals that hide the WithEvents fields of the same names, so those
-        ' fields stay Nothing. Clicks reach the handlers only through the AddHandler calls below,
-        ' and each call of this sub adds another set of four buttons.
-        Dim GoOnSup, GoBackSup, GoOnInf, GoBackInf As Button
-
+        ' The four buttons are the form's own fields, which LoadTooltips reads. Clicks reach the
+        ' handlers through the AddHandler calls below, and each call of this sub adds another set.
         GoOnSup = New Button
         GoOnSup.Location = New Point(10, 550) 'Vertical é a mais intuitiva portanto não mudou escreve sempre vertical_]Sub 
         GoOnSup.Size = New Size(40, 25)

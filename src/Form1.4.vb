@@ -13,8 +13,6 @@ Partial Public Class Form1
     'Variáveis
 
 
-    Private Property InfoNoteLaBel As Label
-
 
     'Função de Retorno da Nota através da sua coordenada fornecida
     Private Function ObtençãoDaNotaPelaCoordenada(ByVal CoordY As Integer, ByVal MyCharName As String) As Boolean
@@ -412,6 +410,27 @@ L18:
         Exit Sub
 Here:
         MsgBox("Erro Detectado na  Sub " & "SubMemPautaManual..." & ErrorToString())
+    End Sub
+
+    ' Calcula o Tempo da Nota: chars 2-4 of the code name hold the figure's rank, 1 for the
+    ' semibreve, and each rank halves the length, 16384 ticks for the semibreve as on the keys.
+    Private Sub TemporizaçãoDaNota(ByVal Nota As Integer, ByVal MyCharName As String)
+        UltimaNotaMusical = 16384 / 2 ^ (Val(Mid(MyCharName, 2, 3)) - 1)
+    End Sub
+
+    ' Calcula o Tempo da Pausa, by the same rank as the notes.
+    Private Sub TemporizaçãoDaPausa(ByVal Nota As Integer, ByVal MyCharName As String)
+        Silencio = 16384 / 2 ^ (Val(Mid(MyCharName, 2, 3)) - 1)
+    End Sub
+
+    ' Records drop number N (from 1): its code name, the note under it, where it fell and its palette index.
+    Private Sub MatrizDasNotasAdicionadasManualmente(ByVal MyCharName As String, ByVal Nota As Integer,
+                                                     ByVal Ponto As Point, ByVal N As Integer, ByVal Índice As Integer)
+        ReDim Preserve MatNotasDragDrop(N), MatSomDragDrop(N), MatPosDragDrop(N), MatIndexDragDrop(N)
+        MatNotasDragDrop(N) = MyCharName
+        MatSomDragDrop(N) = Nota
+        MatPosDragDrop(N) = Ponto
+        MatIndexDragDrop(N) = Índice
     End Sub
 
     Private Sub ManualClearBtn_MouseClick(Sender As Object, e As EventArgs)

@@ -3,8 +3,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class Form1
     Inherits Form
 
-    Private Property FlLayPanel As FlowLayoutPanel
-
     ''' <summary>
     ''' Places one note on the upper staff. A name starting with "#" is a sharp, one starting
     ''' with lowercase "b" is a flat, and anything else is natural. Only one flag can be true.

@@ -21,6 +21,10 @@ Partial Public Class Form1
     Dim RevisionX As String
     Public Rapidez As Integer
     Public Andamento As Integer
+    ''' <summary>
+    ''' The chord label that module Teclas writes while a key of the upper keyboard is held.
+    ''' </summary>
+    Public Const ndToques As Integer = 12
     Dim Precisão As Decimal
 
     Dim ApresentaçãoBoolean As Boolean
@@ -69,17 +73,6 @@ Partial Public Class Form1
     Dim VolumeKey As Byte
     Dim Instrument1InMemory As Integer
     Dim Instrument2InMemory As Integer
-    Dim RelevantNotes2 As Integer
-    Dim RelevantNotes3 As Integer
-    Dim RelevantNotes4 As Integer
-    Dim RelevantNotes5 As Integer
-    Dim RelevantNotes6 As Integer
-    Dim RelevantNotes7 As Integer
-    Dim RelevantNotes8 As Integer
-    Dim RelevantNotes9 As Integer
-    Dim RelevantNotes10 As Integer
-    Dim RelevantNotes11 As Integer
-    Dim RelevantNotes12 As Integer
 
     Dim LblcomboInfo As Label
     Dim LblInstrumInfo As Label
@@ -254,5 +247,50 @@ Partial Public Class Form1
     Dim ttip17 As ToolTip
 
     Private disposedValue As Boolean
+
+    ''' <summary>
+    ''' Builds what the Load reads before its own builders run: the sizes of the staff, the two
+    ''' scrolling panels with their boxes, the figures and the palette icons with their names.
+    ''' </summary>
+    Private Sub InitializeComponent()
+        RevisionX = GetAssemblyFileVersion(RevisionX)
+        AlturaDaPauta = 300
+        ComprimentoDaPauta = 8000
+        FlLayPanel2 = New FlowLayoutPanel()
+        PautaRichTextBox = New RichTextBox()
+        CodeRichTextBox = New RichTextBox()
+        BonecoFlLayPanel = New FlowLayoutPanel()
+        FlLayPanel = New FlowLayoutPanel()
+        PautaPictureBox = New PictureBox()
+
+        BonecosCount = 6
+        BonecoSize = New Size(64, 64)
+        ReDim BonecoLabel(BonecosCount)
+        BonecoList = New List(Of Image)
+        BonecoCollection = New Microsoft.VisualBasic.Collection()
+        For n As Integer = 1 To BonecosCount
+            BonecoCollection.Add("Boneco" & n)
+            BonecoList.Add(DirectCast(My.Resources.ResourceManager.GetObject("Boneco" & n), Image))
+        Next
+
+        ' Code names: "_", the figure's rank (000 for a symbol), the kind, CS for a note or SS for a
+        ' symbol, then the name. Each is also the name of its icon in the resources.
+        IconCodeNames = {"_000xSSClaveDeSol24x48", "_000xSSClaveDeFa",
+            "_001nCSSemiBreve", "_002nCSMinima", "_003nCSSeminima", "_004nCSColcheia",
+            "_005nCSSemicolcheia", "_006nCSFusa", "_007nCSSemifusa", "_008nCSQuartifusa",
+            "_003#CSSeminima", "_003bCSSeminima", "_000wSSSus", "_000wSSBem", "_000wSSBeq",
+            "_000cSS24", "_000cSS34", "_000cSS44", "_000lSSLigacao",
+            "_001pSSSemiBreve", "_002pSSMinima", "_003pSSSeminima", "_004pSSColcheia",
+            "_005pSSSemicolcheia", "_006pSSFusa", "_007pSSSemifusa", "_008pSSQuartifusa"}
+        IconNames = IconCodeNames
+        IconsCollection = New Microsoft.VisualBasic.Collection()
+        ObjList = New List(Of Icon)
+        For Each Nome As String In IconNames
+            Dim Ícone As Icon = DirectCast(My.Resources.ResourceManager.GetObject(Nome), Icon)
+            IconsCollection.Add(Ícone, Nome)
+            ObjList.Add(Ícone)
+        Next
+        CharNumber = ObjList.Count
+    End Sub
 
 End Class

@@ -1,31 +1,10 @@
 Imports System.IO
 Imports System.Math
 Imports System.Reflection
-Partial Public Class SongWriterIII
+Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents PautaPictureBox As System.Windows.Forms.PictureBox
-    Public WithEvents MemóriaPauta As DataGridView
-    Public WithEvents DataShow As DataGridView
-    Private WithEvents BitMapPauta As Bitmap
-    Private WithEvents GoOnSup As Button
-    Private WithEvents GoBackSup As Button
-    Private WithEvents GoOnInf As Button
-    Private WithEvents GoBackInf As Button
-    Private WithEvents ManualClearBtn As Button
-    Private WithEvents ManualRedrawBtn As Button
-    Private WithEvents ManualReset As Button
-    Private WithEvents SusOrBemois As Button
-    Private WithEvents BemoisOrSus As Button
-    Private WithEvents LabelNewNote As Label
-    Private WithEvents FlNotePanel As FlowLayoutPanel
-    Private WithEvents InfoNoteLaBel As Label
-    Private WithEvents frmProgressBar As Form
-    Private WithEvents MyProgressBar As ProgressBar
-    Private WithEvents Bonecada As Form
-    Private WithEvents BonecoFlLayPanel As FlowLayoutPanel
-
-    Private Sub SongWriter_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub SongWriter_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         ' Any runtime error in the steps below jumps to label 1; the steps after it are not run.
         On Error GoTo 1
         Me.Name = "SongWriter"
@@ -108,7 +87,7 @@ Partial Public Class SongWriterIII
     End Sub
 
 
-    Private Sub SongWriter_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub SongWriter_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' A held key repeats KeyDown; the key stays in ListKeyPress until KeyUp removes it, so
         ' each press sounds only once.
         If ListKeyPress.Contains(e.KeyCode) Then Exit Sub
@@ -160,7 +139,7 @@ Partial Public Class SongWriterIII
         ListKeyPress.Add(e.KeyCode)
     End Sub
 
-    Private Sub SongWriter_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub SongWriter_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Dim k As Integer
 
         If ModeKeysDown = "Solo" Then
@@ -352,6 +331,159 @@ Partial Public Class SongWriterIII
             ' Every figure label shares one handler; Tag holds its index.
             AddHandler BonecoLabel(i).MouseDown, AddressOf BonecoFlLayPanel_MouseDown
         Next
+    End Sub
+
+    ' BARRA DE PROGRESSO: uma janela à parte mostra o avanço enquanto a janela principal é construída
+    Sub ContruçãoDaProgressBarEmNovoForm(ByVal sender As Object, ByVal e As EventArgs)
+        frmProgressBar = New Form With {.FormBorderStyle = FormBorderStyle.FixedToolWindow, .ControlBox = False,
+                                        .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterScreen}
+        ' The Load advances the bar ten times through ProBarProgression and once directly, and
+        ' shows the main window only when the bar is full.
+        MyProgressBar = New ProgressBar With {.Minimum = 0, .Maximum = 11, .Step = 1}
+        frmProgressBar.Controls.Add(MyProgressBar)
+        frmProgressBar.Show()
+    End Sub
+
+    Private Sub frmProgressBar_Load(ByVal sender As Object, ByVal e As EventArgs) Handles frmProgressBar.Load
+        frmProgressBar.ClientSize = New Size(300, 30)
+        MyProgressBar.SetBounds(5, 5, 290, 20)
+    End Sub
+
+    Private Sub MyProgressBar_Layout(ByVal sender As Object, ByVal e As LayoutEventArgs) Handles MyProgressBar.Layout
+        frmProgressBar.Text = "RalviRex ... " & CInt(100 * MyProgressBar.Value / MyProgressBar.Maximum) & " %"
+    End Sub
+
+    Sub ProBarProgression(ByVal sender As Object, ByVal e As EventArgs)
+        MyProgressBar.PerformStep()
+        MyProgressBar.PerformLayout()
+        Application.DoEvents()
+    End Sub
+
+    ' MENU: a apresentação, o código e o painel dos bonecos
+    Sub ImplementaçãoDeMenuStrip()
+        MeuMenuStrip = New MenuStrip
+        MeuMenuStrip.Items.Add("Apresentação", Nothing, Sub()
+                                                             ApresentaçãoBoolean = True
+                                                             ApresentaçõesNaRichtextBox()
+                                                         End Sub)
+        MeuMenuStrip.Items.Add("Código", Nothing, Sub()
+                                                       MostrarCódigo = True
+                                                       ApresentaçõesNaRichtextBox()
+                                                   End Sub)
+        MeuMenuStrip.Items.Add("Bonecos", Nothing, Sub()
+                                                        FlLayPanel2.Visible = False
+                                                        BonecoFlLayPanel.Visible = True
+                                                    End Sub)
+        Me.Controls.Add(MeuMenuStrip)
+        Me.MainMenuStrip = MeuMenuStrip
+    End Sub
+
+    ' The staff scrolls sideways in FlLayPanel; every staff writer moves its scroll by the note's X.
+    Sub PainelDeDeslizamentoHorizontalInferior()
+        With FlLayPanel
+            .AutoScroll = True
+            .HorizontalScroll.Maximum = ComprimentoDaPauta
+            .BorderStyle = BorderStyle.FixedSingle
+            .Location = New Point(5, 300)
+            .Size = New Point(800, 250)
+            .BackColor = Color.White
+        End With
+        Me.Controls.Add(FlLayPanel)
+        PautaPictureBox.Size = New Size(ComprimentoDaPauta, AlturaDaPauta)
+        PautaPictureBox.Margin = New Padding(0)
+        FlLayPanel.Controls.Add(PautaPictureBox)
+    End Sub
+
+    ' The objects that the builders below fill and place.
+    Sub ConstruçãoDeVáriosObjectos()
+        ListKeyPress = New List(Of Integer)
+        ReDim lblOctave(5)
+        ReDim lblChords(ndToques)
+        ReDim CharLabel(CharNumber)
+        ttip = New ToolTip : ttip2 = New ToolTip : ttip3 = New ToolTip : ttip4 = New ToolTip
+        ttip5 = New ToolTip : ttip6 = New ToolTip : ttip7 = New ToolTip : ttip8 = New ToolTip
+        ttip9 = New ToolTip : ttip10 = New ToolTip : ttip11 = New ToolTip : ttip12 = New ToolTip
+        ttip13 = New ToolTip : ttip14 = New ToolTip : ttip15 = New ToolTip : ttip16 = New ToolTip
+        ttip17 = New ToolTip
+        ButtonSwitch1 = New Button : ButtonSwitch2 = New Button
+        SusOrBemois = New Button : BemoisOrSus = New Button
+        ManualClearBtn = New Button : ManualRedrawBtn = New Button : ManualReset = New Button
+        InfoNoteLaBel = New Label : LblcomboInfo = New Label : LblInstrumInfo = New Label : LabelInfo2 = New Label
+        SoloComboBoxInstruments = New ComboBox : ChordsComboBoxInstruments = New ComboBox
+        TextInput = New TextBox
+        MemóriaPauta = New DataGridView With {.AllowUserToAddRows = False}
+        DataShow = New DataGridView
+        ' Ten staff images per staff; undo and redo keep slots 0 to 10.
+        MemMáxima = 10
+        ReDim BitmapMemPautaSup(MemMáxima), BitmapMemPautaInf(MemMáxima), BitmapMemPautaManual(MemMáxima)
+        ' The figures of a held key, from the semibreve (1) to the quartifusa (8).
+        IconsTeclasCodeNames = Array.FindAll(IconCodeNames, Function(Nome) Mid(Nome, 5, 3) = "nCS")
+        IconsTeclasCollection = New Microsoft.VisualBasic.Collection
+        For Each Nome In IconsTeclasCodeNames
+            IconsTeclasCollection.Add(IconsCollection(Nome))
+        Next
+    End Sub
+
+    ' MOTOR: o teclado de 61 teclas a partir de DO, os nomes das notas, os acordes e os valores iniciais
+    Sub ConstruçãoDoMotorPrincipal()
+        ' Column X of MemóriaPauta is key X of both keyboards; column 0 holds the row labels.
+        ColCount = 62
+        DozeNotasComSustenidos = {"DO", "#DO", "RE", "#RE", "MI", "FA", "#FA", "SOL", "#SOL", "LA", "#LA", "SI"}
+        DozeNotasComBemóis = {"DO", "bRE", "RE", "bMI", "MI", "FA", "bSOL", "SOL", "bLA", "LA", "bSI", "SI"}
+        Dim Brancas, Pretas As New List(Of Integer)
+        ReDim OrdemDasNotasComSustenidos(ColCount - 1), OrdemDasNotasComBemóis(ColCount - 1)
+        OrdemDasNotasComSustenidos(0) = "Sustenidos"
+        OrdemDasNotasComBemóis(0) = "Bemóis"
+        For Tecla = 1 To ColCount - 1
+            ' Names such as "DOC1" or "#SOLC3": the note, "C" and its octave, counted from 1.
+            Dim Oitava As String = "C" & (Tecla - 1) \ 12 + 1
+            OrdemDasNotasComSustenidos(Tecla) = DozeNotasComSustenidos((Tecla - 1) Mod 12) & Oitava
+            OrdemDasNotasComBemóis(Tecla) = DozeNotasComBemóis((Tecla - 1) Mod 12) & Oitava
+            If Mid(OrdemDasNotasComSustenidos(Tecla), 1, 1) = "#" Then Pretas.Add(Tecla) Else Brancas.Add(Tecla)
+        Next
+        numKeysWhite = Brancas.ToArray
+        numKeysBlack = Pretas.ToArray
+        ReDim lblMuscKey(ColCount - 1), lblChordscKey(ColCount - 1)
+        MemóriaPauta.ColumnCount = ColCount
+        NamedChords = {"Chors =0", "Major", "Minor", "Diminished", "7th Major", "Major and Minor 7",
+                       "Augmented", "Sus4", "Sus2", "MinorMajor", "Minor 7", "Toques"}
+        EspassamentoEntreNotas = 20
+        VolumeKey = 100
+        Octave = 1
+        Acidentes = "Sustenidos"
+        ModeKeysDown = "Solo"
+        ' Module Teclas reads both when it is first touched: a timer step of 128 / 64 = 2 ms.
+        Andamento = 64
+        Rapidez = 16
+    End Sub
+
+    ' The # and b buttons that choose how the black keys are named and written.
+    Sub VisualizaçãoDoMotorPrincipal()
+        With SusOrBemois
+            .Text = "#"
+            .Location = New Point(230, 555)
+            .BackColor = Color.Red
+        End With
+        With BemoisOrSus
+            .Text = "b"
+            .Location = New Point(258, 555)
+            .BackColor = Color.Azure
+        End With
+        For Each Botão In {SusOrBemois, BemoisOrSus}
+            Botão.Size = New Size(25, 20)
+            Botão.Font = New Font("Arial", 8, FontStyle.Bold)
+            Me.Controls.Add(Botão)
+        Next
+    End Sub
+
+    ' A click on a figure makes it the image shown beside the pointer while a palette icon is dragged.
+    Private Sub BonecoFlLayPanel_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        MyIndexII = CInt(DirectCast(sender, Label).Tag)
+        ImgBonecoCurrente = New Bitmap(BonecoList(MyIndexII))
+    End Sub
+
+    Private Sub SongWriter_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        NativeMethodsIII.midiOutClose(hMidiOut)
     End Sub
 
 End Class
