@@ -143,7 +143,7 @@ Partial Public Class Form1
                     ' These labels are shared with the chords list, so they show whichever list
                     ' changed last.
                     LblInstrumInfo.Text = StrSoloInstrument
-                    LblcomboInfo.Text = Instrument2InMemory.ToString
+                    LblcomboInfo.Text = Instrument1InMemory.ToString
                     ValorVerdadeiro = True
                 End If
             Next

@@ -455,9 +455,11 @@ Partial Public Class Form1
         ' Module Teclas reads both when it is first touched: a timer step of 128 / 64 = 2 ms.
         Andamento = 64
         Rapidez = 16
+        ' The figure written by the computer keyboard until a held key names another: the semibreve.
+        Indíce = 1
     End Sub
 
-    ' The # and b buttons that choose how the black keys are named and written.
+    ' The # and b buttons that choose how the black keys are named and written, and the title's figures.
     Sub VisualizaçãoDoMotorPrincipal()
         With SusOrBemois
             .Text = "#"
@@ -474,6 +476,9 @@ Partial Public Class Form1
             Botão.Font = New Font("Arial", 8, FontStyle.Bold)
             Me.Controls.Add(Botão)
         Next
+        ' Module Memória's timer shows the memory and CPU in the title from now on, after the title
+        ' that it keeps has been set.
+        Memória.Tim1.Start()
     End Sub
 
     ' A click on a figure makes it the image shown beside the pointer while a palette icon is dragged.

@@ -6,9 +6,11 @@
  *   user32.dll (mouse_event): presses and releases the left button on the X display through XTest.
  * src/App.config maps both DLL names to this library (libwinmm_user32.so), built by the project.
  */
+#include <pthread.h>
 #include <stdint.h>
 #include <stdio.h>
 #include <stdlib.h>
+#include <unistd.h>
 #include <X11/Xlib.h>
 #include <X11/extensions/XTest.h>
 
@@ -43,15 +45,32 @@ int32_t midiOutClose(void *handle)
     return handle == &device ? 0 : 5;
 }
 
-void mouse_event(uint32_t flags, uint32_t dx, uint32_t dy, uint32_t data, void *extra)
+static void button(Bool press)
 {
     Display *display = XOpenDisplay(NULL);
     if (!display)
         return;
-    if (flags & MOUSEEVENTF_LEFTDOWN)
-        XTestFakeButtonEvent(display, 1, True, CurrentTime);
-    if (flags & MOUSEEVENTF_LEFTUP)
-        XTestFakeButtonEvent(display, 1, False, CurrentTime);
+    XTestFakeButtonEvent(display, 1, press, CurrentTime);
     XFlush(display);
     XCloseDisplay(display);
+}
+
+/* A control that slides the press to its neighbour sends up then down from its own mouse handler,
+ * while it still holds the mouse: X would hand a press made now to that control again. The press
+ * is made 50 ms later from a thread of its own, once the release has let the mouse go, so it lands
+ * on the window under the pointer, as on Windows. */
+static void *press_later(void *unused)
+{
+    usleep(50000);
+    button(True);
+    return NULL;
+}
+
+void mouse_event(uint32_t flags, uint32_t dx, uint32_t dy, uint32_t data, void *extra)
+{
+    pthread_t thread;
+    if (flags & MOUSEEVENTF_LEFTUP)
+        button(False);
+    if ((flags & MOUSEEVENTF_LEFTDOWN) && pthread_create(&thread, NULL, press_later, NULL) == 0)
+        pthread_detach(thread);
 }
