@@ -19,7 +19,8 @@ Public Class ArranqueTeste
                Assert.Equal(27, Paleta.Length)
                Assert.All(Paleta, Sub(Figura) Assert.NotNull(Figura.Image))
                Assert.Equal({"1", "2", "3", "4", "5"}, Campo(Of Label())("lblOctave").Skip(1).Select(Function(L) L.Text))
-               Assert.Equal(Campo(Of String())("NamedChords"), Campo(Of Label())("lblChords").Skip(1).Select(Function(L) L.Text))
+               ' Label 12 is the status label that the playing writes.
+               Assert.Equal(Campo(Of String())("NamedChords").Take(11), Campo(Of Label())("lblChords").Skip(1).Take(11).Select(Function(L) L.Text))
                Assert.All(Campo(Of Label())("lblChords").Skip(1), Sub(L) Assert.Same(Janela, L.Parent))
            End Sub)
     End Sub
