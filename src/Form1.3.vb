@@ -688,7 +688,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
 
     'Activação mediante o arrastamento de um icone do LayoutPanelFlow
 
-    Private Sub CharLabel_DragOver(Sender As Object, e As DragEventArgs)
+    Private Sub CharLabel_DragOver(Sender As Object, e As DragEventArgs) Handles PautaPictureBox.DragOver
         'Para Isto ocorrer não pode haver vazio 
         On Error GoTo ERROR_1
         ' Drags carrying no Bitmap get no effect and skip the lookup.

@@ -122,7 +122,7 @@ Here:
     '***************************************************************************************************************************
 
     Private Sub CharLabel_DragEnter(ByVal Sender As Object,
-                              ByVal e As DragEventArgs)
+                              ByVal e As DragEventArgs) Handles PautaPictureBox.DragEnter
         On Error GoTo Here
         'Converte as coordenadas de ecra da DragEventArgs e para PictureBox em Start
         Start = PautaPictureBox.PointToClient(New Point(e.X, e.Y))
@@ -169,7 +169,7 @@ Here:
     'Tratamento do EVENTO DRAG DROP da MyCharName
     '*******************************************************************************************************************
     Private Sub CharLabel_DragDrop(Sender As Object,
-                ByVal e As DragEventArgs)
+                ByVal e As DragEventArgs) Handles PautaPictureBox.DragDrop
 
         '**********************************************************************************************************************
 L1:
@@ -340,7 +340,7 @@ L18:
 
             'Acidentes end 
             '*********************************************************************************************************************
-            If Mid(MyCharName, 5, 1) = "W" And (ScreenPoint.X <= EspaçoAcidentes) Then  'Somente para AT Permanentes
+            If Mid(MyCharName, 5, 1) = "w" And (ScreenPoint.X <= EspaçoAcidentes) Then  'Somente para AT Permanentes
                 ' Permanent accidentals are taken only at or left of EspaçoAcidentes and only
                 ' accept Bem or Sus. Beq is read only for isolated accidentals.
                 If Mid(MyCharName, 8, 3) = "Bem" = True Then AcidentePermanente = "Bemól" 'Somelier de ATypeNumber 11
@@ -350,7 +350,7 @@ L18:
                 NumItensAdicionados = NumItensAdicionados + 1
                 MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
 
-            ElseIf Mid(MyCharName, 5, 1) = "W" And (ScreenPoint.X > EspaçoAcidentes) Then  'Somente para AT Isolados
+            ElseIf Mid(MyCharName, 5, 1) = "w" And (ScreenPoint.X > EspaçoAcidentes) Then  'Somente para AT Isolados
                 'Somelier de ATypeNumber 
                 If Mid(MyCharName, 8, 3) = "Bem" = True Then AcidenteIsolado = "Bemól"
                 If Mid(MyCharName, 8, 3) = "Sus" = True Then AcidenteIsolado = "Sustenido"

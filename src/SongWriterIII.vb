@@ -382,7 +382,6 @@ Partial Public Class Form1
     Sub PainelDeDeslizamentoHorizontalInferior()
         With FlLayPanel
             .AutoScroll = True
-            .HorizontalScroll.Maximum = ComprimentoDaPauta
             .BorderStyle = BorderStyle.FixedSingle
             .Location = New Point(5, 300)
             .Size = New Point(800, 250)
@@ -391,6 +390,8 @@ Partial Public Class Form1
         Me.Controls.Add(FlLayPanel)
         PautaPictureBox.Size = New Size(ComprimentoDaPauta, AlturaDaPauta)
         PautaPictureBox.Margin = New Padding(0)
+        ' The staff is where the palette's icons are dropped.
+        PautaPictureBox.AllowDrop = True
         FlLayPanel.Controls.Add(PautaPictureBox)
     End Sub
 
@@ -448,6 +449,8 @@ Partial Public Class Form1
         NamedChords = {"Chors =0", "Major", "Minor", "Diminished", "7th Major", "Major and Minor 7",
                        "Augmented", "Sus4", "Sus2", "MinorMajor", "Minor 7", "Toques"}
         EspassamentoEntreNotas = 20
+        ' Accidentals dropped left of the first note's place (20 + 2 * 20) are the key's own.
+        EspaçoAcidentes = 60
         VolumeKey = 100
         Octave = 1
         Acidentes = "Sustenidos"
