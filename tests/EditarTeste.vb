@@ -35,12 +35,23 @@ Public Class EditarTeste
             Thread.Sleep(250)
             Cursor.Position = Passo
         Next
-        Thread.Sleep(400)
+        Aguardar(Function() Pairar.Visible)
+        Thread.Sleep(200)
         Dim Hover As New Visto With {.Visível = Pairar.Visible, .Texto = Pairar.Text, .Imagem = Pairar.Image}
         Rato.GetMethod("EventoUpIII").Invoke(Nothing, Nothing)
-        Thread.Sleep(500)
+        ' The drop hides the label again; the round trip lets it finish.
+        Aguardar(Function() Not Pairar.Visible)
+        Na(Sub()
+           End Sub)
         Return Hover
     End Function
+
+    Private Shared Sub Aguardar(Condição As Func(Of Boolean))
+        For Espera = 1 To 60
+            If Condição() Then Return
+            Thread.Sleep(50)
+        Next
+    End Sub
 
     Private Shared Function Registo(Campo As String) As Object
         Dim Matriz = Programa.Campo(Of Array)(Campo)
