@@ -446,8 +446,8 @@ Partial Public Class Form1
         numKeysBlack = Pretas.ToArray
         ReDim lblMuscKey(ColCount - 1), lblChordscKey(ColCount - 1)
         MemóriaPauta.ColumnCount = ColCount
-        NamedChords = {"Chors =0", "Major", "Minor", "Diminished", "7th Major", "Major and Minor 7",
-                       "Augmented", "Sus4", "Sus2", "MinorMajor", "Minor 7", "Toques"}
+        NamedChords = {"Chors =0", "Major", "Sus4 #5", "Major b5", "Major 6", "Dominant 7",
+                       "Minor", "Minor #5", "Diminished", "Minor 6", "Minor 7", "Toques"}
         EspassamentoEntreNotas = 20
         ' Accidentals dropped left of the first note's place (20 + 2 * 20) are the key's own.
         EspaçoAcidentes = 60
