@@ -286,6 +286,10 @@ Partial Public Class Form1
             .EnableAutoDragDrop = True
             .Visible = True
             .DetectUrls = True
+            ' Out of the tab order, so the window opens with the focus on a button by the keyboards.
+            ' Mono sends the wheel to the focused control, so from this box it also scrolls this
+            ' panel, and then each layout of the form scrolls the form back towards the box.
+            .TabStop = False
         End With
         FlLayPanel2.Controls.Add(CodeRichTextBox)
 

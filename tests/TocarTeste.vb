@@ -80,16 +80,36 @@ Public Class TocarTeste
            End Sub)
     End Sub
 
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (Nome As IntPtr) As IntPtr
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (Ecrã As IntPtr, Botão As Integer, Premido As Boolean, Atraso As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11.so.6" (Ecrã As IntPtr) As Integer
+
     <Fact>
     Public Sub DeslizarComOBotãoPremidoLargaATeclaEPremeAProxima()
         Dim Rato = GetType(Form1).Assembly.GetType("RalviRex.MouseEventsIII")
+        Dim Ecrã = XOpenDisplay(IntPtr.Zero)
         For Each Teclado In {Superior, Inferior}
-            ' The form scrolled to its end, where the keyboards sit in the band that the slide reads.
+            ' The wheel, turned over the window from its top, takes the form to its end, where the
+            ' keyboards sit in the band that the slide reads; the press leaves the form there.
+            Dim Fim, Agora As Point
             Na(Sub()
                    Solo()
                    Janela.AutoScrollPosition = New Point(0, 10000)
-                   Cursor.Position = Teclado(1).PointToScreen(New Point(11, 30))
+                   Fim = Janela.AutoScrollPosition
+                   Janela.AutoScrollPosition = Point.Empty
+                   Cursor.Position = Janela.PointToScreen(New Point(400, 300))
                End Sub)
+            For Volta = 1 To 3
+                XTestFakeButtonEvent(Ecrã, 5, True, IntPtr.Zero)
+                XTestFakeButtonEvent(Ecrã, 5, False, IntPtr.Zero)
+            Next
+            XFlush(Ecrã)
+            For Espera = 1 To 100
+                Thread.Sleep(50)
+                Na(Sub() Agora = Janela.AutoScrollPosition)
+                If Agora = Fim Then Exit For
+            Next
+            Na(Sub() Cursor.Position = Teclado(1).PointToScreen(New Point(11, 30)))
             LimparMidi()
             Rato.GetMethod("EventoDownIII").Invoke(Nothing, Nothing)
             EsperarNotas(1)
@@ -98,6 +118,7 @@ Public Class TocarTeste
             Rato.GetMethod("EventoUpIII").Invoke(Nothing, Nothing)
             EsperarNotas(4)
             Assert.Equal({Liga(34), Desliga(34), Liga(36), Desliga(36)}, Notas())
+            Na(Sub() Assert.Equal(Fim, Janela.AutoScrollPosition))
         Next
     End Sub
 
