@@ -94,17 +94,20 @@ Public Class TocarTeste
             Dim Fim, Agora As Point
             Na(Sub()
                    Solo()
+                   ' The window as it opens: the presentation above, the focus on the first control in the tab order.
+                   Campo(Of MenuStrip)("MeuMenuStrip").Items(0).PerformClick()
+                   Janela.SelectNextControl(Janela, True, True, True, True)
+                   Janela.ActiveControl.Focus()
                    Janela.AutoScrollPosition = New Point(0, 10000)
                    Fim = Janela.AutoScrollPosition
                    Janela.AutoScrollPosition = Point.Empty
                    Cursor.Position = Janela.PointToScreen(New Point(400, 300))
                End Sub)
-            For Volta = 1 To 3
+            ' Turned until the form is at its end: a notch sent before the pointer is over the window is lost.
+            For Espera = 1 To 100
                 XTestFakeButtonEvent(Ecrã, 5, True, IntPtr.Zero)
                 XTestFakeButtonEvent(Ecrã, 5, False, IntPtr.Zero)
-            Next
-            XFlush(Ecrã)
-            For Espera = 1 To 100
+                XFlush(Ecrã)
                 Thread.Sleep(50)
                 Na(Sub() Agora = Janela.AutoScrollPosition)
                 If Agora = Fim Then Exit For
