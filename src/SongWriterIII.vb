@@ -232,7 +232,9 @@ Partial Public Class Form1
 
     Sub PainelDeDeslizamentoHorizontalSuperior()
         With FlLayPanel2
-            .AutoScroll = True
+            ' Its scroll bars are set by hand below, the vertical one off. With AutoScroll, Mono let the
+            ' wheel scroll it down past its focused text box, then scrolled the form up at each layout.
+            .AutoScroll = False
             .VerticalScroll.Visible = False
             .HorizontalScroll.Enabled = True
             .HorizontalScroll.Visible = True
@@ -286,10 +288,6 @@ Partial Public Class Form1
             .EnableAutoDragDrop = True
             .Visible = True
             .DetectUrls = True
-            ' Out of the tab order, so the window opens with the focus on a button by the keyboards.
-            ' Mono sends the wheel to the focused control, so from this box it also scrolls this
-            ' panel, and then each layout of the form scrolls the form back towards the box.
-            .TabStop = False
         End With
         FlLayPanel2.Controls.Add(CodeRichTextBox)
 
