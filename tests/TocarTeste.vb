@@ -94,7 +94,8 @@ Public Class TocarTeste
             Dim Fim, Agora As Point
             Na(Sub()
                    Solo()
-                   ' The window as it opens: the presentation above, the focus on the first control in the tab order.
+                   ' The window as it opens: the presentation above, the focus on the first control in
+                   ' the tab order.
                    Campo(Of MenuStrip)("MeuMenuStrip").Items(0).PerformClick()
                    Janela.SelectNextControl(Janela, True, True, True, True)
                    Janela.ActiveControl.Focus()
@@ -103,7 +104,8 @@ Public Class TocarTeste
                    Janela.AutoScrollPosition = Point.Empty
                    Cursor.Position = Janela.PointToScreen(New Point(400, 300))
                End Sub)
-            ' Turned until the form is at its end: a notch sent before the pointer is over the window is lost.
+            ' Turned until the form is at its end: a notch sent before the pointer is over the window
+            ' is lost.
             For Espera = 1 To 100
                 XTestFakeButtonEvent(Ecrã, 5, True, IntPtr.Zero)
                 XTestFakeButtonEvent(Ecrã, 5, False, IntPtr.Zero)
