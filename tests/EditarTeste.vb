@@ -46,13 +46,6 @@ Public Class EditarTeste
         Return Hover
     End Function
 
-    Private Shared Sub Aguardar(Condição As Func(Of Boolean))
-        For Espera = 1 To 60
-            If Condição() Then Return
-            Thread.Sleep(50)
-        Next
-    End Sub
-
     Private Shared Function Registo(Campo As String) As Object
         Dim Matriz = Programa.Campo(Of Array)(Campo)
         Return Matriz.GetValue(Matriz.Length - 1)

@@ -46,6 +46,14 @@ Public Module Programa
         Janela.EndInvoke(Pedido)
     End Sub
 
+    ''' <summary>Waits up to three seconds for the condition to hold.</summary>
+    Public Sub Aguardar(Condição As Func(Of Boolean))
+        For Espera = 1 To 60
+            If Condição() Then Return
+            Thread.Sleep(50)
+        Next
+    End Sub
+
     ''' <summary>
     ''' Runs the action (if any) on the program's thread, answers the message box that it has open
     ''' and returns the box's text.

@@ -106,31 +106,23 @@ Public Class TocarTeste
                End Sub)
             ' Turned until the form is at its end: a notch sent before the pointer is over the window
             ' is lost.
-            For Espera = 1 To 100
-                XTestFakeButtonEvent(Ecrã, 5, True, IntPtr.Zero)
-                XTestFakeButtonEvent(Ecrã, 5, False, IntPtr.Zero)
-                XFlush(Ecrã)
-                Thread.Sleep(50)
-                Na(Sub() Agora = Janela.AutoScrollPosition)
-                If Agora = Fim Then Exit For
-            Next
+            Aguardar(Function()
+                         XTestFakeButtonEvent(Ecrã, 5, True, IntPtr.Zero)
+                         XTestFakeButtonEvent(Ecrã, 5, False, IntPtr.Zero)
+                         XFlush(Ecrã)
+                         Na(Sub() Agora = Janela.AutoScrollPosition)
+                         Return Agora = Fim
+                     End Function)
             Na(Sub() Cursor.Position = Teclado(1).PointToScreen(New Point(11, 30)))
             LimparMidi()
             Rato.GetMethod("EventoDownIII").Invoke(Nothing, Nothing)
-            EsperarNotas(1)
+            Aguardar(Function() Notas().Length >= 1)
             Na(Sub() Cursor.Position = Teclado(3).PointToScreen(New Point(11, 30)))
-            EsperarNotas(3)
+            Aguardar(Function() Notas().Length >= 3)
             Rato.GetMethod("EventoUpIII").Invoke(Nothing, Nothing)
-            EsperarNotas(4)
+            Aguardar(Function() Notas().Length >= 4)
             Assert.Equal({Liga(34), Desliga(34), Liga(36), Desliga(36)}, Notas())
             Na(Sub() Assert.Equal(Fim, Janela.AutoScrollPosition))
-        Next
-    End Sub
-
-    Private Shared Sub EsperarNotas(Quantas As Integer)
-        For Espera = 1 To 100
-            If Notas().Length >= Quantas Then Return
-            Thread.Sleep(50)
         Next
     End Sub
 
