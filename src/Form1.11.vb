@@ -242,7 +242,7 @@ Partial Public Class Form1
         ' byte, velocity in the third. Note 48 at volume 100 gives 100*65536 + 48*256 + &H90 =
         ' 6566032.
         intMsgChords = Volume * Convert.ToInt32("10000", 16) + NoteChords * Convert.ToInt32("100", 16) + &H90
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords)
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
 
     ''' <summary>
@@ -252,7 +252,7 @@ Partial Public Class Form1
     Public Function OffMusicalNoteChords(ByVal NoteChords As Integer, ByVal bOct As Integer) As Boolean
         NoteChords = NoteChords + (21 + 12 * bOct)
         intMsgChords = NoteChords * Convert.ToInt32("100", 16) + &H80
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords)
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
 
     ''' <summary>
@@ -261,7 +261,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Function ChangeInstrumentChords(ByVal Instrument2InMemory As Integer) As Boolean
         intMsgChords = Instrument2InMemory * Convert.ToInt32("100", 16) + &HC0
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords)
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
 
     ''' <summary>
@@ -398,9 +398,9 @@ Partial Public Class Form1
         Dim CoordenadaX As Integer = p.X
         Dim CoordenadaY As Integer = p.Y
         Me.Cursor = Cursors.Hand
-        ' Sliding only happens while a key is held and the pointer is inside x 50–780, y 300–400
-        ' of the client area.
-        If (CoordenadaY > 300 And CoordenadaY < 400) And TeclaSupIsClickid = True Then
+        ' Sliding only happens while a key is held and the pointer is inside x 50–780 and within the
+        ' keyboard's height, which moves with the form's scroll like the keys' Left.
+        If (CoordenadaY > lblMuscKey(1).Top And CoordenadaY < lblMuscKey(1).Bottom) And TeclaSupIsClickid = True Then
             If (CoordenadaX > 50 And CoordenadaX < 780) Then
                 ' Labels are children of the form, so Left is in the same client coordinates as
                 ' the pointer. Up is sent first, then down, so the next key's press follows the
@@ -434,18 +434,18 @@ Partial Public Class Form1
         ChangeInstrument(Instrument1InMemory)
         Note = Note + (21 + 12 * bOct)
         intMsg = Volume * Convert.ToInt32("10000", 16) + Note * Convert.ToInt32("100", 16) + &H90
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg)
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
 
     Public Function OffMusicalNote(ByVal Note As Integer, ByVal bOct As Integer) As Boolean
         Note = Note + (21 + 12 * bOct)
         intMsg = Note * Convert.ToInt32("100", 16) + &H80
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg)
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
 
     Public Function ChangeInstrument(ByVal instCode As Integer) As Boolean
         intMsg = instCode * Convert.ToInt32("100", 16) + &HC0
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg)
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
 
     ''' <summary>

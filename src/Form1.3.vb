@@ -434,8 +434,8 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
     'Mns na grelha memória são colocados mais p reenchimentode forma imediata como constar da pauta 2 pos 117 '
 
     Public Sub GoOnSuP_MouseDown(Sender As Object, e As MouseEventArgs)
-        ' The counter is raised before the test and is not lowered when the test fails, so refused
-        ' clicks still move MemPautaSup.
+        ' The counter is raised before the test and lowered again when the test fails, so refused
+        ' clicks leave MemPautaSup where it was.
         MemPautaSup += 1  '----------Está  Sub acrescenta a bitmap de Fundo  e simultaneamente é responsável pela contagem  da MemPauta Superior '
 
         ' Allowed indices run from 0 to MemMáxima - 2; with MemMáxima 10 the last image shown is
@@ -454,6 +454,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
             lblChords(12).Text = "MemPautaSup= " & MemPautaSup
 
         Else
+            MemPautaSup -= 1
             MsgBox("Atingiu o limite  de memória .... Se continuar vai apagar os dados e reiniciá-la !")
             Exit Sub
         End If
@@ -463,8 +464,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
     'Subir Pauta  ----------------------------------------------------------'
     Public Sub GoBackSuP_MouseDown(Sender As Object, e As MouseEventArgs)
 
-        ' The decrement stays even when refused. MemPautaSup can therefore go below 0, and later
-        ' forward clicks must climb back first.
+        ' The decrement is undone when refused, so MemPautaSup never goes below 0.
         MemPautaSup -= 1  '----------Está  Sub subtrai à  bitmap de Fundo  e simultaneamente é responsável pela contagem  da MemPauta Superior '
 
         ' This test reads only CoordenadaXSup. GoBackInf_MouseDown reads only CoordenadaXInf,
@@ -479,6 +479,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
             lblChords(12).Text = "MemPautaSup= " & MemPautaSup
 
         Else
+            MemPautaSup += 1
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
             Exit Sub
         End If
@@ -487,7 +488,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
     'Descer Pauta '
     Public Sub GoOnInf_MouseDown(Sender As Object, e As MouseEventArgs)
 
-        ' Raised before the test and kept on refusal, as in GoOnSuP_MouseDown.
+        ' Raised before the test and lowered again on refusal, as in GoOnSuP_MouseDown.
         MemPautaInf += 1  '----------Está  Sub acrescenta a bitmap de Fundo  e simultaneamente é responsável pela contagem  da MemPauta Inferior '
 
         ' Same limits as GoOnSuP_MouseDown, but for MemPautaInf and BitmapMemPautaInf; both X
@@ -499,6 +500,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf) 'Retoma a pauta 
             lblChords(12).Text = "MemPautaInf= " & MemPautaInf
         Else
+            MemPautaInf -= 1
             MsgBox("Atingiu o limite  superior  da  PAUTA")
             Exit Sub
         End If
@@ -507,7 +509,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
 
     'Subor Pauta'
     Public Sub GoBackInf_MouseDown(Sender As Object, e As MouseEventArgs)
-        ' The decrement stays even when refused, so MemPautaInf can go below 0.
+        ' The decrement is undone when refused, so MemPautaInf never goes below 0.
         MemPautaInf -= 1  '----------Está  Sub subtrai à  bitmap de Fundo  e simultaneamente é responsável pela contagem  da MemPauta Inferior '
 
         If MemPautaInf >= 0 And CoordenadaXInf >= 40 Then
@@ -518,6 +520,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf) 'Retoma a pauta 
             lblChords(12).Text = "MemPautaInf= " & MemPautaInf
         Else
+            MemPautaInf += 1
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
             Exit Sub
         End If
@@ -670,11 +673,13 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
         ' The dragged bitmap is built from the label image, not the image itself, so the drop side
         ' can change it without altering the label.
         BMap2 = BMap.Clone
+        BMap.Dispose()
         'Esta sub permite que a bitmap seja arrastada'
         IsClicked = True ' A variavel AS duas bitmaps servem para iw buscar Os dados dos Icones e recuperar os dados dos mesmos nesta secção'
         ' DoDragDrop returns only when the drag ends. The data carried is a Bitmap, the type
         ' CharLabel_DragOver checks for.
         CharLabel(MyIndex).DoDragDrop(BMap2, DragDropEffects.Copy Or DragDropEffects.Move)
+        BMap2.Dispose()
     End Sub
     'QUANDO A CAPTURA MUDA ISTO É AGUARDAR'
     Private Sub CharLabel_MouseCaptureChanged(Sender As Object, e As EventArgs)

@@ -64,7 +64,7 @@ Partial Public Class Form1
                         lblChordscKey(RelevantNotes8).BackColor = Color.Black
                     End If
 
-                Case ChordsName = NamedChords(2) ' Minor
+                Case ChordsName = NamedChords(2) ' Sus4 #5
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes6, Octave)
                     OffMusicalNote(RelevantNotes9, Octave)
@@ -85,7 +85,7 @@ Partial Public Class Form1
                         lblChordscKey(RelevantNotes9).BackColor = Color.Black
                     End If
 
-                Case ChordsName = NamedChords(3) ' Diminished
+                Case ChordsName = NamedChords(3) ' Major b5
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes5, Octave)
                     OffMusicalNote(RelevantNotes7, Octave)
@@ -108,7 +108,7 @@ Partial Public Class Form1
 
                 ' This case and the chords after it stop four keys instead of three. Their colours
                 ' are restored in the same order as the notes were stopped.
-                Case ChordsName = NamedChords(4) ' 7th Major
+                Case ChordsName = NamedChords(4) ' Major 6
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes5, Octave)
                     OffMusicalNote(RelevantNotes8, Octave)
@@ -136,7 +136,7 @@ Partial Public Class Form1
                     End If
 
 
-                Case ChordsName = NamedChords(5) ' Major and Minor 7
+                Case ChordsName = NamedChords(5) ' Dominant 7
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes5, Octave)
                     OffMusicalNote(RelevantNotes8, Octave)
@@ -163,7 +163,7 @@ Partial Public Class Form1
                         lblChordscKey(RelevantNotes11).BackColor = Color.Black
                     End If
 
-                Case ChordsName = NamedChords(6) ' Augmented
+                Case ChordsName = NamedChords(6) ' Minor
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes4, Octave)
                     OffMusicalNote(RelevantNotes8, Octave)
@@ -184,7 +184,7 @@ Partial Public Class Form1
                         lblChordscKey(RelevantNotes8).BackColor = Color.Black
                     End If
 
-                Case ChordsName = NamedChords(7) ' Sus4 
+                Case ChordsName = NamedChords(7) ' Minor #5
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes4, Octave)
                     OffMusicalNote(RelevantNotes9, Octave)
@@ -205,7 +205,7 @@ Partial Public Class Form1
                         lblChordscKey(RelevantNotes9).BackColor = Color.Black
                     End If
 
-                Case ChordsName = NamedChords(8) ' Sus2
+                Case ChordsName = NamedChords(8) ' Diminished
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes4, Octave)
                     OffMusicalNote(RelevantNotes7, Octave)
@@ -226,7 +226,7 @@ Partial Public Class Form1
                         lblChordscKey(RelevantNotes7).BackColor = Color.Black
                     End If
 
-                Case ChordsName = NamedChords(9) ' MinorMajor
+                Case ChordsName = NamedChords(9) ' Minor 6
                     OffMusicalNote(RelevantNotes1, Octave)
                     OffMusicalNote(RelevantNotes4, Octave)
                     OffMusicalNote(RelevantNotes8, Octave)
@@ -313,9 +313,9 @@ Partial Public Class Form1
         ' Set on every move. MouseLeave puts the default cursor back.
         Me.Cursor = Cursors.Hand
 
-        ' Dragging only counts while a key is held and the cursor is within 400 to 500 vertically.
+        ' Dragging only counts while a key is held and the cursor is within the keyboard's height.
         ' And evaluates every operand, so the bounds are always computed.
-        If PosY > 400 And PosY < 500 And TeclaInfIsClickid Then
+        If PosY > lblChordscKey(1).Top And PosY < lblChordscKey(1).Bottom And TeclaInfIsClickid Then
             ' Horizontal limits of the area where sliding to a neighbouring key is allowed.
             ' Outside them, the held key stays pressed.
             If PosX > 30 And PosX < 780 Then

@@ -142,7 +142,7 @@ Partial Public Class Form1
     Private Sub SongWriter_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Dim k As Integer
 
-        If ModeKeysDown = "Solo" Then
+        If ModeKeysDown = "Solo" Or ModeKeysDown = "" Then
             OffMusicalNote(KeySolo(e.KeyCode), Octave)
 
             ListKeyPress.Remove(e.KeyCode)

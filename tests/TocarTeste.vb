@@ -86,7 +86,6 @@ Public Class TocarTeste
 
     <Fact>
     Public Sub DeslizarComOBotãoPremidoLargaATeclaEPremeAProxima()
-        Dim Rato = GetType(Form1).Assembly.GetType("RalviRex.MouseEventsIII")
         Dim Ecrã = XOpenDisplay(IntPtr.Zero)
         For Each Teclado In {Superior, Inferior}
             ' The wheel, turned over the window from its top, takes the form to its end, where the
@@ -113,17 +112,27 @@ Public Class TocarTeste
                          Na(Sub() Agora = Janela.AutoScrollPosition)
                          Return Agora = Fim
                      End Function)
-            Na(Sub() Cursor.Position = Teclado(1).PointToScreen(New Point(11, 30)))
-            LimparMidi()
-            Rato.GetMethod("EventoDownIII").Invoke(Nothing, Nothing)
-            Aguardar(Function() Notas().Length >= 1)
-            Na(Sub() Cursor.Position = Teclado(3).PointToScreen(New Point(11, 30)))
-            Aguardar(Function() Notas().Length >= 3)
-            Rato.GetMethod("EventoUpIII").Invoke(Nothing, Nothing)
-            Aguardar(Function() Notas().Length >= 4)
-            Assert.Equal({Liga(34), Desliga(34), Liga(36), Desliga(36)}, Notas())
+            Deslizar(Teclado, 30)
             Na(Sub() Assert.Equal(Fim, Janela.AutoScrollPosition))
+            ' Scrolled up a little, the keys sit lower in the window: low on the keys the slide
+            ' still moves on.
+            Na(Sub() Janela.AutoScrollPosition = New Point(0, -Fim.Y - 40))
+            Deslizar(Teclado, 70)
         Next
+    End Sub
+
+    ''' <summary>Presses key 1 at this height of the keys, slides to key 3 and lets go.</summary>
+    Private Shared Sub Deslizar(Teclado As Label(), Altura As Integer)
+        Dim Rato = GetType(Form1).Assembly.GetType("RalviRex.MouseEventsIII")
+        Na(Sub() Cursor.Position = Teclado(1).PointToScreen(New Point(11, Altura)))
+        LimparMidi()
+        Rato.GetMethod("EventoDownIII").Invoke(Nothing, Nothing)
+        Aguardar(Function() Notas().Length >= 1)
+        Na(Sub() Cursor.Position = Teclado(3).PointToScreen(New Point(11, Altura)))
+        Aguardar(Function() Notas().Length >= 3)
+        Rato.GetMethod("EventoUpIII").Invoke(Nothing, Nothing)
+        Aguardar(Function() Notas().Length >= 4)
+        Assert.Equal({Liga(34), Desliga(34), Liga(36), Desliga(36)}, Notas())
     End Sub
 
     <Fact>
@@ -303,6 +312,22 @@ Public Class TocarTeste
                    Assert.Same(Janela, Botão.Parent)
                    Assert.Equal(Dica.Item3, Campo(Of ToolTip)(Dica.Item1).GetToolTip(Botão))
                Next
+           End Sub)
+        ' A refused click leaves the page where it was: forward at the last page, back at the first.
+        Dim Antes = Pauta.BackgroundImage
+        Na(Sub() NoCampo("MemPautaSup", 8))
+        Assert.Equal("Atingiu o limite  de memória .... Se continuar vai apagar os dados e reiniciá-la !",
+                     Responder(Sub() Disparar(Campo(Of Button)("GoOnSup"), "MouseDown", Clique()), DialogResult.OK))
+        Na(Sub()
+               Disparar(Campo(Of Button)("GoBackSup"), "MouseDown", Clique())
+               Assert.Equal("MemPautaSup= 7", Acordes(12).Text)
+               NoCampo("MemPautaInf", 0)
+           End Sub)
+        Assert.Equal("Atingiu o limite  minimo  da  PAUTA", Responder(Sub() Disparar(Campo(Of Button)("GoBackInf"), "MouseDown", Clique()), DialogResult.OK))
+        Na(Sub()
+               Disparar(Campo(Of Button)("GoOnInf"), "MouseDown", Clique())
+               Assert.Equal("MemPautaInf= 1", Acordes(12).Text)
+               Pauta.BackgroundImage = Antes
            End Sub)
     End Sub
 
