@@ -240,7 +240,7 @@ Friend NotInheritable Class NativeMethodsIII
         Implements IDisposable
         ' Constants from WinBase.h.
         Protected Const GENERIC_READ As UInteger = &H80000000UI
-        Protected Const FILE_SHARE_READ As UInteger = &H0
+        Protected Const FILE_SHARE_READ As UInteger = &H1
         Protected Const OPEN_EXISTING As UInteger = 3
         Protected Const FILE_ATTRIBUTE_NORMAL As UInteger = &H80
         Private ReadOnly INVALID_HANDLE_VALUE As New IntPtr(-1)
@@ -283,14 +283,14 @@ Friend NotInheritable Class NativeMethodsIII
                     String.Format("Cannot open '{0}'", filename))
             End If
 
-            ' GetFileSize returns the low 32 bits and writes the high 32 bits to upperWord.
-            ' Example: upperWord 1 and low part 16 give 4294967312.
+            ' GetFileSize returns the low 32 bits and writes the high 32 bits to upperWord; the low
+            ' part is unsigned. Example: upperWord 1 and low part 16 give 4294967312.
             bufferSize = GetFileSize(safeHandle, upperWord)
             ' Size reports -1 whenever GetFileSize returned INVALID_FILE_SIZE.
             If bufferSize = INVALID_FILE_SIZE Then
                 bufferSize = -1
-            ElseIf upperWord > 0 Then
-                bufferSize = (CLng(upperWord) << 32) + bufferSize
+            Else
+                bufferSize = (CLng(upperWord) << 32) + (bufferSize And &HFFFFFFFFL)
             End If
         End Sub
 
@@ -450,7 +450,7 @@ Friend Module Teclas
                 Form1.lblChords(Form1.ndToques).BackColor = Color.Gray
             End If
             Form1.lblChords(Form1.ndToques).Text = ""
-            Form1.lblChords(Form1.ndToques).Text = TicksCount.ToString & "***" & TimeSpan.FromSeconds(TeclasMouseDown.Interval).TotalSeconds & " Sec"
+            Form1.lblChords(Form1.ndToques).Text = TicksCount.ToString & "***" & TimeSpan.FromMilliseconds(TeclasMouseDown.Interval).TotalSeconds & " Sec"
         End With
         Exit Sub
 Erro:

@@ -132,7 +132,6 @@ Here:
             'Se o Objeto que estamos a puxar Arrastar do tipo Charlabel não é válido não pode fazer DropEffects
             'e Retorna
             e.Effect = DragDropEffects.None
-            e.Effect = DragDropEffects.Move
             Exit Sub
         End If
 
@@ -251,8 +250,7 @@ L13:
             'This is a possible way to set the isClicked to false.
             IsClicked = False
             ' This line runs only if the screen copy succeeded. If the copy failed, the catch
-            ' leaves the background unchanged and the label visible, and recording below still
-            ' runs.
+            ' shows the error and leaves the background unchanged, and the drop is not recorded.
             InfoNoteLaBel.Visible = False
             InfoNoteLaBel.BackColor = Color.Transparent
             'Esta é a Parte em que  actualiza a Pauta com as MyCharNames.
@@ -261,6 +259,8 @@ L13:
             PautaPictureBox.BackgroundImage = Target
 
         Catch ex As Exception
+            MsgBox("Erro Detectado na  Sub " & "CharLabel_DragDrop..." & ex.Message)
+            Exit Sub
         Finally
             ' T is disposed on both paths. Target itself is kept as the background, so it must not
             ' be disposed.
@@ -285,9 +285,8 @@ L15:
             ' item gets the next number.
             NumItensAdicionados = NumItensAdicionados + 1
             MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
-            ' Exit Sub here means a CS drop never reaches the undo snapshot at the end of this
-            ' sub. Only SS drops and names with neither code advance IndiceMemPautaManual.
-            Exit Sub
+            ' A CS drop skips the SS block below and, like every drop, reaches the undo snapshot
+            ' at the end of this sub.
 
             'IF block END  Controla Entre Arrastar
             '***********************************************************************************************************************
@@ -387,9 +386,9 @@ L18:
         '**********************************************************************************************************************
 
         If IndiceMemPautaManual >= 0 And IndiceMemPautaManual <= 9 Then
-            ' The snapshot index only advances while it is 0 to 9. Once it reaches 10, later drops
-            ' store no snapshot. A drop made after an undo stores at index + 1, so it overwrites
-            ' the image that redo would have shown.
+            ' The snapshot index only advances while it is 0 to 9; at 10 SubMemPautaManual starts it
+            ' again at 0. A drop made after an undo stores at index + 1 and clears the slot after
+            ' it, so redo stops at this newest image.
             IndiceMemPautaManual = IndiceMemPautaManual + 1
             SubMemPautaManual(IndiceMemPautaManual)
         End If
@@ -404,8 +403,9 @@ L18:
             ' This stores a reference to the current background in the slot given by the
             ' parameter; only slots 0 to 9 are written.
             BitmapMemPautaManual(IndiceMemPautaManual) = PautaPictureBox.BackgroundImage
+            BitmapMemPautaManual(IndiceMemPautaManual + 1) = Nothing
         ElseIf IndiceMemPautaManual > 9 Then
-            IndiceMemPautaManual = 0
+            Me.IndiceMemPautaManual = 0
         End If
         Exit Sub
 Here:
@@ -457,9 +457,9 @@ Here:
 
         '*******************************************************************************************************************
         On Error GoTo Here
-        If IndiceMemPautaManual <= 9 Then
-            ' Redo moves forward first, then shows that slot. It shares its index with undo and
-            ' with new drops.
+        If IndiceMemPautaManual <= 9 AndAlso BitmapMemPautaManual(IndiceMemPautaManual + 1) IsNot Nothing Then
+            ' Redo moves forward first, then shows that slot, only while a later image is there. It
+            ' shares its index with undo and with new drops.
             IndiceMemPautaManual += 1
             PautaPictureBox.BackgroundImage = BitmapMemPautaManual(IndiceMemPautaManual)
         ElseIf IndiceMemPautaManual > 9 Then
@@ -613,15 +613,15 @@ Here:
                 For j = 1 To 4
                     If CellNumberChords(1) = NotaInput(j) = True Then
                         ' NotaChordsName must already be allocated up to index 4. Entries whose
-                        ' parameter does not match keep their old text, and the message shows each
-                        ' of the four entries either way.
+                        ' parameter matches no column keep their old text, and the message shows
+                        ' each note found.
                         NotaChordsName(j) = MemóriaPauta.Columns(CellNumberChords(1)).Name.ToString
+                        MsgBox("Tocou a nota :  " & NotaChordsName(j))
                     End If
-                    MsgBox("Tocou a nota :  " & NotaChordsName(j))
                 Next
 
-                Return True
             Next
+            Return True
         End If
 
         If Acidentes = "Bemóis" Then
@@ -631,13 +631,13 @@ Here:
 
                 For j = 1 To 4
                     If CellNumberChords(1) = NotaInput(j) Then
-                        NotaChordsName(j) = MemóriaPauta.Rows(2).Cells(CellNumberChords(1)).Value.ToString
+                        NotaChordsName(j) = MemóriaPauta.Rows(3).Cells(CellNumberChords(1)).Value.ToString
+                        MsgBox("Tocou a nota :  " & NotaChordsName(j))
                     End If
-                    MsgBox("Tocou a nota :  " & NotaChordsName(j))
                 Next
 
-                Return True
             Next
+            Return True
         End If
         Return False  'Ocorre quando nao encontra  nenhuma medida nos parâmetros
         '--------------------------------------------------------------------------------------------------------------

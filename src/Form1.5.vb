@@ -88,6 +88,7 @@ Partial Public Class Form1
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
+                        Font.Dispose()
                         i += 1
                     Loop Until i > 30
                     ' Bars fall every 200 px, shifted 15 px right to start where the rows start.
@@ -217,6 +218,7 @@ Partial Public Class Form1
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
+                        Font.Dispose()
                         i += 1
                     Loop Until i > 30
                     For EspaçoEntreCompassosHorizontal = 0 To PautaPictureBox.Width Step 200
@@ -321,6 +323,7 @@ Partial Public Class Form1
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
+                        Font.Dispose()
                         i += 1
                     Loop Until i > 30
                     For EspaçoEntreCompassosHorizontal = 0 To PautaPictureBox.Width Step 200
@@ -352,14 +355,16 @@ Partial Public Class Form1
                     CoordenadaXInf = 20
                     ' SetImage replaces whatever the clipboard held. Paste then inserts the image
                     ' at the rich text box's caret, replacing any selection. Clipboard calls need
-                    ' an STA thread; if either call fails, the empty Catch drops the error and
-                    ' nothing is pasted.
+                    ' an STA thread; if either call fails, the Catch shows the error and nothing is
+                    ' pasted.
                     Clipboard.SetImage(Bitmap)
                     PautaRichTextBox.Paste()
                 Catch ex As Exception
+                    MsgBox("Erro Detectado na  Sub " & "ReconstruçãoDaPautaVaziaParaRichText..." & ex.Message)
                 End Try
             End With
         End Using
+        Bitmap.Dispose()
     End Sub
     ''' <summary>
     ''' This has an event handler signature, so it can be wired to a control event. It rebuilds the
@@ -441,6 +446,7 @@ Partial Public Class Form1
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
+                        Font.Dispose()
                         i += 1
                     Loop Until i > 30
                     For EspaçoEntreCompassosHorizontal = 0 To PautaPictureBox.Width Step 200
@@ -481,5 +487,6 @@ Partial Public Class Form1
         ' and a failed drawing leaves the previous background to be stored.
         BitmapMemPautaSup(0) = Bitmap
         BitmapMemPautaInf(0) = Bitmap
+        BitmapFlowPanel.Dispose()
     End Sub
 End Class

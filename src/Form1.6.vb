@@ -150,9 +150,9 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Chord lookup. It checks entries 1 to 4 and skips index 0 and Nothing entries. The array
-    ''' needs at least five elements, or the indexing error goes to the handler. Only the first
-    ''' entry that matches is drawn before returning. All three kinds take Y from row 1, and
-    ''' flats are matched against row 2 text here, not row 3.
+    ''' needs at least five elements, or the indexing error goes to the handler. Every entry that
+    ''' matches is drawn, and True is returned when any was. As in ObtençãoCoordenadaYInf, sharps
+    ''' and naturals take Y from row 2, and flats match row 3 and take Y from row 5.
     ''' </summary>
     Private Function ObtençãoCoordenadaYInfChords(NotaChordsName As String(), CoordenadaXInf As Integer) As Boolean 'ESTA FUNÇÃO ATENDE CASO HAJA A TOCAR A Nota E 2 ou 3 Chords
         '    Rotina que procura qual a CoordenadaY2 duma nota como foi recebida sendo enviadas duas variáveis :
@@ -165,7 +165,7 @@ Partial Public Class Form1
         '    OU BEMOL A SUA CoordenadaY2 VARIARÁ (se for sustenido sobe meio tom senão desce..)
         On Error GoTo 100
         Dim IndiceNota As Integer
-        ' Entries are tried in order 1 to 4, so an earlier match hides the later chord notes.
+        ' Entries are tried in order 1 to 4; each found note is drawn and the search goes on to the next.
         For IndiceNota = 1 To 4 Step 1                                                                         'SE LER DO ARRAY SEM VALIDAÇÃO DE NÃO ERRO 
             If IsNothing(NotaChordsName(IndiceNota)) = False Then
                 Dim Nota As String = NotaChordsName(IndiceNota)
@@ -185,25 +185,27 @@ Partial Public Class Form1
                         Dim colName As String = dgvcColumn.Name
                         If colName = Nota Then                                               'QUANDO A NOTA É NO ARRAY
                             Dim colIndice As Integer = dgvcColumn.Index                      ' SE ACHOU A NOTA COM UM ACIDENTE SUSTENIDO
-                            Dim VariávelY2 As Integer = CInt(MemóriaPauta.Rows(1).Cells(colIndice).Value)     'RECUPERA AS COORDENADAS DA LINHA1 DA TABELA MÊMORIA
+                            Dim VariávelY2 As Integer = CInt(MemóriaPauta.Rows(2).Cells(colIndice).Value)     'RECUPERA AS COORDENADAS DA LINHA2 DA TABELA MÊMORIA
                             CoordenadaYInf = VariávelY2
                             ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf, VariávelY2, AcidSustenido, AcidBemol)
 
-                            Return True
+                            ObtençãoCoordenadaYInfChords = True
+                            Exit For
                         End If
                     Next
                 End If
                 '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@ NOTAS BEMOIS a tocar  @@@@@@@@@@@@@@@@@@@@@@@@@@@@@
                 If AcidBemol = True And AcidSustenido = False Then
-                    For Each cellule As DataGridViewCell In MemóriaPauta.Rows(2).Cells                      'LEMOS A LINHA 2 AS  NOTAS SEM..
+                    For Each cellule As DataGridViewCell In MemóriaPauta.Rows(3).Cells                      'LEMOS A LINHA 3 AS  NOTAS SEM..
                         Dim colName As String = cellule.Value.ToString                                      '... COM ACIDENTE É ARMAZENADO NA CHAVE
                         If colName = Nota Then
                             Dim colIndice As Integer = cellule.ColumnIndex
-                            Dim VariávelY2 As Integer = CInt(MemóriaPauta.Rows(1).Cells(colIndice).Value)
+                            Dim VariávelY2 As Integer = CInt(MemóriaPauta.Rows(5).Cells(colIndice).Value)
                             CoordenadaYInf = VariávelY2
                             ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf, VariávelY2, AcidSustenido, AcidBemol)
 
-                            Return True
+                            ObtençãoCoordenadaYInfChords = True
+                            Exit For
                         End If
                     Next
                 End If
@@ -214,19 +216,20 @@ Partial Public Class Form1
                         Dim colName As String = dgvcColumn.Name
                         If colName = Nota Then
                             Dim colIndice As Integer = dgvcColumn.Index
-                            Dim VariávelY2 As Integer = CInt(MemóriaPauta.Rows(1).Cells(colIndice).Value)
+                            Dim VariávelY2 As Integer = CInt(MemóriaPauta.Rows(2).Cells(colIndice).Value)
                             CoordenadaYInf = VariávelY2
 
                             ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf, VariávelY2, AcidSustenido, AcidBemol)
 
-                            Return True
+                            ObtençãoCoordenadaYInfChords = True
+                            Exit For
                         End If
                     Next
                 End If
             End If
             '   @@@@@@@@@@@@@@@@@@@@@@@@@@@ NOTAS EM COLUNAS COM CHAVE NOTA OU NOTA# OU NOTA.  @@@@@@@@@@@@@@@@@@@@@@@@@
         Next IndiceNota
-        Return False
+        Return ObtençãoCoordenadaYInfChords
 100:
         MsgBox("Detectado um erro na Function ObtençãoCoordenadaYInfChords...." + ErrorToString())
     End Function
@@ -334,13 +337,12 @@ Partial Public Class Form1
         End Using
         If CoordenadaXSup > 500 Then
             ' Past X=500 the note is kept about 200 pixels from the left edge, so X=600 sets
-            ' the scroll to 400. A value outside Minimum to Maximum throws, and this code is
-            ' outside the Try.
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXSup - 200
+            ' the scroll to 400. Past the end of the staff the scroll stops at its Maximum.
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXSup - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
-        '   If CoordenadaXInf - 20 IS THE PLAYHEAD POSITION UPDATES THE PANEL SCROLL IF IT ACHIVES THE END OF THE PANEL
-        If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf
+        '   If CoordenadaXSup - 20 IS THE PLAYHEAD POSITION UPDATES THE PANEL SCROLL IF IT ACHIVES THE END OF THE PANEL
+        If CoordenadaXSup < FlLayPanel.HorizontalScroll.Value Then
+            FlLayPanel.HorizontalScroll.Value = CoordenadaXSup
         End If
         ' At or past the scroll maximum the user is asked to restart. Only OK calls
         ' ReconstruçãoDaPautaVazia. After Cancel the question comes back on every later note
@@ -443,7 +445,7 @@ Partial Public Class Form1
         End Using
         If CoordenadaXInf > 500 Then
             ' Same 200-pixel lead as the upper staff: X=700 scrolls to 500.
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
         '   If CoordenadaXInf - 20 IS THE PLAYHEAD POSITION UPDATES THE PANEL SCROLL IF IT ACHIVES THE END OF THE PANEL
         If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then

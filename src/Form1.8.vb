@@ -148,10 +148,9 @@ Partial Public Class Form1
             End With
         End Using
         ' Past 500 px the view keeps the newest chord 200 px from the left edge; for example, X
-        ' 620 scrolls to 420. Setting Value outside Minimum..Maximum throws
-        ' ArgumentOutOfRangeException, and these lines are outside the Try.
+        ' 620 scrolls to 420. Past the end of the staff the scroll stops at its Maximum.
         If CoordenadaXInf > 500 Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
         ' When X falls behind the view, as after the staff is rebuilt, the view scrolls back to
         ' it.
@@ -285,7 +284,7 @@ Partial Public Class Form1
             End With
         End Using
         If CoordenadaXInf > 500 Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
         If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then
             FlLayPanel.HorizontalScroll.Value = CoordenadaXInf

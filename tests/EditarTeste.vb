@@ -106,14 +106,21 @@ Public Class EditarTeste
 
     <Fact>
     Public Sub DesfazerERefazerPercorremAsImagensDasLargadasEOResetPergunta()
+        ' Three steps into the memory, as after three drops; a note leaves its image as a symbol does.
+        Na(Sub() NoCampo("IndiceMemPautaManual", 3))
+        Arrastar("_003nCSSeminima", New Point(480, 130))
+        Dim Nota = Pauta.BackgroundImage
         Arrastar("_000cSS44", New Point(500, 100))
         Dim Depois = Pauta.BackgroundImage
         Dim Índice = Campo(Of Integer)("IndiceMemPautaManual")
         Dim Imagens = Campo(Of Image())("BitmapMemPautaManual")
         Na(Sub()
-               Assert.Same(Depois, Imagens(Índice))
+               Assert.Equal({Nota, Depois}, {Imagens(Índice - 1), Imagens(Índice)})
                Disparar(Campo(Of Button)("ManualClearBtn"), "MouseClick", Clique())
-               Assert.Same(Imagens(Índice - 1), Pauta.BackgroundImage)
+               Assert.Same(Nota, Pauta.BackgroundImage)
+               Disparar(Campo(Of Button)("ManualRedrawBtn"), "MouseClick", Clique())
+               Assert.Same(Depois, Pauta.BackgroundImage)
+               ' At the newest image redo keeps it.
                Disparar(Campo(Of Button)("ManualRedrawBtn"), "MouseClick", Clique())
                Assert.Same(Depois, Pauta.BackgroundImage)
            End Sub)
@@ -175,11 +182,22 @@ Public Class EditarTeste
                NoCampo("CoordenadaXSup", 7980)
            End Sub)
         Dim Pergunta = "Chegou ao Final da Pauta . Quer começar de Novo ? "
+        Dim Deslizamento = Campo(Of FlowLayoutPanel)("FlLayPanel").HorizontalScroll
+        Na(Sub() NoCampo("CoordenadaXInf", 20))
         Assert.Equal(Pergunta, Responder(Sub() Disparar(Janela, "KeyDown", Tecla(Keys.Z)), DialogResult.Cancel))
         Na(Sub()
                Disparar(Janela, "KeyUp", Tecla(Keys.Z))
                Assert.Equal(8000, Campo(Of Integer)("CoordenadaXSup"))
                Assert.Equal(CorDasFiguras, NaPauta(72, 185))
+               ' The staff scrolls with the upper notes, whatever the lower staff's place.
+               Assert.Equal(7800, Deslizamento.Value)
+               ' Cancelled ten times on: past the scroll's end the question still comes.
+               NoCampo("CoordenadaXSup", 8200)
+           End Sub)
+        Assert.Equal(Pergunta, Responder(Sub() Disparar(Janela, "KeyDown", Tecla(Keys.Z)), DialogResult.Cancel))
+        Na(Sub()
+               Disparar(Janela, "KeyUp", Tecla(Keys.Z))
+               Assert.Equal(Deslizamento.Maximum, Deslizamento.Value)
                NoCampo("CoordenadaXSup", 7980)
            End Sub)
         Assert.Equal(Pergunta, Responder(Sub() Disparar(Janela, "KeyDown", Tecla(Keys.Z)), DialogResult.OK))
