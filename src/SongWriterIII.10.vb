@@ -299,7 +299,7 @@ Partial Public Class SongWriterIII
         intMsgChords = Volume * Convert.ToInt32("10000", 16) +
                        NoteChords * Convert.ToInt32("100", 16) + &H90
 
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) And True
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
     Public Function OffMusicalNoteChords(ByVal NoteChords As Integer, ByVal bOct As Integer) As Boolean
 
@@ -308,14 +308,14 @@ Partial Public Class SongWriterIII
         ' Note-off 0x80 with velocity byte 0. If Octave changed since the note-on, this targets a
         ' different key and the first note keeps sounding.
         intMsgChords = NoteChords * Convert.ToInt32("100", 16) + &H80
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) And True
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
     Public Function ChangeInstrumentChords(ByVal Instrument2InMemory As Integer) As Boolean
 
         ' Program change 0xC0 carries the instrument in the second byte, so only 0–127 forms a
         ' valid message.
         intMsgChords = Instrument2InMemory * Convert.ToInt32("100", 16) + &HC0
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) And True
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
     Public Sub CreateMusicalKeyBoard()
         Dim SizeWhite As New Point(22, 80)
@@ -416,7 +416,8 @@ Partial Public Class SongWriterIII
 
         Me.Cursor = Cursors.Hand
 
-        If CoordenadaY > 300 And CoordenadaY < 400 And TeclaSupIsClickid = True Then
+        ' The keyboard's height moves with the form's scroll, as the keys' Left does.
+        If CoordenadaY > lblMuscKey(1).Top And CoordenadaY < lblMuscKey(1).Bottom And TeclaSupIsClickid = True Then
             If CoordenadaX > 50 And CoordenadaX < 780 Then
                 ' The pressed label keeps mouse capture while the button is held, so MouseMove
                 ' still arrives here after the cursor has crossed onto another key. This test
@@ -455,7 +456,7 @@ Partial Public Class SongWriterIII
         intMsg = Volume * Convert.ToInt32("10000", 16) +
                  Note * Convert.ToInt32("100", 16) + &H90
 
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) And True
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
     Public Function OffMusicalNote(ByVal Note As Integer, ByVal bOct As Integer) As Boolean
 
@@ -464,12 +465,12 @@ Partial Public Class SongWriterIII
         ' Same packing as PlayMusicalNote without velocity. Note and bOct must equal those used at
         ' note-on.
         intMsg = Note * Convert.ToInt32("100", 16) + &H80
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) And True
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
     Public Function ChangeInstrument(ByVal instCode As Integer) As Boolean
 
         intMsg = instCode * Convert.ToInt32("100", 16) + &HC0
-        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) And True
+        Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
     ''' <summary>
     ''' Maps a keyboard key code to a piano key index taken from numKeysBlack or numKeysWhite. Any

@@ -469,6 +469,7 @@ Erro_Detectado:
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPautaSup)
             lblChords(12).Text = "MemPautaSup= " & MemPautaSup
         Else
+            MemPautaSup = MemPautaSup - 1
             MsgBox("Atingiu o limite  de memória .... Se continuar vai apagar os dados e reiniciá-la !")
         End If
     End Sub
@@ -484,6 +485,7 @@ Erro_Detectado:
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPautaSup)
             lblChords(12).Text = "MemPautaSup= " & MemPautaSup
         Else
+            MemPautaSup = MemPautaSup + 1
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
         End If
     End Sub
@@ -497,6 +499,7 @@ Erro_Detectado:
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf)
             lblChords(12).Text = "MemPautaInf= " & MemPautaInf
         Else
+            MemPautaInf = MemPautaInf - 1
             MsgBox("Atingiu o limite  superior  da  PAUTA")
         End If
     End Sub
@@ -510,6 +513,7 @@ Erro_Detectado:
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf)
             lblChords(12).Text = "MemPautaInf= " & MemPautaInf
         Else
+            MemPautaInf = MemPautaInf + 1
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
         End If
     End Sub

@@ -140,10 +140,12 @@ Partial Public Class SongWriterIII
         'Ver a Referência sobre  Bitmap.LockBits sempre que se = +=...
         Dim theBmpImg As Bitmap = New Bitmap(CType(CharLabel(MyIndex).Image, Bitmap))
         Dim theBmp As Bitmap = theBmpImg.Clone
+        theBmpImg.Dispose()
         IsClicked = True
         ' DoDragDrop blocks until the drop ends, and DragDrop relies on MyIndex and MyCharName set
         ' just above.
         CharLabel(MyIndex).DoDragDrop(theBmp, DragDropEffects.Copy Or DragDropEffects.Move)
+        theBmp.Dispose()
     End Sub
 
     Private Sub CharLabel_MouseCaptureChanged(ByVal Sender As Object, ByVal e As EventArgs) Handles PautaPictureBox.MouseUp
@@ -156,7 +158,6 @@ Partial Public Class SongWriterIII
 
         If Not e.Data.GetDataPresent(GetType(Bitmap)) Then
             e.Effect = DragDropEffects.None
-            e.Effect = DragDropEffects.Move
         ElseIf e.Effect = DragDropEffects.Move Then
             Dim point1 As Point = PautaPictureBox.PointToClient(New Point(e.X - 5, e.Y - 16))
             Dim point2 As Point = PautaPictureBox.PointToClient(New Point(e.X + 20, e.Y))
@@ -304,7 +305,6 @@ ErrorHandler:
         ' Determinar a capacidade para aceitar os dados
         If Not e.Data.GetDataPresent(GetType(Bitmap)) Then
             e.Effect = DragDropEffects.None
-            e.Effect = DragDropEffects.Move
         ElseIf (e.AllowedEffect And DragDropEffects.Move) <> 0 Then
             e.Effect = DragDropEffects.Move
             ' Runs DragOver at once so the pitch label appears as soon as the cursor enters. Move
@@ -379,19 +379,18 @@ ErrorHandler:
                 PautaPictureBox.BackgroundImage = MyBmpMemory
             End With
         Catch ex As Exception
-
+            MsgBox("Erro Detectado na  Sub CharLabel_DragDrop..." & ex.Message)
+            Return
         Finally
             MyPa.Dispose()
         End Try
 
 
-        ' Return skips the undo snapshot at the end, so a CS note never advances
-        ' IndiceMemPautaManual. Only items whose name is not CS do.
+        ' A CS note, like every other item, goes on to the undo snapshot at the end.
         If Mid(MyCharName, 6, 2) = "CS" Then ' resolve a questão do OU exclusivo 1 OU partes e não as duas possíveis
             Call Me.TemporizaçãoDaNota(NotaFinalNoDrop, MyCharName)
             Me.NumItensAdicionados = Me.NumItensAdicionados + 1
             Call Me.MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, NewPoint, Me.NumItensAdicionados, Me.MyIndex)
-            Return
         ElseIf Mid(MyCharName, 6, 2) = "SS" Then
             ' Every SS item plays note 60 at VolumeKey before being recorded.
             Call Me.PlayMusicalNote(60, Me.VolumeKey, 2)
@@ -444,7 +443,8 @@ ErrorHandler:
 
         End If
 
-        ' Indexes 0 to 9 step up to 1 to 10. At 10, SubMemPautaManual writes no slot.
+        ' Indexes 0 to 9 step up to 1 to 10. At 10, SubMemPautaManual writes no slot and starts
+        ' the index again at 0.
         If IndiceMemPautaManual >= 0 And IndiceMemPautaManual <= 9 Then
             ''Proteção para a memória Pauta que conta de 0 até 9
             IndiceMemPautaManual = IndiceMemPautaManual + 1
@@ -459,15 +459,17 @@ ErrorHandler:
             ' Each drop assigns a new bitmap to BackgroundImage, so every slot keeps its own
             ' image.
             BitmapMemPautaManual(IndiceMemPautaManual) = PautaPictureBox.BackgroundImage
+            ' The slot after it is cleared, so redo stops at this newest image.
+            BitmapMemPautaManual(IndiceMemPautaManual + 1) = Nothing
         ElseIf IndiceMemPautaManual > 9 Then
-            IndiceMemPautaManual = 0
+            Me.IndiceMemPautaManual = 0
         End If
         Return
 ErrorHandler:
         MsgBox("Erro Detectado na  Sub SubMemPautaManual..." & ErrorToString)
     End Sub
 
-    Private Sub ManualClearBtn_MouseClick(ByVal Sender As Object, ByVal e As EventArgs) Handles ManualClearBtn.MouseClick
+    Private Sub ManualClearBtn_MouseClick(ByVal Sender As Object, ByVal e As EventArgs)
         On Error GoTo ErrorHandler
         ' At index 0 nothing changes.
         If IndiceMemPautaManual > 0 Then  ''Proteção para a Memória Pauta 
@@ -481,11 +483,11 @@ ErrorHandler:
         MsgBox("Erro Detectado na  Sub ManualClearBtn_MouseClick..." & ErrorToString)
     End Sub
 
-    Private Sub ManualRedrawBtn_MouseClick(ByVal Sender As Object, ByVal e As EventArgs) Handles ManualRedrawBtn.MouseClick
+    Private Sub ManualRedrawBtn_MouseClick(ByVal Sender As Object, ByVal e As EventArgs)
         On Error GoTo ErrorHandler
-        ' Redo shows whatever slot lies above the current index, which after an Undo is the image
-        ' stored by the later drop.
-        If IndiceMemPautaManual <= 9 Then
+        ' Redo shows the slot above the current index, which after an Undo is the image stored by
+        ' the later drop; past the newest image there is none and redo does nothing.
+        If IndiceMemPautaManual <= 9 AndAlso BitmapMemPautaManual(IndiceMemPautaManual + 1) IsNot Nothing Then
             IndiceMemPautaManual = IndiceMemPautaManual + 1 'ReDo'
             PautaPictureBox.BackgroundImage = BitmapMemPautaManual(IndiceMemPautaManual)
         ElseIf IndiceMemPautaManual > 9 Then
@@ -496,7 +498,7 @@ ErrorHandler:
         MsgBox("Erro Detectado na  Sub ManualRedrawBtn_MouseClick..." & ErrorToString)
     End Sub
 
-    Private Sub ManualReset_MouseClick(ByVal Sender As Object, ByVal e As EventArgs) Handles ManualReset.MouseClick
+    Private Sub ManualReset_MouseClick(ByVal Sender As Object, ByVal e As EventArgs)
 
 
         On Error GoTo ErrorHandler

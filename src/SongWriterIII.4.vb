@@ -57,7 +57,7 @@ DesignaçãoDaNotaPianoInf_exit:
 
     ''' <summary>
     ''' Each matched note number writes its name into NotaChordsName(1 to 4), and a message box
-    ''' shows each slot as it is checked.
+    ''' shows each name found.
     ''' </summary>
     Public Function DesignaçãoDaNotaPianoInfChords(ByVal PautaNoteChords1 As Byte, ByVal PautaNoteChords2 As Byte, ByVal PautaNoteChords3 As Byte, ByVal PautaNoteChords4 As Byte) As Boolean
         'Designação dasVarias Notas atingidas ao tocar as Chords no Piano!!!!
@@ -79,11 +79,11 @@ DesignaçãoDaNotaPianoInf_exit:
                     ' i - 1.
                     If varColumn = NtChord(i - 1) Then
                         NotaChordsName(i) = MemóriaPauta.Columns(varColumn).Name.ToString
+                        MsgBox("Tocou a nota :  " & NotaChordsName(i))
                     End If
-                    MsgBox("Tocou a nota :  " & NotaChordsName(i))
                 Next
-                Return True
             Next
+            Return True
 
         End If
 
@@ -94,12 +94,12 @@ DesignaçãoDaNotaPianoInf_exit:
 
                 For i = 1 To 4
                     If varColumn = NtChord(i - 1) Then
-                        NotaChordsName(i) = MemóriaPauta.Rows(2).Cells(varColumn).Value.ToString
+                        NotaChordsName(i) = MemóriaPauta.Rows(3).Cells(varColumn).Value.ToString
+                        MsgBox("Tocou a nota :  " & NotaChordsName(i))
                     End If
-                    MsgBox("Tocou a nota :  " & NotaChordsName(i))
                 Next
-                Return True
             Next
+            Return True
         End If
 
 
@@ -193,6 +193,7 @@ DesignaçãoDaNotaPianoInfChords_exit:
                             .DrawString(Str(Math.Abs(Val(i - 16))), FirstMeasureFont, Brushes.Brown, -1, InicioColuna - widthFirstMeasureString / 2)
                             coord(i) = InicioColuna
                         End If
+                        FirstMeasureFont.Dispose()
                     Next i
 
                     ' Bar lines are drawn every 200 pixels from x = 15, spanning from the top
@@ -339,6 +340,7 @@ DesignaçãoDaNotaPianoInfChords_exit:
                             .DrawString(Str(Math.Abs(Val(i - 16))), FirstMeasureFont, Brushes.Brown, -1, InicioColuna - widthFirstMeasureString / 2)
                             coord(i) = InicioColuna
                         End If
+                        FirstMeasureFont.Dispose()
                     Next i
 
                     For xLinha As Integer = 0 To PautaPictureBox.Width Step 200
@@ -469,6 +471,7 @@ DesignaçãoDaNotaPianoInfChords_exit:
                             .DrawString(Str(Math.Abs(Val(i - 16))), FirstMeasureFont, Brushes.Brown, -1, InicioColuna - widthFirstMeasureString / 2)
                             coord(i) = InicioColuna
                         End If
+                        FirstMeasureFont.Dispose()
                     Next i
 
                     For xLinha As Integer = 0 To PautaPictureBox.Width Step 200
@@ -522,6 +525,7 @@ DesignaçãoDaNotaPianoInfChords_exit:
 
             End With
         End Using
+        varBitmap.Dispose()
 
 
     End Sub

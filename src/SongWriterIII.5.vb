@@ -103,6 +103,7 @@ Partial Public Class SongWriterIII
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
                         MapaPautaX(i, 1) = y
                     End If
+                    F.Dispose()
 
                 Next
 
@@ -169,6 +170,7 @@ Partial Public Class SongWriterIII
         ' hold at least one element.
         BitmapMemPautaSup(0) = PictureBmpG
         BitmapMemPautaInf(0) = PictureBmpG
+        BitmapReduzidoAoTamanhoDaPauta.Dispose()
 
     End Sub
     Function ObtençãoCoordenadaYSup(NotaSolo As String, CoordenadaXSup As Integer) As Boolean
@@ -349,30 +351,32 @@ PontoDeParagemObtençãoCoordenadaYInf:
                     End If
                     Dim NameMemória As String
                     Dim IndexMemória As Integer
-                    ' Every branch here takes Y from row 1. Flats are matched by value in row 2.
+                    ' As in ObtençãoCoordenadaYInf, sharps and naturals take Y from row 2, and flats
+                    ' are matched in row 3 and take Y from row 5. Every note found is drawn.
                     If .AcidSustenido = True And .AcidBemol = False Then
                         For Each Col As DataGridViewColumn In MemóriaPauta.Columns
                             NameMemória = Col.Name
                             If NameMemória = NotaChordsEmCausaInf Then
                                 IndexMemória = Col.Index
-                                Dim CoordenadaY2 As Integer = MemóriaPauta.Rows(1).Cells(IndexMemória).Value
+                                Dim CoordenadaY2 As Integer = MemóriaPauta.Rows(2).Cells(IndexMemória).Value
                                 CoordenadaYInf = CoordenadaY2
                                 ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf, CoordenadaY2, AcidSustenido, AcidBemol)
-                                ' The call returns after placing the first matching entry, so one
-                                ' note is drawn per call.
-                                Return True
+                                ' The search goes on with the next entry, so every chord note is drawn.
+                                ObtençãoCoordenadaYInfChords = True
+                                Exit For
                             End If
                         Next
                     End If
                     If .AcidBemol = True And .AcidSustenido = False Then
-                        For Each Cel As DataGridViewCell In MemóriaPauta.Rows(2).Cells
+                        For Each Cel As DataGridViewCell In MemóriaPauta.Rows(3).Cells
                             NameMemória = Cel.Value.ToString
                             If NameMemória = NotaChordsEmCausaInf Then
                                 IndexMemória = Cel.ColumnIndex
-                                Dim CoordenadaY2 As Integer = MemóriaPauta.Rows(1).Cells(IndexMemória).Value
+                                Dim CoordenadaY2 As Integer = MemóriaPauta.Rows(5).Cells(IndexMemória).Value
                                 CoordenadaYInf = CoordenadaY2
                                 ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf, CoordenadaY2, AcidSustenido, AcidBemol)
-                                Return True
+                                ObtençãoCoordenadaYInfChords = True
+                                Exit For
                             End If
                         Next
                     End If
@@ -381,10 +385,11 @@ PontoDeParagemObtençãoCoordenadaYInf:
                             NameMemória = Col.Name
                             If NameMemória = NotaChordsEmCausaInf Then
                                 IndexMemória = Col.Index
-                                Dim CoordenadaY2 As Integer = MemóriaPauta.Rows(1).Cells(IndexMemória).Value
+                                Dim CoordenadaY2 As Integer = MemóriaPauta.Rows(2).Cells(IndexMemória).Value
                                 CoordenadaYInf = CoordenadaY2
                                 ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf, CoordenadaY2, AcidSustenido, AcidBemol)
-                                Return True
+                                ObtençãoCoordenadaYInfChords = True
+                                Exit For
                             End If
                         Next
                     End If
@@ -392,7 +397,7 @@ PontoDeParagemObtençãoCoordenadaYInf:
             Next
 
         End With
-        Return False
+        Return ObtençãoCoordenadaYInfChords
 PontoDeParagemObtençãoCoordenadaYInfChords:
         MsgBox("Detectado um erro na Function ObtençãoCoordenadaYInfChords...." & ErrorToString())
     End Function
@@ -511,14 +516,13 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
 
 
         If CoordenadaXSup > 500 Then
-            ' This keeps the new note about 200 pixels from the left edge. HorizontalScroll.Value
-            ' throws if it is set outside Minimum to Maximum, and this code is not inside the Try.
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXSup - 200
+            ' This keeps the new note about 200 pixels from the left edge. Past the end of the
+            ' staff the scroll stops at its Maximum.
+            FlLayPanel.HorizontalScroll.Value = Min(CoordenadaXSup - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
-        ' In this method CoordenadaXInf is the class field, the lower staff's position, not a
-        ' parameter.
-        If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf
+        ' The view comes back to the upper staff's note when it lies left of it.
+        If CoordenadaXSup < FlLayPanel.HorizontalScroll.Value Then
+            FlLayPanel.HorizontalScroll.Value = CoordenadaXSup
         End If
 
         ' If the user cancels, the staff is kept and this prompt returns with every later note at
@@ -630,8 +634,8 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
         End With
 
         If CoordenadaXInf > 500 Then
-            ' HorizontalScroll.Value throws if set outside its range.
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            ' Past the end of the staff the scroll stops at its Maximum.
+            FlLayPanel.HorizontalScroll.Value = Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
         If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then
             FlLayPanel.HorizontalScroll.Value = CoordenadaXInf

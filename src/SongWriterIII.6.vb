@@ -64,7 +64,7 @@ Partial Class SongWriterIII
 "086 Lead 7 (fifths)", "087 Lead 8 (brass + lead)", "088 Pad 1 (new age)", "089 Pad 2 (warm)", "090 Pad 3 (polysynth)",
 "091 Pad 4 (choir)", "092 Pad 5 (bowed)", "093 Pad 6 (metallic)", "094 Pad 7 (halo)", "095 Pad 8 (sweep)", "096 FX 1 (rain)",
 "097 FX 2 (soundtrack)", "098 FX 3 (crystal)", "099 FX 4 (atmosphere)", "100 FX 5 (brightness)", "101 FX 6 (goblins)",
-"102 FX 7 (echoes)", "103 FX 8 (sci-fi)", "104 Sitar", "105 Banjo", "106 Shamisen", "107 Koto", "108 Kalimba", "119 Bagpipe",
+"102 FX 7 (echoes)", "103 FX 8 (sci-fi)", "104 Sitar", "105 Banjo", "106 Shamisen", "107 Koto", "108 Kalimba", "109 Bagpipe",
 "110 Fiddle", "111 Shanai2", "112 Tinkle Bell", "113 Agogo", "114 Steel Drums", "115 Woodblock", "116 Taiko Drum", "117 Melodic Tom",
 "118 Synth Drum2", "119 Reverse Cymbal", "120 Guitar fret noise", "121 Breath noise", "122 Seashore", "123 Bird tweet", "124 Telephone ring",
 "125 Helicopter", "126 Applause", "127 Gunshot"}
@@ -145,7 +145,7 @@ Partial Class SongWriterIII
 "086 Lead 7 (fifths)", "087 Lead 8 (brass + lead)", "088 Pad 1 (new age)", "089 Pad 2 (warm)", "090 Pad 3 (polysynth)",
 "091 Pad 4 (choir)", "092 Pad 5 (bowed)", "093 Pad 6 (metallic)", "094 Pad 7 (halo)", "095 Pad 8 (sweep)", "096 FX 1 (rain)",
 "097 FX 2 (soundtrack)", "098 FX 3 (crystal)", "099 FX 4 (atmosphere)", "100 FX 5 (brightness)", "101 FX 6 (goblins)",
-"102 FX 7 (echoes)", "103 FX 8 (sci-fi)", "104 Sitar", "105 Banjo", "106 Shamisen", "107 Koto", "108 Kalimba", "119 Bagpipe",
+"102 FX 7 (echoes)", "103 FX 8 (sci-fi)", "104 Sitar", "105 Banjo", "106 Shamisen", "107 Koto", "108 Kalimba", "109 Bagpipe",
 "110 Fiddle", "111 Shanai2", "112 Tinkle Bell", "113 Agogo", "114 Steel Drums", "115 Woodblock", "116 Taiko Drum", "117 Melodic Tom",
 "118 Synth Drum2", "119 Reverse Cymbal", "120 Guitar fret noise", "121 Breath noise", "122 Seashore", "123 Bird tweet", "124 Telephone ring",
 "125 Helicopter", "126 Applause", "127 Gunshot"}
@@ -239,7 +239,7 @@ Partial Class SongWriterIII
                     Call ChangeInstrument(Instrument1InMemory)
                     ' The info labels are shared, so they show whichever list changed last.
                     LblInstrumInfo.Text = StrSoloInstrument
-                    LblcomboInfo.Text = Instrument2InMemory.ToString
+                    LblcomboInfo.Text = Instrument1InMemory.ToString
                     FlagChecking = True
                 End If
             Next
@@ -276,7 +276,7 @@ Partial Class SongWriterIII
 "086 Lead 7 (fifths)", "087 Lead 8 (brass + lead)", "088 Pad 1 (new age)", "089 Pad 2 (warm)", "090 Pad 3 (polysynth)",
 "091 Pad 4 (choir)", "092 Pad 5 (bowed)", "093 Pad 6 (metallic)", "094 Pad 7 (halo)", "095 Pad 8 (sweep)", "096 FX 1 (rain)",
 "097 FX 2 (soundtrack)", "098 FX 3 (crystal)", "099 FX 4 (atmosphere)", "100 FX 5 (brightness)", "101 FX 6 (goblins)",
-"102 FX 7 (echoes)", "103 FX 8 (sci-fi)", "104 Sitar", "105 Banjo", "106 Shamisen", "107 Koto", "108 Kalimba", "119 Bagpipe",
+"102 FX 7 (echoes)", "103 FX 8 (sci-fi)", "104 Sitar", "105 Banjo", "106 Shamisen", "107 Koto", "108 Kalimba", "109 Bagpipe",
 "110 Fiddle", "111 Shanai2", "112 Tinkle Bell", "113 Agogo", "114 Steel Drums", "115 Woodblock", "116 Taiko Drum", "117 Melodic Tom",
 "118 Synth Drum2", "119 Reverse Cymbal", "120 Guitar fret noise", "121 Breath noise", "122 Seashore", "123 Bird tweet", "124 Telephone ring",
 "125 Helicopter", "126 Applause", "127 Gunshot"}

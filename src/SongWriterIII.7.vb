@@ -94,7 +94,7 @@ Partial Public Class SongWriterIII
         Else
             Return False
         End If
-        Exit Function
+        Return True
 ' Any runtime error in this method, including one raised in the drawing routine outside its own
 ' Try, ends up here as a message box.
 er:
@@ -238,11 +238,10 @@ er:
         End Using
 
 
-        ' Past X = 500 the view follows the note and keeps it 200 px in from the left edge.
-        ' Setting HorizontalScroll.Value outside Minimum..Maximum throws
-        ' ArgumentOutOfRangeException.
+        ' Past X = 500 the view follows the note and keeps it 200 px in from the left edge. Past
+        ' the end of the staff the scroll stops at its Maximum.
         If CoordenadaXInf > 500 Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
         ' Brings the view back when the note lies left of the visible area, for example after the
         ' staff restarts.
@@ -409,9 +408,10 @@ er:
         End Using
 
 
-        ' Keeps the current note 200 px in from the left edge once X passes 500.
+        ' Keeps the current note 200 px in from the left edge once X passes 500, up to the scroll's
+        ' Maximum.
         If CoordenadaXInf > 500 Then
-            FlLayPanel.HorizontalScroll.Value = CoordenadaXInf - 200
+            FlLayPanel.HorizontalScroll.Value = Math.Min(CoordenadaXInf - 200, FlLayPanel.HorizontalScroll.Maximum)
         End If
         If CoordenadaXInf < FlLayPanel.HorizontalScroll.Value Then
             FlLayPanel.HorizontalScroll.Value = CoordenadaXInf

@@ -462,9 +462,9 @@ Partial Public Class SongWriterIII
         ' Sets the form's cursor, not the label's. MouseLeave puts it back to default.
         Me.Cursor = (Cursors.Hand)
 
-        ' Only a pointer inside the band from y 401 to 499 and x 31 to 779, with a key held,
-        ' triggers a slide.
-        If yMouse > 400 And yMouse < 500 And TeclaInfIsClickid = True Then
+        ' Only a pointer within the keyboard's height and x 31 to 779, with a key held, triggers a
+        ' slide.
+        If yMouse > lblChordscKey(1).Top And yMouse < lblChordscKey(1).Bottom And TeclaInfIsClickid = True Then
             If xMouse > 30 And xMouse < 780 Then
                 ' The pointer is outside the pressed label's horizontal span, from Left to Left +
                 ' Width.
