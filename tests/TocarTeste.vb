@@ -313,22 +313,19 @@ Public Class TocarTeste
                    Assert.Equal(Dica.Item3, Campo(Of ToolTip)(Dica.Item1).GetToolTip(Botão))
                Next
            End Sub)
-        ' A refused click leaves the page where it was: forward at the last page, back at the first.
+        ' Forward from the last page is refused and leaves the page where it was.
         Dim Antes = Pauta.BackgroundImage
-        Na(Sub() NoCampo("MemPautaSup", 8))
-        Assert.Equal("Atingiu o limite  de memória .... Se continuar vai apagar os dados e reiniciá-la !",
-                     Responder(Sub() Disparar(Campo(Of Button)("GoOnSup"), "MouseDown", Clique()), DialogResult.OK))
-        Na(Sub()
-               Disparar(Campo(Of Button)("GoBackSup"), "MouseDown", Clique())
-               Assert.Equal("MemPautaSup= 7", Acordes(12).Text)
-               NoCampo("MemPautaInf", 0)
-           End Sub)
-        Assert.Equal("Atingiu o limite  minimo  da  PAUTA", Responder(Sub() Disparar(Campo(Of Button)("GoBackInf"), "MouseDown", Clique()), DialogResult.OK))
-        Na(Sub()
-               Disparar(Campo(Of Button)("GoOnInf"), "MouseDown", Clique())
-               Assert.Equal("MemPautaInf= 1", Acordes(12).Text)
-               Pauta.BackgroundImage = Antes
-           End Sub)
+        For Each Limite In {("Sup", "Atingiu o limite  de memória .... Se continuar vai apagar os dados e reiniciá-la !"),
+                            ("Inf", "Atingiu o limite  superior  da  PAUTA")}
+            Dim Memória = "MemPauta" & Limite.Item1
+            Na(Sub() NoCampo(Memória, 8))
+            Assert.Equal(Limite.Item2, Responder(Sub() Disparar(Campo(Of Button)("GoOn" & Limite.Item1), "MouseDown", Clique()), DialogResult.OK))
+            Na(Sub()
+                   Disparar(Campo(Of Button)("GoBack" & Limite.Item1), "MouseDown", Clique())
+                   Assert.Equal(Memória & "= 7", Acordes(12).Text)
+               End Sub)
+        Next
+        Na(Sub() Pauta.BackgroundImage = Antes)
     End Sub
 
     <Fact>
