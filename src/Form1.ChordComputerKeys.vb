@@ -1,7 +1,5 @@
 Imports System.Drawing.Text
 
-Imports WMPLib
-
 Imports System.Data.OleDb
 Imports System.Media
 

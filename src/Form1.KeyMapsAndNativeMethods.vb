@@ -5,7 +5,6 @@ Imports System.Diagnostics
 Imports System.Drawing.Drawing2D
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports Stimer = System.Threading.Timer
 Imports System.ComponentModel
 
 

@@ -7,8 +7,6 @@ Imports System.ComponentModel.TypeConverter
 Imports System.Drawing
 Imports System.Media
 Imports System.Drawing.Drawing2D
-Imports RalviRex.Form2
-Imports RalviRex.LibOpenMidiPlayer
 Imports System.Threading.Timer
 Imports System.Drawing.Printing
 
