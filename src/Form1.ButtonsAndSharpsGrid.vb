@@ -227,7 +227,7 @@ LoadTooltipError:
     Public Sub CreateChordsButtons()
         Dim LblPoint As New Point(30, 800)
         Dim Correção As Integer = 0
-        For i = 1 To 12
+        For i = 1 To ndToques
             lblChords(i) = New Label
             With lblChords(i)
                 .Text = NamedChords(i - 1)
@@ -249,11 +249,11 @@ LoadTooltipError:
         lblChords(1).BackColor = Color.FromArgb(150, 150, 150)
         lblChords(1).ForeColor = Color.FromArgb(10, 10, 10)
 
-        lblChords(12).BackColor = Color.FromArgb(150, 150, 150)
-        lblChords(12).ForeColor = Color.FromArgb(10, 10, 10)
+        lblChords(ndToques).BackColor = Color.FromArgb(150, 150, 150)
+        lblChords(ndToques).ForeColor = Color.FromArgb(10, 10, 10)
         ' Label 12 is widened after it is placed, so it grows only to the right of x = 690. It
         ' stays highlighted because lblChords_MouseDown only resets labels 1 to 11.
-        lblChords(12).Size = New Point(100, 30)
+        lblChords(ndToques).Size = New Point(100, 30)
 
     End Sub
     Private Sub lblChords_MouseDown(sender As Object, e As MouseEventArgs)

@@ -254,7 +254,7 @@ Partial Public Class Form1
         On Error Resume Next
         ' Applied before any note, so every note of this press uses Instrument2InMemory.
         ChangeInstrumentChords(Instrument2InMemory)
-        CoordenadaXInf = CoordenadaXInf + 20
+        CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
         ' CByte accepts only 0 to 255. If the conversion fails, l keeps its initial 0 and the
         ' press is built on key 0.
         Dim l As Integer = CByte(KeyChords(e.KeyCode))

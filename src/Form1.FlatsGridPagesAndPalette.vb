@@ -444,14 +444,14 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
 
             ' Both X coordinates advance together by 20 and stop once past 7980, so 8000 is the
             ' largest value reached.
-            If CoordenadaXSup <= 7980 Then CoordenadaXSup = CoordenadaXSup + 20 ' Ajustar para ParamWidth
-            If CoordenadaXInf <= 7980 Then CoordenadaXInf = CoordenadaXInf + 20
+            If CoordenadaXSup <= 7980 Then CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas ' Ajustar para ParamWidth
+            If CoordenadaXInf <= 7980 Then CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
 
             ' There is no On Error here, so an index beyond BitmapMemPautaSup raises an unhandled
             ' exception.
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPautaSup) 'Retoma a pauta 
             ' lblChords needs at least 13 labels for index 12.
-            lblChords(12).Text = "MemPautaSup= " & MemPautaSup
+            lblChords(ndToques).Text = "MemPautaSup= " & MemPautaSup
 
         Else
             MemPautaSup -= 1
@@ -472,11 +472,11 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
         If MemPautaSup >= 0 And CoordenadaXSup >= 40 Then
 
             ' X only drops while above 40, so 40 is the floor: 60 becomes 40 and then stays.
-            If CoordenadaXSup > 40 Then CoordenadaXSup = CoordenadaXSup - 20
-            If CoordenadaXInf > 40 Then CoordenadaXInf = CoordenadaXInf - 20
+            If CoordenadaXSup > 40 Then CoordenadaXSup = CoordenadaXSup - EspassamentoEntreNotas
+            If CoordenadaXInf > 40 Then CoordenadaXInf = CoordenadaXInf - EspassamentoEntreNotas
 
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPautaSup) 'Retoma a pauta 
-            lblChords(12).Text = "MemPautaSup= " & MemPautaSup
+            lblChords(ndToques).Text = "MemPautaSup= " & MemPautaSup
 
         Else
             MemPautaSup += 1
@@ -494,11 +494,11 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
         ' Same limits as GoOnSuP_MouseDown, but for MemPautaInf and BitmapMemPautaInf; both X
         ' coordinates still move together.
         If (MemPautaInf < (MemMáxima - 1)) And MemPautaInf >= 0 And ((CoordenadaXSup >= 40) Or (CoordenadaXInf >= 40)) Then
-            If CoordenadaXSup <= 7980 Then CoordenadaXSup = CoordenadaXSup + 20
-            If CoordenadaXInf <= 7980 Then CoordenadaXInf = CoordenadaXInf + 20
+            If CoordenadaXSup <= 7980 Then CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas
+            If CoordenadaXInf <= 7980 Then CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
 
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf) 'Retoma a pauta 
-            lblChords(12).Text = "MemPautaInf= " & MemPautaInf
+            lblChords(ndToques).Text = "MemPautaInf= " & MemPautaInf
         Else
             MemPautaInf -= 1
             MsgBox("Atingiu o limite  superior  da  PAUTA")
@@ -514,11 +514,11 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
 
         If MemPautaInf >= 0 And CoordenadaXInf >= 40 Then
 
-            If CoordenadaXSup > 40 Then CoordenadaXSup = CoordenadaXSup - 20
-            If CoordenadaXInf > 40 Then CoordenadaXInf = CoordenadaXInf - 20
+            If CoordenadaXSup > 40 Then CoordenadaXSup = CoordenadaXSup - EspassamentoEntreNotas
+            If CoordenadaXInf > 40 Then CoordenadaXInf = CoordenadaXInf - EspassamentoEntreNotas
 
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf) 'Retoma a pauta 
-            lblChords(12).Text = "MemPautaInf= " & MemPautaInf
+            lblChords(ndToques).Text = "MemPautaInf= " & MemPautaInf
         Else
             MemPautaInf += 1
             MsgBox("Atingiu o limite  minimo  da  PAUTA")
@@ -725,7 +725,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
                         ' mirrors that copy once on every DragOver rather than toggling one image.
                         .Image.RotateFlip(RotateFlipType.RotateNoneFlipX) '   
                         .ImageAlign = ContentAlignment.MiddleLeft
-                        .Size = New Size(64, 64)
+                        .Size = BonecoSize
                         .Update()
                     End If
 

@@ -241,7 +241,7 @@ Partial Public Class Form1
         ' This packs a MIDI note-on short message: status in the low byte, note in the second
         ' byte, velocity in the third. Note 48 at volume 100 gives 100*65536 + 48*256 + &H90 =
         ' 6566032.
-        intMsgChords = Volume * Convert.ToInt32("10000", 16) + NoteChords * Convert.ToInt32("100", 16) + &H90
+        intMsgChords = Volume * Convert.ToInt32("10000", 16) + NoteChords * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOn
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
 
@@ -251,7 +251,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Function OffMusicalNoteChords(ByVal NoteChords As Integer, ByVal bOct As Integer) As Boolean
         NoteChords = NoteChords + (21 + 12 * bOct)
-        intMsgChords = NoteChords * Convert.ToInt32("100", 16) + &H80
+        intMsgChords = NoteChords * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOff
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
 
@@ -260,7 +260,7 @@ Partial Public Class Form1
     ''' byte. It applies to every note sent afterwards, chord or single.
     ''' </summary>
     Public Function ChangeInstrumentChords(ByVal Instrument2InMemory As Integer) As Boolean
-        intMsgChords = Instrument2InMemory * Convert.ToInt32("100", 16) + &HC0
+        intMsgChords = Instrument2InMemory * Convert.ToInt32("100", 16) + NativeMethodsIII.InstrumentsChords
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
 
@@ -331,7 +331,7 @@ Partial Public Class Form1
         PlayMusicalNote(indexKey, VolumeKey, Octave)
         TeclaSupIsClickid = True
         Teclas.TicksCount = 0
-        lblChords(12).Text = ""
+        lblChords(ndToques).Text = ""
         Teclas.TeclasMouseDown.Start()
     End Sub
 
@@ -352,21 +352,21 @@ Partial Public Class Form1
         TeclaSupIsClickid = False
         OffMusicalNote(indexKey, Octave)
         If Marcar = False Then
-            lblChords(12).Text = "Nota ???..I: " & DuraçãoDoImpulso & " D: " & Math.Round(DesvioTemporal, 2)
+            lblChords(ndToques).Text = "Nota ???..I: " & DuraçãoDoImpulso & " D: " & Math.Round(DesvioTemporal, 2)
             ' A deviation of exactly 0.6 or 1.5 fails both this test and the one in the other
             ' branch. In that case the label keeps its previous colour.
             If DesvioTemporal > 1.5 Or DesvioTemporal < 0.6 Then
-                lblChords(12).BackColor = Color.Gray
+                lblChords(ndToques).BackColor = Color.Gray
             End If
         Else
             ' Indíce is used 1-based here. The text shown starts at the 8th character of the name.
-            lblChords(12).Text = Mid(IconsTeclasCodeNames(Indíce - 1), 8) & " I: " & DuraçãoDoImpulso & " D: " & Math.Round(DesvioTemporal, 2)
+            lblChords(ndToques).Text = Mid(IconsTeclasCodeNames(Indíce - 1), 8) & " I: " & DuraçãoDoImpulso & " D: " & Math.Round(DesvioTemporal, 2)
             ' Each recognised note moves the X coordinate 20 pixels to the right before the Y
             ' coordinate is worked out.
-            CoordenadaXSup = CoordenadaXSup + 20
+            CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas
             ObtençãoCoordenadaYSup(NotaSolo, CoordenadaXSup)
             If DesvioTemporal < 1.5 And DesvioTemporal > 0.6 Then
-                lblChords(12).BackColor = Color.Green
+                lblChords(ndToques).BackColor = Color.Green
             End If
         End If
     End Sub
@@ -433,18 +433,18 @@ Partial Public Class Form1
     Public Function PlayMusicalNote(ByVal Note As Byte, ByVal Volume As Byte, ByVal bOct As Byte) As Boolean
         ChangeInstrument(Instrument1InMemory)
         Note = Note + (21 + 12 * bOct)
-        intMsg = Volume * Convert.ToInt32("10000", 16) + Note * Convert.ToInt32("100", 16) + &H90
+        intMsg = Volume * Convert.ToInt32("10000", 16) + Note * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOn
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
 
     Public Function OffMusicalNote(ByVal Note As Integer, ByVal bOct As Integer) As Boolean
         Note = Note + (21 + 12 * bOct)
-        intMsg = Note * Convert.ToInt32("100", 16) + &H80
+        intMsg = Note * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOff
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
 
     Public Function ChangeInstrument(ByVal instCode As Integer) As Boolean
-        intMsg = instCode * Convert.ToInt32("100", 16) + &HC0
+        intMsg = instCode * Convert.ToInt32("100", 16) + NativeMethodsIII.Instruments
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
 

@@ -253,7 +253,7 @@ Partial Public Class Form1
         ' half is a .5 Double and is rounded to even when the Point takes it.
         Dim PointBmpAcid As New Point(CoordenadaXSup + EspassamentoEntreNotas - 5,
                                       CoordenadaY1 - AcidentHeight / 2)
-        Dim SizeIconSize As New Size(24, 48)
+        Dim SizeIconSize As New Size(PautaWidthSup, PautaHeightSup)
         Dim SizeBmpAcid As New Size(20, 20)
 
         'Localização dum rectangle a usar como zona a pintar
@@ -302,7 +302,7 @@ Partial Public Class Form1
                         g.DrawIcon(IconsTeclasCollection.Item(Indíce), RectPictureBoxPauta)
                     End If
                     ' Shows X+20 and the icon's top edge. X=100 and Y1=80 show "120X56".
-                    LabelInfo2.Text = CStr(CoordenadaXSup + 20) + "X" + CStr(CoordenadaY1 - PautaHeightSup / 2)
+                    LabelInfo2.Text = CStr(CoordenadaXSup + EspassamentoEntreNotas) + "X" + CStr(CoordenadaY1 - PautaHeightSup / 2)
                     PautaPictureBox.BackgroundImage = Bm
                     ' The buffer only changes when VarIndice is above zero. With MemMáxima =
                     ' 10, X=100 saves into slot 3. Any X giving 9 or more writes to the slot
@@ -414,7 +414,7 @@ Partial Public Class Form1
                         g.DrawIcon(My.Resources._001nCSSemiBreve, RectPictureBoxPauta)
                     End If
                     ' The top edge here uses the semibreve icon's height, not a fixed 48.
-                    LabelInfo2.Text = CStr(CoordenadaXInf + 20) + "X" + CStr(CoordenadaY2 - PautaHeightInf / 2)
+                    LabelInfo2.Text = CStr(CoordenadaXInf + EspassamentoEntreNotas) + "X" + CStr(CoordenadaY2 - PautaHeightInf / 2)
                     PautaPictureBox.BackgroundImage = Bm                                                                    'FIM DE EDIÇÃO DO FICHEIRO
                     'gere em circle BUFFER DE MEMORIZAÇÃO 
                     If VarIndice > 0 Then

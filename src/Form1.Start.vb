@@ -66,7 +66,7 @@ Partial Public Class Form1
         LoadTooltips()
 
         ' Device ID -1 selects the Windows MIDI mapper; the output handle is returned in hMidiOut.
-        NativeMethodsIII.midiOutOpen(hMidiOut, -1, 0, 0, 0)
+        NativeMethodsIII.midiOutOpen(hMidiOut, NativeMethodsIII.MIDI_MAPPER, 0, 0, NativeMethodsIII.CALLBACK_NULL)
 
         ApresentaçãoBoolean = True
         ApresentaçõesNaRichtextBox()
@@ -97,7 +97,7 @@ Partial Public Class Form1
         If ModeKeysDown = "Solo" Or ModeKeysDown = "" Then
             DesignaçãoDaNotaPianoSup(KeySolo(e.KeyCode))
             ' Each written note moves the upper staff position 20 px to the right.
-            CoordenadaXSup = CoordenadaXSup + 20
+            CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas
             ObtençãoCoordenadaYSup(NotaSolo, CoordenadaXSup)
 
             PlayMusicalNote(KeySolo(e.KeyCode), VolumeKey, Octave)
@@ -127,7 +127,7 @@ Partial Public Class Form1
                 VerifyChordsExist = False
 
                 DesignaçãoDaNotaPianoInf(KeyChords(e.KeyCode))
-                CoordenadaXInf = CoordenadaXInf + 20
+                CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
                 ObtençãoCoordenadaYInf(NotaChords, CoordenadaXInf)
 
                 PlayMusicalChords(KeyChords(e.KeyCode), VolumeKey, Octave)
@@ -258,7 +258,7 @@ Partial Public Class Form1
             .Height = AlturaDaPauta
             ' 8000 px wide, so the staff text runs far past the 800 px panel and is reached by
             ' horizontal scrolling.
-            .Width = 8000
+            .Width = ComprimentoDaPauta
             .Location = FlLayPanel2.Location
             .ScrollBars = RichTextBoxScrollBars.None
             .BorderStyle = BorderStyle.None

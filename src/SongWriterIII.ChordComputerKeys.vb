@@ -250,7 +250,7 @@ Partial Public Class SongWriterIII
         On Error Resume Next
         ' Runs on every press, before any PlayMusicalChords call.
         ChangeInstrumentChords(Instrument2InMemory)
-        CoordenadaXInf += 20
+        CoordenadaXInf += EspassamentoEntreNotas
         ' CByte limits the root to 0–255. A mapped value outside that range raises an error that
         ' On Error Resume Next skips.
         Dim ChordPositionIndex As Integer = CByte(KeyChords(e.KeyCode))

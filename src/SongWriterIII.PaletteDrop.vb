@@ -173,7 +173,7 @@ Partial Public Class SongWriterIII
                     .Image = Me.ImgBonecoCurrente
                     .Size = Me.ImgBonecoCurrente.Size
                 Else
-                    .Image = My.Resources.Boneco1.GetThumbnailImage(64, 64, Nothing, IntPtr.Zero)
+                    .Image = My.Resources.Boneco1.GetThumbnailImage(BonecoSize.Width, BonecoSize.Height, Nothing, IntPtr.Zero)
                 End If
 
                 .BackColor = Color.Transparent

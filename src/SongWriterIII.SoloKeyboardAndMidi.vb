@@ -297,7 +297,7 @@ Partial Public Class SongWriterIII
         ' Short message bytes from low to high are status, key and velocity. Note-on 0x90 on
         ' channel 0 with key 61 and velocity 100 gives 100*65536 + 61*256 + 144 = 6569360.
         intMsgChords = Volume * Convert.ToInt32("10000", 16) +
-                       NoteChords * Convert.ToInt32("100", 16) + &H90
+                       NoteChords * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOn
 
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
@@ -307,14 +307,14 @@ Partial Public Class SongWriterIII
 
         ' Note-off 0x80 with velocity byte 0. If Octave changed since the note-on, this targets a
         ' different key and the first note keeps sounding.
-        intMsgChords = NoteChords * Convert.ToInt32("100", 16) + &H80
+        intMsgChords = NoteChords * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOff
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
     Public Function ChangeInstrumentChords(ByVal Instrument2InMemory As Integer) As Boolean
 
         ' Program change 0xC0 carries the instrument in the second byte, so only 0–127 forms a
         ' valid message.
-        intMsgChords = Instrument2InMemory * Convert.ToInt32("100", 16) + &HC0
+        intMsgChords = Instrument2InMemory * Convert.ToInt32("100", 16) + NativeMethodsIII.InstrumentsChords
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsgChords) = 0
     End Function
     Public Sub CreateMusicalKeyBoard()
@@ -377,7 +377,7 @@ Partial Public Class SongWriterIII
         DesignaçãoDaNotaPianoSup(CByte(Indice))
 
         ' Each press moves the staff position 20 pixels to the right for the next note.
-        CoordenadaXSup = CoordenadaXSup + 20
+        CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas
         ObtençãoCoordenadaYSup(NotaSolo, CoordenadaXSup)
 
         PlayMusicalNote(CByte(Indice), VolumeKey, Octave)
@@ -454,7 +454,7 @@ Partial Public Class SongWriterIII
         Note += 21 + 12 * bOct
 
         intMsg = Volume * Convert.ToInt32("10000", 16) +
-                 Note * Convert.ToInt32("100", 16) + &H90
+                 Note * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOn
 
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
@@ -464,12 +464,12 @@ Partial Public Class SongWriterIII
 
         ' Same packing as PlayMusicalNote without velocity. Note and bOct must equal those used at
         ' note-on.
-        intMsg = Note * Convert.ToInt32("100", 16) + &H80
+        intMsg = Note * Convert.ToInt32("100", 16) + NativeMethodsIII.KeyOff
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
     Public Function ChangeInstrument(ByVal instCode As Integer) As Boolean
 
-        intMsg = instCode * Convert.ToInt32("100", 16) + &HC0
+        intMsg = instCode * Convert.ToInt32("100", 16) + NativeMethodsIII.Instruments
         Return NativeMethodsIII.midiOutShortMsg(hMidiOut, intMsg) = 0
     End Function
     ''' <summary>

@@ -464,8 +464,8 @@ Erro_Detectado:
         If (MemPautaSup < MemMáxima - 1) And (MemPautaSup >= 0 And (CoordenadaXSup >= 40 Or CoordenadaXInf >= 40)) Then
             ' X advances by 20 until it passes 7980. Starting from a multiple of 20, the last
             ' value reached is 8000.
-            If Not (CoordenadaXSup > (7980)) Then CoordenadaXSup = CoordenadaXSup + 20                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
-            If Not (CoordenadaXInf > (7980)) Then CoordenadaXInf = CoordenadaXInf + 20                 ' Avançando com a Coordenada
+            If Not (CoordenadaXSup > (7980)) Then CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
+            If Not (CoordenadaXInf > (7980)) Then CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas                 ' Avançando com a Coordenada
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPautaSup)
             lblChords(12).Text = "MemPautaSup= " & MemPautaSup
         Else
@@ -479,8 +479,8 @@ Erro_Detectado:
         ' Only the upper X coordinate is tested here, although both coordinates move below.
         If MemPautaSup >= 0 And CoordenadaXSup >= 40 Then
             ' X moves back by 20 while above 40, so from a multiple of 20 it stops at 40.
-            If CoordenadaXSup > (40) Then CoordenadaXSup = CoordenadaXSup - 20                                                                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
-            If CoordenadaXInf > (40) Then CoordenadaXInf = CoordenadaXInf - 20                                                                 ' Avançando com a Coordenada
+            If CoordenadaXSup > (40) Then CoordenadaXSup = CoordenadaXSup - EspassamentoEntreNotas                                                                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
+            If CoordenadaXInf > (40) Then CoordenadaXInf = CoordenadaXInf - EspassamentoEntreNotas                                                                 ' Avançando com a Coordenada
 
             PautaPictureBox.BackgroundImage = BitmapMemPautaSup(MemPautaSup)
             lblChords(12).Text = "MemPautaSup= " & MemPautaSup
@@ -494,8 +494,8 @@ Erro_Detectado:
         MemPautaInf = MemPautaInf + 1                 ' funcão para permirtir achar imagens antes de atingir o limite máximo.
         ' Same range rule as the upper forward button, using the lower pointer.
         If (MemPautaInf < MemMáxima - 1) And (MemPautaInf >= 0 And (CoordenadaXSup >= 40 Or CoordenadaXInf >= 40)) Then
-            If Not (CoordenadaXSup > (7980)) Then CoordenadaXSup = CoordenadaXSup + 20                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
-            If Not (CoordenadaXInf > (7980)) Then CoordenadaXInf = CoordenadaXInf + 20                 ' Avançando com a Coordenada
+            If Not (CoordenadaXSup > (7980)) Then CoordenadaXSup = CoordenadaXSup + EspassamentoEntreNotas                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
+            If Not (CoordenadaXInf > (7980)) Then CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas                 ' Avançando com a Coordenada
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf)
             lblChords(12).Text = "MemPautaInf= " & MemPautaInf
         Else
@@ -508,8 +508,8 @@ Erro_Detectado:
         MemPautaInf = MemPautaInf - 1                 ' funcão para permirtir achar imagens antes de atingir o limite máximo.
         ' Only the lower X coordinate is tested here, although both coordinates move below.
         If MemPautaInf >= 0 And CoordenadaXInf >= 40 Then
-            If CoordenadaXSup > (40) Then CoordenadaXSup = CoordenadaXSup - 20                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
-            If CoordenadaXInf > (40) Then CoordenadaXInf = CoordenadaXInf - 20                 ' Avançando com a Coordenada
+            If CoordenadaXSup > (40) Then CoordenadaXSup = CoordenadaXSup - EspassamentoEntreNotas                 'Fazendo esta Rotina -jà condiciona o Máximo de 400 notas'
+            If CoordenadaXInf > (40) Then CoordenadaXInf = CoordenadaXInf - EspassamentoEntreNotas                 ' Avançando com a Coordenada
             PautaPictureBox.BackgroundImage = BitmapMemPautaInf(MemPautaInf)
             lblChords(12).Text = "MemPautaInf= " & MemPautaInf
         Else

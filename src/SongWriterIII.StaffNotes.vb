@@ -464,7 +464,7 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
                 End If
 
                 ' The label shows X + 20 and the top of the head.
-                LabelInfo2.Text = CoordenadaXSup + 20 & "X" & CoordenadaY1 - AlturaNotaberm / 2
+                LabelInfo2.Text = CoordenadaXSup + EspassamentoEntreNotas & "X" & CoordenadaY1 - AlturaNotaberm / 2
 
                 ' The same Bitmap becomes the background and may also become a snapshot slot, so
                 ' it must stay undisposed while either holds it. The previous background is not
@@ -593,7 +593,7 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
                     .DrawIcon(My.Resources._001nCSSemiBreve, RectCoordenadaXY)
                 End If
 
-                LabelInfo2.Text = CoordenadaXInf + 20 & "X" & CoordenadaY2 - AlturaNotaberm / 2
+                LabelInfo2.Text = CoordenadaXInf + EspassamentoEntreNotas & "X" & CoordenadaY2 - AlturaNotaberm / 2
 
                 ' This Bitmap is shared between the background and the snapshot array, so it must
                 ' not be disposed.
