@@ -380,7 +380,7 @@ LoadTooltipError:
             End If
 
             ' Any Y outside 0 to AlturaPautaMenosUmaOitava is set to -5.
-            If Changed(X) < 0 Or Changed(X) > AlturaPautaMenosUmaOitava Then Changed(X) = CShort(-5)
+            If Changed(X) < 0 Or Changed(X) > AlturaPautaMenosUmaOitava Then Changed(X) = -5
 
             Piano(X) = CStr(Changed(X))
             ' Column 0 is the row label, which is why both loops start at X = 1.

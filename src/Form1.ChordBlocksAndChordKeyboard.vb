@@ -117,13 +117,13 @@ Partial Public Class Form1
                         If (ContRight < MemMáxima - 1) Then
                             BitmapMemPautaInf(ContRight) = bmp
                             MemPautaInf = ContRight
-                            lblChords(ndToques).Text = "MemPautaInfAcN= " & CStr(MemPautaInf)
+                            lblChords(ndToques).Text = "MemPautaInfAcN= " & MemPautaInf
                         End If
                         If (ContRight >= MemMáxima - 1) Then
                             If (MemPautaInf < MemMáxima - 1) Then
                                 MemPautaInf += 1
                                 BitmapMemPautaInf(MemPautaInf) = bmp
-                                lblChords(ndToques).Text = "MemPautaInfAcN= " & CStr(MemPautaInf)
+                                lblChords(ndToques).Text = "MemPautaInfAcN= " & MemPautaInf
                             End If
                             ' Reaching the last slot in the block above falls into this reset in
                             ' the same call. The current image moves to slot 0, and every other
@@ -136,7 +136,7 @@ Partial Public Class Form1
                                     BitmapMemPautaInf(i) = Nothing
                                 Next
                                 MemPautaInf = 0
-                                lblChords(ndToques).Text = "MemPautaInfAcZ= " & CStr(MemPautaInf)
+                                lblChords(ndToques).Text = "MemPautaInfAcZ= " & MemPautaInf
                             End If
                         End If
                     End If
@@ -261,13 +261,13 @@ Partial Public Class Form1
                         If (ContRight < MemMáxima - 1) Then
                             BitmapMemPautaInf(ContRight) = bmp
                             MemPautaInf = ContRight
-                            lblChords(ndToques).Text = "MemPautaInfAcN= " & CStr(MemPautaInf)
+                            lblChords(ndToques).Text = "MemPautaInfAcN= " & MemPautaInf
                         End If
                         If (ContRight >= MemMáxima - 1) Then
                             If (MemPautaInf < MemMáxima - 1) Then
                                 MemPautaInf += 1
                                 BitmapMemPautaInf(MemPautaInf) = bmp
-                                lblChords(ndToques).Text = "MemPautaInfAcN= " & CStr(MemPautaInf)
+                                lblChords(ndToques).Text = "MemPautaInfAcN= " & MemPautaInf
                             End If
                             If MemPautaInf = MemMáxima - 1 Then
                                 BitmapMemPautaInf(0) = bmp
@@ -275,7 +275,7 @@ Partial Public Class Form1
                                     BitmapMemPautaInf(i) = Nothing
                                 Next
                                 MemPautaInf = 0
-                                lblChords(ndToques).Text = "MemPautaInfAcZ= " & CStr(MemPautaInf)
+                                lblChords(ndToques).Text = "MemPautaInfAcZ= " & MemPautaInf
                             End If
                         End If
                     End If

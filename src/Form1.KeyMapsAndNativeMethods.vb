@@ -166,13 +166,13 @@ Friend Module MouseEventsIII
     ''' EventoUpIII leaves the left button held.
     ''' </summary>
     Public Sub EventoDownIII()
-        NativeMethodsIII.mouse_event(CUInt(NativeMethodsIII.MouseEventFlags.MOUSEEVENTF_LEFTDOWN),
+        NativeMethodsIII.mouse_event(NativeMethodsIII.MouseEventFlags.MOUSEEVENTF_LEFTDOWN,
                                      0, 0,
                                      0, IntPtr.Zero)
     End Sub
 
     Public Sub EventoUpIII()
-        NativeMethodsIII.mouse_event(CUInt(NativeMethodsIII.MouseEventFlags.MOUSEEVENTF_LEFTUP),
+        NativeMethodsIII.mouse_event(NativeMethodsIII.MouseEventFlags.MOUSEEVENTF_LEFTUP,
                                              0, 0,
                                              0, IntPtr.Zero)
     End Sub

@@ -109,9 +109,9 @@ Partial Public Class Form1
             ' The last chord label with the grey 150,150,150 background wins; if none is grey,
             ' KeyChordsName keeps its previous value.
             For k = 1 To 11
-                If DirectCast(lblChords(k), Label).BackColor = Color.FromArgb(150, 150, 150) Then
+                If lblChords(k).BackColor = Color.FromArgb(150, 150, 150) Then
                     L = k
-                    KeyChordsName = DirectCast(lblChords(L), Label).Text
+                    KeyChordsName = lblChords(L).Text
                 End If
             Next
 
@@ -149,9 +149,9 @@ Partial Public Class Form1
             ' Puts the released key back to white or black; any error while doing so is ignored.
             Try
                 If numKeysWhite.Contains(Msg.Note) And KeySolo(e.KeyCode) > 0 Then
-                    DirectCast(lblMuscKey(Msg.Note), Label).BackColor = Color.White
+                    lblMuscKey(Msg.Note).BackColor = Color.White
                 ElseIf numKeysBlack.Contains(Msg.Note) And KeySolo(e.KeyCode) > 0 Then
-                    DirectCast(lblMuscKey(Msg.Note), Label).BackColor = Color.Black
+                    lblMuscKey(Msg.Note).BackColor = Color.Black
                 End If
 
             Catch ex As Exception
@@ -161,9 +161,9 @@ Partial Public Class Form1
 
             Dim DK As Integer
             For DK = 1 To 11
-                If DirectCast(lblChords(DK), Label).BackColor = Color.FromArgb(150, 150, 150) Then
+                If lblChords(DK).BackColor = Color.FromArgb(150, 150, 150) Then
                     k = DK
-                    KeyChordsName = DirectCast(lblChords(k), Label).Text
+                    KeyChordsName = lblChords(k).Text
                 End If
             Next
 
@@ -179,9 +179,9 @@ Partial Public Class Form1
             ListKeyPress.Remove(e.KeyCode)
             Try
                 If numKeysWhite.Contains(Msg.NoteChords) And KeyChords(e.KeyCode) > 0 Then
-                    DirectCast(lblChordscKey(Msg.NoteChords), Label).BackColor = Color.White
+                    lblChordscKey(Msg.NoteChords).BackColor = Color.White
                 ElseIf numKeysBlack.Contains(Msg.NoteChords) And KeyChords(e.KeyCode) > 0 Then
-                    DirectCast(lblChordscKey(Msg.NoteChords), Label).BackColor = Color.Black
+                    lblChordscKey(Msg.NoteChords).BackColor = Color.Black
                 End If
             Catch ex As Exception
             End Try
