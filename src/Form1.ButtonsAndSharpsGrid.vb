@@ -213,13 +213,11 @@ LoadTooltipError:
     End Sub
 
     Private Sub lblOctave_MouseEnter(sender As Object, e As EventArgs)
-        Dim idx As Integer = Array.IndexOf(lblOctave, sender)
         ' The cursor is changed on the whole form, not on the label; MouseLeave puts it back.
         Me.Cursor = Cursors.Hand
     End Sub
 
     Private Sub lblOctave_MouseLeave(sender As Object, e As EventArgs)
-        Dim idx As Integer = Array.IndexOf(lblOctave, sender)
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -271,12 +269,10 @@ LoadTooltipError:
     End Sub
 
     Private Sub lblChords_MouseEnter(sender As Object, e As EventArgs)
-        Dim idx As Integer = Array.IndexOf(lblChords, sender)
         Me.Cursor = Cursors.Hand
     End Sub
 
     Private Sub lblChords_MouseLeave(sender As Object, e As EventArgs)
-        Dim idx As Integer = Array.IndexOf(lblChords, sender)
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -309,8 +305,6 @@ LoadTooltipError:
         Dim AlturaPautaInferior As Integer = AlturaDaPauta + 1 * CountCols \ 2
 
         Dim Changed() As Short = New Short(ColCount - 1) {}
-        Dim Chaine As String = Nothing
-        Dim ChaineInf As String = Nothing
 
 
         For X = 1 To ColCount - 1
@@ -325,13 +319,11 @@ LoadTooltipError:
             If Mid(OrdemDasNotasComSustenidos(X), 1, 1) = "#" Then O = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
             If Mid(OrdemDasNotasComSustenidos(X), 1, 3) = "SOL" Then O = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
             If Mid(OrdemDasNotasComSustenidos(X), 1, 4) = "#SOL" Then O = Mid(OrdemDasNotasComSustenidos(X), 6, 1)
-            Dim v As Integer
             ' Oitava is reassigned on every column. A character that is not a digit gives Val 0
             ' and Oitava -1, and then no branch below matches.
             If IsNumeric(CInt(Val(O))) Then
 
-                v = CInt(Val(O))
-                Oitava = v - 1
+                Oitava = CInt(Val(O)) - 1
             End If
 
             ' Twelve columns per octave fold onto seven staff steps. Columns 1-2, 3-4, 6-7, 8-9
@@ -385,8 +377,6 @@ LoadTooltipError:
             Piano(X) = CStr(Changed(X))
             ' Column 0 is the row label, which is why both loops start at X = 1.
             Piano(0) = "Piano Superior-#Y"
-
-            Chaine += CStr(Changed(X)) & ","
         Next
 
         ' Changed is shared with the upper loop. A column that matches no branch here keeps the
@@ -398,11 +388,9 @@ LoadTooltipError:
             If Mid(OrdemDasNotasComSustenidos(X), 1, 1) = "#" Then O2 = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
             If Mid(OrdemDasNotasComSustenidos(X), 1, 3) = "SOL" Then O2 = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
             If Mid(OrdemDasNotasComSustenidos(X), 1, 4) = "#SOL" Then O2 = Mid(OrdemDasNotasComSustenidos(X), 6, 1)
-            Dim v As Integer
             If IsNumeric(CInt(Val(O2))) Then
 
-                v = CInt(Val(O2))
-                Oitava2 = v - 1
+                Oitava2 = CInt(Val(O2)) - 1
             End If
 
             If X = 1 + 12 * Oitava2 Or X = 2 + 12 * Oitava2 Then
@@ -449,11 +437,7 @@ LoadTooltipError:
 
             PianoInf(X) = CStr(Changed(X))
             PianoInf(0) = "Piano Inferior-#Y"
-            ChaineInf += CStr(Changed(X)) & ","
         Next
-
-        Chaine = Piano(0) & "," & Chaine
-        ChaineInf = PianoInf(0) & "," & ChaineInf
 
         With MemóriaPauta
 

@@ -30,7 +30,6 @@ Partial Public Class Form1
                                                    ByVal AcidSus2 As Boolean, ByVal AcidBem2 As Boolean)
         Dim ContRight As Integer
         Dim alturaSş As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim larguraSş As Integer = My.Resources._001nCSSemiBreve.Width
         Dim alturaSus As Integer = My.Resources._000wSSSus.Height
         ' Each Y is the centre of the note's line or space, and the top-left corner is raised by
         ' half the resource's height. For example, Y 120 with a height of 32 gives a top of 104.
@@ -48,26 +47,14 @@ Partial Public Class Form1
         Dim msSizeSus As New Size(20, 20)
         Dim rectSş0 As New Rectangle(PontoSş0, msSizeSş)
         Dim rectSus0 As New Rectangle(PontoSus0, msSizeSus)
-        Dim locSş0 As Point = rectSş0.Location
         Dim rectSş1 As New Rectangle(PontoSş1, msSizeSş)
         Dim rectSus1 As New Rectangle(PontoSus1, msSizeSus)
-        Dim locSş1 As Point = rectSş1.Location
         Dim rectSş2 As New Rectangle(PontoSş2, msSizeSş)
         Dim rectSus2 As New Rectangle(PontoSus2, msSizeSus)
-        Dim locSş2 As Point = rectSş2.Location
-        Dim CoordenadaXMem As Integer
-        Dim IndexMemo As Integer
-        Dim Índice As Integer
         ' Maps X to a memory slot, one slot per 20 px after the first 40. CInt rounds half to
         ' even: X 100 gives 3, X 50 gives 0 (0.5) and X 70 gives 2 (1.5). A slot of 0 or less
         ' stores nothing below.
         ContRight = CInt((CoordenadaXInf - 40) / 20)
-        ' EspassamentoEntreNotas and MemMáxima must both be nonzero. A zero product makes the
-        ' division infinite, and CInt then throws OverflowException before the Try. For example, a
-        ' spacing of 20 and MemMáxima 10 give 200, and X 450 then gives 2 with a remainder of 50.
-        IndexMemo = EspassamentoEntreNotas * MemMáxima
-        CoordenadaXMem = CInt(Math.Floor(CoordenadaXInf / IndexMemo))
-        Índice = CoordenadaXInf - (IndexMemo * CoordenadaXMem)
 
         ' A new bitmap on each call keeps every stored snapshot distinct. PautaPictureBox must
         ' already have a background image, and this line is outside the Try.
@@ -182,7 +169,6 @@ Partial Public Class Form1
                                                       ByVal AcidSus3 As Boolean, ByVal AcidBem3 As Boolean)
         Dim ContRight As Integer
         Dim alturaSş As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim larguraSş As Integer = My.Resources._001nCSSemiBreve.Width
         Dim alturaSus As Integer = My.Resources._000wSSSus.Height
         Dim PontoSş0 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords0 - alturaSş / 2))
         Dim PontoSus0 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords0 - alturaSus / 2))
@@ -196,24 +182,14 @@ Partial Public Class Form1
         Dim msSizeSus As New Size(20, 20)
         Dim rectSş0 As New Rectangle(PontoSş0, msSizeSş)
         Dim rectSus0 As New Rectangle(PontoSus0, msSizeSus)
-        Dim locSş0 As Point = rectSş0.Location
         Dim rectSş1 As New Rectangle(PontoSş1, msSizeSş)
         Dim rectSus1 As New Rectangle(PontoSus1, msSizeSus)
-        Dim locSş1 As Point = rectSş1.Location
         Dim rectSş2 As New Rectangle(PontoSş2, msSizeSş)
         Dim rectSus2 As New Rectangle(PontoSus2, msSizeSus)
-        Dim locSş2 As Point = rectSş2.Location
         Dim rectSş3 As New Rectangle(PontoSş3, msSizeSş)
         Dim rectSus3 As New Rectangle(PontoSus3, msSizeSus)
-        Dim locSş3 As Point = rectSş3.Location
-        Dim CoordenadaXMem As Integer
-        Dim IndexMemo As Integer
-        Dim Índice As Integer
         ' Same mapping as the ternary method: X 100 gives slot 3, and X 50 gives 0.
         ContRight = CInt((CoordenadaXInf - 40) / 20)
-        IndexMemo = EspassamentoEntreNotas * MemMáxima
-        CoordenadaXMem = CInt(Math.Floor(CoordenadaXInf / IndexMemo))
-        Índice = CoordenadaXInf - (IndexMemo * CoordenadaXMem)
         Dim bmp As New Bitmap(PautaPictureBox.BackgroundImage)
         Using GrafPont = Graphics.FromImage(bmp)
             With GrafPont

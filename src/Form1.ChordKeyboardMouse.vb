@@ -306,7 +306,7 @@ Partial Public Class Form1
         Dim TeclaInf As Integer = Array.IndexOf(lblChordscKey, sender)
         ' Cursor position in the form's client coordinates. The comparison with the label's Left
         ' below relies on the keys being placed in the same coordinate space.
-        Dim Posizionatore As New Point(PointToClient(Cursor.Position).X, PointToClient(Cursor.Position).Y)
+        Dim Posizionatore As Point = PointToClient(Cursor.Position)
         Dim PosX As Integer = Posizionatore.X
         Dim PosY As Integer = Posizionatore.Y
 

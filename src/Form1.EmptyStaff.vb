@@ -25,10 +25,7 @@ Partial Public Class Form1
                     ' keep the spacing of rows 1 to 15. Changing one without the other opens or
                     ' closes a gap at row 16 and moves the bar lines and the bass clef.
                     Dim ResolucaoDoTom As Integer = PautaPictureBox.Height / 6 / 5 'Resoluçao dos tons definido vertical em Px (5, 10 , 15, 25, 30, 40,45, 50)<----(40Px/5)=8 tons 8px, (45/5)
-                    Dim EspaçoEntreCompassos As Integer = PautaPictureBox.Height / 6
-                    Dim AlturaDoCompasso As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim EspaçoEntreCompassosHorizontal As Integer
-                    Dim Alteração(100) As Decimal
                     Dim VetorLinhasPerpendiculares(30) As Integer
                     ' i is a form field, not a local. Every call resets it to 1 and leaves it at
                     ' 31 after the loop.
@@ -42,7 +39,6 @@ Partial Public Class Form1
                         ' This value is passed to DrawLine as the right-end x. Each row therefore
                         ' runs from x = 15 to 15 px short of the box width.
                         Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
-                        Dim UmaVez As Boolean = False
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
@@ -169,16 +165,12 @@ Partial Public Class Form1
                     ' This must stay equal to EspaçoEntreLinhas, as in
                     ' CreatePanelPautaWithPictureBox, or rows 16 to 30 shift against rows 1 to 15.
                     Dim ResolucaoDoTom As Integer = PautaPictureBox.Height / 6 / 5 'Resoluçao dos tons definido vertical em Px (5, 10 , 15, 25, 30, 40,45, 50)<----(40Px/5)=8 tons 8px, (45/5)
-                    Dim EspaçoEntreCompassos As Integer = PautaPictureBox.Height / 6
-                    Dim AlturaDoCompasso As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim EspaçoEntreCompassosHorizontal As Integer
-                    Dim Alteração(100) As Decimal
                     Dim VetorLinhasPerpendiculares(30) As Integer
                     i = 1
                     Do
                         Dim XPontaPauta As Integer = 15
                         Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
-                        Dim UmaVez As Boolean = False
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
@@ -274,16 +266,12 @@ Partial Public Class Form1
                     ' This must stay equal to EspaçoEntreLinhas so the pasted staff matches the
                     ' one drawn in the picture box.
                     Dim ResolucaoDoTom As Integer = PautaPictureBox.Height / 6 / 5 'Resoluçao dos tons definido vertical em Px (5, 10 , 15, 25, 30, 40,45, 50)<----(40Px/5)=8 tons 8px, (45/5)
-                    Dim EspaçoEntreCompassos As Integer = PautaPictureBox.Height / 6
-                    Dim AlturaDoCompasso As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim EspaçoEntreCompassosHorizontal As Integer
-                    Dim Alteração(100) As Decimal
                     Dim VetorLinhasPerpendiculares(30) As Integer
                     i = 1
                     Do
                         Dim XPontaPauta As Integer = 15
                         Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
-                        Dim UmaVez As Boolean = False
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
@@ -372,13 +360,6 @@ Partial Public Class Form1
     ''' CreatePanelPautaWithPictureBox does.
     ''' </summary>
     Public Sub CriarPautaSuperiorBitmap(Sender As Object, e As EventArgs)
-        ' These rectangles use PautaPictureBox.Location, so they are in the parent control's
-        ' coordinates, not the picture box's own.
-        Dim RectangleCompletoGirafa As Rectangle = New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height)
-        Dim RectangleMetadeSuperiorGirafa As Rectangle = New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height / 2)
-        ' The lower half starts at the rounded half height. With Height 301 both halves are 150
-        ' px, because 150.5 rounds to even, and the last pixel row falls outside both.
-        Dim RectangleMetadeInferiorGirafa As Rectangle = New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y + CInt(PautaPictureBox.Height / 2), PautaPictureBox.Width, PautaPictureBox.Height / 2)
         ' PautaPictureBox.BackgroundImage must be set before this runs, because the scaled copy
         ' below reads it outside any Try. AlturaDaPauta / 2 rounds to even, so 301 gives 150.
         Dim BitmapFlowPanel As Bitmap
@@ -397,16 +378,12 @@ Partial Public Class Form1
                     ' This must stay equal to EspaçoEntreLinhas so this staff lines up with the
                     ' one from CreatePanelPautaWithPictureBox.
                     Dim ResolucaoDoTom As Integer = PautaPictureBox.Height / 6 / 5 'Resoluçao dos tons definido vertical em Px (5, 10 , 15, 25, 30, 40,45, 50)<----(40Px/5)=8 tons 8px, (45/5)
-                    Dim EspaçoEntreCompassos As Integer = PautaPictureBox.Height / 6
-                    Dim AlturaDoCompasso As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim EspaçoEntreCompassosHorizontal As Integer
-                    Dim Alteração(100) As Decimal
                     Dim VetorLinhasPerpendiculares(30) As Integer
                     i = 1
                     Do
                         Dim XPontaPauta As Integer = 15
                         Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
-                        Dim UmaVez As Boolean = False
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then

@@ -37,9 +37,7 @@ Partial Public Class Form1
 
         Dim ArrayCoordYSup(ColCount - 1) As Int16
 
-        Dim BufferNoteStrSup, BufferNoteStrInf As String, sc, sy As Short, octetos As String, NSseq, Noctetos, a, b As Integer
-        BufferNoteStrSup = vbNullString 'Garantir que BufferNoteStrSup está vazio 
-        BufferNoteStrInf = vbNullString
+        Dim sc, sy As Short, octetos As String, a, b As Integer
 
         For k = 1 To (ColCount - 1) ' Refere-se ao Piano Superior por isso começa em Sol correspondente ao i=1  
 
@@ -58,8 +56,7 @@ Partial Public Class Form1
             ' missing or non-digit character, which makes a = -1; then no branch below matches and
             ' ArrayCoordYSup(k) keeps 0.
             If IsNumeric(CInt(Val(octetos))) Then
-                NSseq = Val(octetos)
-                a = NSseq - 1
+                a = Val(octetos) - 1
             End If 'IsNumeric'
 
             'as escavações no teclado são mais lentas porque são ajustados mais independentemente BEMÓIS-Piano Superior'
@@ -158,10 +155,6 @@ Partial Public Class Form1
 
             ValoreS(k) = ArrayCoordYSup(k)
             ValoreS(0) = "Piano Superior-bY"
-
-            ' Every value is followed by a comma, so the string ends with one. The label is put in
-            ' front once both loops are done.
-            BufferNoteStrSup = BufferNoteStrSup & ArrayCoordYSup(k) & "," ', premitirá eventualmente na SUB GravaçãodaRedcStr em Form1 gravar numa String os pontos todos  escritos no Piano superior '
         Next k 'fecha  ciclo sub AdicionandoLinhasMemóriaPauta
 
         'PIANO INFERIOR AS NOTAS GERADAS PARA CADA POSIÇÃO  K REPETEM SE DE 2 em2 ou 3/5 para gerar os tons '
@@ -183,11 +176,10 @@ Partial Public Class Form1
             'Substituição do valor da variável NS pelo valor das notas ,sendo este dado por Val(NS),equivale a 1 +(12* a)
 
             If IsNumeric(CInt(Val(octetos))) Then
-                Noctetos = Val(octetos)
                 ' b becomes -1 the same way. If no branch matches, ArrayCoordYSup(y) still holds
                 ' the upper-staff value of that column, and only the range check below can change
                 ' it.
-                b = Noctetos - 1
+                b = Val(octetos) - 1
             End If 'Isnumeric'
 
             'as escavações no teclado são mais lentas porque são ajustados  independentemente  Piano Inferior'
@@ -208,7 +200,7 @@ Partial Public Class Form1
 
             If y = 1 + (12 * b) Then
                 ' The lower staff reuses ArrayCoordYSup. The upper values are already copied into
-                ' ValoreS and BufferNoteStrSup, so overwriting them loses nothing this sub still
+                ' ValoreS, so overwriting them loses nothing this sub still
                 ' reads. The step mapping is the same as above, counted up from
                 ' BaseNota3InAdeclarar.
                 sy = 1 + (7 * b)
@@ -316,19 +308,9 @@ Partial Public Class Form1
 
             ValoreI(y) = ArrayCoordYSup(y)
 
-            BufferNoteStrInf = BufferNoteStrInf & ArrayCoordYSup(y) & "," 'premitirá eventualmente na SUB GravaçãodaRedcStr em Form1 gravar nnuma String os pontos tdops escrotos no Piano Inferior'
-
         Next y '   Fecha o ciclo   For '
 
         ValoreI(0) = "Piano Inferior-bY" 'Isto evita que o Valore (0) permaneça vazio dado que não pode ficar pois  tem de ser preenchido para constar da primeira coluna  '
-        'Para tornar a string mais 'user friendly'BufferNoteStrSup", introduz se a identidade inicial Piano Superior-bY no principio da string BufferNoteStrSup
-
-        BufferNoteStrSup = ValoreS(0) & "," & BufferNoteStrSup
-        ' Each string now starts with the same label as its grid row, e.g. "Piano
-        ' Superior-bY,180,...,".
-        BufferNoteStrInf = ValoreI(0) & "," & BufferNoteStrInf
-
-        'Com estooe acima é possível documentar a string BufferNoteStrSup e BufferNoteStrInf' comaaa informaçãp e referente ao piano em que as coordenadas foram escritas
 
         'Campuls para parametrizar a DataGrid que servirá de Memória  '
 
@@ -704,7 +686,6 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
             If (e.Effect = DragDropEffects.Move) Then
                 ' DragEventArgs X and Y are screen coordinates, hence PointToClient for positions
                 ' inside PautaPictureBox.
-                Dim p5 As Point = PautaPictureBox.PointToClient(New Point(e.X - 5, e.Y - 16))
                 Dim p6 As Point = PautaPictureBox.PointToClient(New Point(e.X + 20, e.Y)) 'Quando se arrasta a nota o x tem de vir sempre à direita '
                 Dim p7 As Point = PautaPictureBox.PointToClient(New Point(e.X + 20, e.Y - 6))
                 ' p6 only shifts X, so Coordy is the pointer's own Y inside PautaPictureBox; the

@@ -136,7 +136,6 @@ Partial Public Class Form1
                 ' matches nothing and keeps the previous instrument.
                 If SoloComboBoxInstruments.Text = Me.SoloComboBoxInstruments.Items(i).ToString Then
                     ' Example: "025 Acoustic(guitar(steel))" gives Mid "025" and Val 25.
-                    Instrument1InMemory = Val(Mid(SoloComboBoxInstruments.Text.ToString, 1, 3))
                     StrSoloInstrument = SoloComboBoxInstruments.Text
                     Instrument1InMemory = Val(Mid(StrSoloInstrument, 1, 3))
                     ChangeInstrument(Instrument1InMemory)
@@ -251,7 +250,6 @@ Partial Public Class Form1
         If ChordsComboBoxInstruments.Text <> TextoDeAjuda Then
             For i = 0 To Me.ChordsComboBoxInstruments.Items.Count - 1
                 If ChordsComboBoxInstruments.Text = Me.ChordsComboBoxInstruments.Items(i).ToString Then
-                    Instrument2InMemory = Val(Mid(ChordsComboBoxInstruments.Text.ToString, 1, 3))
                     StrInstrument = ChordsComboBoxInstruments.Text
                     Instrument2InMemory = Val(Mid(StrInstrument, 1, 3))
                     ChangeInstrumentChords(Instrument2InMemory)
@@ -269,14 +267,6 @@ Partial Public Class Form1
         ' Any runtime error below shows its message and leaves the function without placing the
         ' chord.
         On Error GoTo TrataErro
-        Dim Z As Integer = (CoordenadaXInf - 40) / 20
-        Dim MáximodeNotasAfixáveisNumecrã As Integer = EspassamentoEntreNotas * MemMáxima  ' Max.notas.folha. /160 ou 341
-        ' "/" divides as Double. If EspassamentoEntreNotas or MemMáxima is 0, the quotient is
-        ' infinite or NaN, the conversion to Integer overflows, and control jumps to TrataErro, so
-        ' no chord is placed. Example: spacing 20 and MemMáxima 17 give 340; CoordenadaXInf 700
-        ' then gives Limite 2 and Resto 20.
-        Dim Limite As Integer = Int(CoordenadaXInf / MáximodeNotasAfixáveisNumecrã)  ' a divisão inteira da Coordenada.X.Inf, com o Máx.Notas.Fol.
-        Dim Resto As Integer = CoordenadaXInf - (MáximodeNotasAfixáveisNumecrã * (Limite))
         ' Index 0 is never taken as a chord note. If any index is 0 or negative, nothing is placed
         ' and no message is shown.
         If Ternário1 > 0 And Ternário2 > 0 And Ternário3 > 0 Then
@@ -285,8 +275,6 @@ Partial Public Class Form1
             ' 3 or a non-numeric row 2 raises an error that ends in TrataErro.
             Dim TabMemóriaNúcleoTernário() As Integer = {MemóriaPauta.Rows(2).Cells(Ternário1).Value, MemóriaPauta.Rows(2).Cells(Ternário2).Value _
                                                          , MemóriaPauta.Rows(2).Cells(Ternário3).Value}
-            Dim TabMemóriaOitava() As Integer = {MemóriaPauta.Rows(5).Cells(Ternário1).Value, MemóriaPauta.Rows(5).Cells(Ternário2).Value _
-                                                 , MemóriaPauta.Rows(5).Cells(Ternário3).Value}
             Dim TabDosAcidentesTernários() As String = {MemóriaPauta.Columns(Ternário1).Name, MemóriaPauta.Columns(Ternário2).Name _
                                                         , MemóriaPauta.Columns(Ternário3).Name}
             Dim TabDasÂnoriasTernárias() As String = {MemóriaPauta.Rows(3).Cells(Ternário1).Value.ToString, MemóriaPauta.Rows(3).Cells(Ternário2).Value.ToString _
@@ -331,17 +319,9 @@ TrataErro:
     ''' </summary>
     Private Function AfixaçãoEmPautaAcordesQuaternáriosEmBloco(ByVal Quaternário1 As Integer, ByVal Quaternário2 As Integer, ByVal Quaternário3 As Integer, ByVal Quaternário4 As Integer) As Boolean
         On Error GoTo TrataErro
-        Dim Z As Integer = (CoordenadaXInf - 40) / 20
-        Dim MáximodeNotasAfixáveisNumecrã As Integer = EspassamentoEntreNotas * MemMáxima  ' Max.notas.folha. /160 ou 341
-        ' As in the three-note version, a zero product here sends control to TrataErro before any
-        ' note is placed.
-        Dim Limite As Integer = Int(CoordenadaXInf / MáximodeNotasAfixáveisNumecrã)  ' a divisão inteira da Coordenada.X.Inf, com o Máx.Notas.Fol.
-        Dim Resto As Integer = CoordenadaXInf - (MáximodeNotasAfixáveisNumecrã * (Limite))
         If Quaternário1 > 0 And Quaternário2 > 0 And Quaternário3 > 0 And Quaternário4 > 0 Then
             Dim TabMemóriaNúcleoQuaternário() As Integer = {MemóriaPauta.Rows(2).Cells(Quaternário1).Value, MemóriaPauta.Rows(2).Cells(Quaternário2).Value _
                                                             , MemóriaPauta.Rows(2).Cells(Quaternário3).Value, MemóriaPauta.Rows(2).Cells(Quaternário4).Value}
-            Dim TabMemóriaOitava() As Integer = {MemóriaPauta.Rows(5).Cells(Quaternário1).Value, MemóriaPauta.Rows(5).Cells(Quaternário2).Value _
-                                                 , MemóriaPauta.Rows(5).Cells(Quaternário3).Value, MemóriaPauta.Rows(5).Cells(Quaternário4).Value}
             Dim TabDosAcidentesQuaternários() As String = {MemóriaPauta.Columns(Quaternário1).Name, MemóriaPauta.Columns(Quaternário2).Name _
                                                            , MemóriaPauta.Columns(Quaternário3).Name, MemóriaPauta.Columns(Quaternário4).Name}
             Dim TabDasÂnoriasQuaternárias() As String = {MemóriaPauta.Rows(3).Cells(Quaternário1).Value.ToString, MemóriaPauta.Rows(3).Cells(Quaternário2).Value.ToString _

@@ -229,7 +229,7 @@ L6:
 L7:
         ' CopyFromScreen reads screen coordinates, so the same snapped point is converted back to
         ' screen space here.
-        Dim V As Point = PautaPictureBox.PointToScreen(New Point(ScreenPoint.X, ScreenPoint.Y))
+        Dim V As Point = PautaPictureBox.PointToScreen(ScreenPoint)
         '***********************************************************************************************************************
 L8:
         'Aqui o que é feito é um desenho rápido da nota na Pauta 
@@ -497,7 +497,6 @@ Here:
         '----------------------------------------------------------------------------------------------
         On Error GoTo Here
         Dim CellNumberCol As Integer
-        Dim MyNoteDesignation As String = Nothing
 
         ' Acidentes must be exactly "Sustenidos" or "Bemóis". Any other value returns False and
         ' leaves NotaSolo unchanged.
@@ -511,8 +510,7 @@ Here:
                 If CellNumberCol = PautaNoteSup Then
                     ' With sharps the name is the column name. With flats it comes from row 3 of
                     ' the same column.
-                    MyNoteDesignation = MemóriaPauta.Columns(CellNumberCol).Name.ToString
-                    NotaSolo = MyNoteDesignation
+                    NotaSolo = MemóriaPauta.Columns(CellNumberCol).Name.ToString
                     Return True
                 End If
             Next
@@ -523,8 +521,7 @@ Here:
                 CellNumberCol = cell.ColumnIndex
 
                 If CellNumberCol = PautaNoteSup Then
-                    MyNoteDesignation = MemóriaPauta.Rows(3).Cells(CellNumberCol).Value.ToString
-                    NotaSolo = MyNoteDesignation
+                    NotaSolo = MemóriaPauta.Rows(3).Cells(CellNumberCol).Value.ToString
                     Return True
                 End If
             Next
@@ -540,7 +537,6 @@ Here:
     Public Function DesignaçãoDaNotaPianoInf(ByVal PautaNoteSup As Byte) As Boolean
         On Error GoTo Here
         Dim CellNumberCol As Integer
-        Dim MyNoteDesignation As String = Nothing
 
         If Acidentes = "Sustenidos" Then
 
@@ -550,8 +546,7 @@ Here:
                 CellNumberCol = cell.ColumnIndex
 
                 If CellNumberCol = PautaNoteSup Then
-                    MyNoteDesignation = MemóriaPauta.Columns(CellNumberCol).Name.ToString
-                    NotaChords = MyNoteDesignation
+                    NotaChords = MemóriaPauta.Columns(CellNumberCol).Name.ToString
                     Return True
                 End If
             Next
@@ -563,8 +558,7 @@ Here:
 
 
                 If CellNumberCol = PautaNoteSup Then
-                    MyNoteDesignation = MemóriaPauta.Rows(3).Cells(CellNumberCol).Value.ToString
-                    NotaChords = MyNoteDesignation
+                    NotaChords = MemóriaPauta.Rows(3).Cells(CellNumberCol).Value.ToString
                     Return True
                 End If
             Next

@@ -394,7 +394,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub lblMuscKey_MouseMove(sender As Object, e As MouseEventArgs)
         Dim indexKey As Integer = Array.IndexOf(lblMuscKey, sender)
-        Dim p As Point = New Point(Me.PointToClient(Cursor.Position).X, Me.PointToClient(Cursor.Position).Y)
+        Dim p As Point = Me.PointToClient(Cursor.Position)
         Dim CoordenadaX As Integer = p.X
         Dim CoordenadaY As Integer = p.Y
         Me.Cursor = Cursors.Hand

@@ -259,18 +259,10 @@ Partial Public Class Form1
         'Localização dum rectangle a usar como zona a pintar
         Dim RectPictureBoxPauta As New Rectangle(PointPictureBoxBemóis, SizeIconSize)
         Dim RectBitMapAcid As New Rectangle(PointBmpAcid, SizeBmpAcid)
-        Dim BitmapLocation As Point = RectPictureBoxPauta.Location
         ' VarIndice is the buffer slot for this X. The Double result is rounded to even when
         ' stored in an Integer, so X=100 gives 3, X=70 gives 2 (1.5 rounds up) and X=50 gives
         ' 0 (0.5 rounds down), and slot 0 gets nothing.
         Dim VarIndice As Integer = (CoordenadaXSup - 40) / 20 'DECALAGE ESTIMADO EM X DUM INDICE
-        '#############################################################################################################
-        'o tecto do bemoisInf  # é uma coordenada absoluta que começa por X=0 e acaba na CoordenadaX máx da paleta#
-        'a chave do bemoisInf é função do espassamento entre chaves que no caso é de 20 pixeis                     #
-        '#############################################################################################################
-        Dim Modul As Integer = EspassamentoEntreNotas * MemMáxima                   'O MODUL É O MÁXIMO EM X POSSÍVEL DE COLOCAÇÃO E LEITURA
-        Dim NRepetitionVolte As Integer = CInt(Math.Floor(CoordenadaXSup / Modul))  'CALCULA QUANTOS TECTOS JÁ SE FORAM
-        Dim VarIndiceBemSup As Integer = CoordenadaXSup - Modul * NRepetitionVolte  'DECALAGEINDICEBEMOIS mais da volta um tecto
 
         ' Drawing goes onto a copy of the current background. The same Bitmap object becomes
         ' both the new background and the buffer entry. Each call copies again, so stored
@@ -366,7 +358,6 @@ Partial Public Class Form1
                                 AcidSustenido As Boolean, AcidBemol As Boolean)
         'Coloca o bitmap do PictureBoxBémois na PautaPictureBox
         Dim PautaHeightInf As Integer = My.Resources._001nCSSemiBreve.Height                    'ALTURA TOTAL DA COLCHEIA
-        Dim PautaWidthInf As Integer = My.Resources._001nCSSemiBreve.Width
         Dim AcidentHeight As Integer = My.Resources._000wSSSus.Height
         ' The offset uses the icon's own height, but the icon is drawn into the fixed 24x32
         ' rectangle below and is scaled to fit it.
@@ -378,17 +369,9 @@ Partial Public Class Form1
         Dim RectPictureBoxPauta As New Rectangle(PointPictureBoxBemóis, SizeIconSize)                                           'DEFINE RECTÂNGULO DA COLCHEIA
         Dim RectBitMapAcid As New Rectangle(PointBmpAcid, SizeBmpAcid)                                                          'DEFINE RECTÂNGULO DO ACIDENTE
 
-        Dim BitmapLocation As Point = RectPictureBoxPauta.Location                                                              'VAI-SE LER A LOCALIZAÇÃO DO RECTANGULO
         ' Same slot rule as the upper staff: (X - 40) / 20 rounded to even, so X=90 gives 2
         ' and X=50 gives 0, and nothing is saved.
         Dim VarIndice As Integer = (CoordenadaXInf - 40) / 20 'DECALAGE ESTIMADO EM X DUM INDICE
-        '#############################################################################################################
-        'o tecto do bemoisInf  # é uma coordenada absoluta que começa por X=0 e acaba na CoordenadaX máx da paleta#
-        'a chave do bemoisInf é função do espassamento entre chaves que no caso é de 20 pixeis                     #
-        '#############################################################################################################
-        Dim Modul As Integer = EspassamentoEntreNotas * MemMáxima                   'O MODUL É O MÁXIMO EM X POSSÍVEL DE COLOCAÇÃO E LEITURA
-        Dim NRepetitionVolte As Integer = CInt(Math.Floor(CoordenadaXInf / Modul))  'CALCULA QUANTOS TECTOS JÁ SE FORAM
-        Dim VarIndiceBemInf As Integer = CoordenadaXInf - Modul * NRepetitionVolte  'DECALAGEINDICEBEMOIS mais da volta um tecto
 
         ' A fresh copy per note; the stored Bitmap and the displayed one are the same object.
         Dim Bm As New Bitmap(PautaPictureBox.BackgroundImage)

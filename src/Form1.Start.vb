@@ -22,7 +22,6 @@ Partial Public Class Form1
         ' below.
         ContruçãoDaProgressBarEmNovoForm(sender, e)
 
-        Dim b As Boolean = False
         frmProgressBar.PerformAutoScale()
         ProBarProgression(sender, e)
 
@@ -104,14 +103,12 @@ Partial Public Class Form1
 
         ElseIf ModeKeysDown = "Chords" Then
 
-            Dim L As Integer
             Dim k As Integer
             ' The last chord label with the grey 150,150,150 background wins; if none is grey,
             ' KeyChordsName keeps its previous value.
             For k = 1 To 11
                 If lblChords(k).BackColor = Color.FromArgb(150, 150, 150) Then
-                    L = k
-                    KeyChordsName = lblChords(L).Text
+                    KeyChordsName = lblChords(k).Text
                 End If
             Next
 
@@ -140,8 +137,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub SongWriter_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
-        Dim k As Integer
-
         If ModeKeysDown = "Solo" Or ModeKeysDown = "" Then
             OffMusicalNote(KeySolo(e.KeyCode), Octave)
 
@@ -162,8 +157,7 @@ Partial Public Class Form1
             Dim DK As Integer
             For DK = 1 To 11
                 If lblChords(DK).BackColor = Color.FromArgb(150, 150, 150) Then
-                    k = DK
-                    KeyChordsName = lblChords(k).Text
+                    KeyChordsName = lblChords(DK).Text
                 End If
             Next
 
@@ -219,10 +213,8 @@ Partial Public Class Form1
         Dim attrib As [Attribute]
         For Each attrib In myAttributes
             If TypeOf attrib Is AssemblyFileVersionAttribute Then
-                Dim avAttrib As AssemblyFileVersionAttribute = TryCast(attrib, AssemblyFileVersionAttribute)
-                ' The value passed in is never read; it is overwritten here.
-                MyVersion = avAttrib.Version
-                Return MyVersion
+                ' The value passed in is never read.
+                Return TryCast(attrib, AssemblyFileVersionAttribute).Version
             End If
         Next
         ' Only the first AssemblyFileVersionAttribute is used; without one the call throws instead
