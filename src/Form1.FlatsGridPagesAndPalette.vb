@@ -728,7 +728,7 @@ finderro: MsgBox("Detectado um erro na  sub ComandosParaGerirEscritaNaPauta ..."
                     End If
 
                     .Update()
-                End With 'Pararemos  aqui 
+                End With
             End If ' Este fecha o teste da acção Move necessário para terminar a acção de 21 a 23 e fecha aparte ImageThB Value ') Then
         End If ' Este fecha o teste da acção Move necessário para terminar a acção de 21 a 23'
         Exit Sub

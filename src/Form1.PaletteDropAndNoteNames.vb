@@ -171,7 +171,6 @@ Here:
                 ByVal e As DragEventArgs) Handles PautaPictureBox.DragDrop
 
         '**********************************************************************************************************************
-L1:
         'Adição de Bitmap à matriz de memória
         If IndiceMemPautaManual = 0 Then
             ' Slot 0 takes the staff before anything is drawn, so undoing back to index 0 shows
@@ -181,27 +180,22 @@ L1:
         End If
 
         '**********************************************************************************************************************
-L2:
         'Assume que o alvo será a nossa imagem
         Dim Target As New Bitmap(PautaPictureBox.BackgroundImage)
 
         'Assume que vamos desenhar diretamente
         Dim T As Graphics = Graphics.FromImage(Target)    'T é o Bitmap(Menos a Imagem)
         '**********************************************************************************************************************
-L3:
         ' Drawing through g goes straight to the screen and is not kept. A repaint removes it, and
         ' only Target survives as the new background.
         Dim g As Graphics = PautaPictureBox.CreateGraphics()      'g é a  PictureBox Pauta
         '***********************************************************************************************************************
-L4:
         ' DirectCast needs the label image to be a Bitmap; any other image type throws here.
         Dim Figure As Bitmap = DirectCast(CharLabel(MyIndex).Image, Bitmap) 'MyIndex é o valor do Index MyCharName
         '***********************************************************************************************************************
-L5:
         'Já bem perto, precisamos de obter os pontos para onde a endereçar a MyCharName não feche com um label
         Dim ScreenPoint As Point = PautaPictureBox.PointToClient(New Point(e.X - 5, e.Y))
         '***********************************************************************************************************************
-L6:
         'Correção da referência do ponto com base  na coordenada
         'Deve corrigir no eixo dos Y para onde de facto devem cair
         Dim MODY As Integer = ScreenPoint.Y Mod 5
@@ -226,12 +220,10 @@ L6:
         ' stored at Y 109.
         ScreenPoint.Y = ScreenPoint.Y - 16    ' algoritmo de correção do y
         '************************************************************************************************************************
-L7:
         ' CopyFromScreen reads screen coordinates, so the same snapped point is converted back to
         ' screen space here.
         Dim V As Point = PautaPictureBox.PointToScreen(ScreenPoint)
         '***********************************************************************************************************************
-L8:
         'Aqui o que é feito é um desenho rápido da nota na Pauta 
         With g
             .DrawImage(Figure, ScreenPoint)          'Isto desenha a imagem da figura (electrão , nota,pausa,Acelerar,Desacelerar) 
@@ -240,7 +232,6 @@ L8:
             g.Clip.Dispose()
         End With
         '************************************************************************************************************************
-L13:
         Try
             ' The stored image gets the figure only by copying screen pixels at V. These are the
             ' pixels just drawn through g, so the drop area must be showing on screen when this
@@ -270,7 +261,6 @@ L13:
         '************************************************************************************************************************
         'Controla as diferentes fontes de Entidades ( Notas , Pausas etc..) 
         '************************************************************************************************************************
-L15:
         'IF BLOKK Controla Entre Arrastar 
         '**********************************************************************************************************************
         If Mid(MyCharName, 6, 2) = "CS" = True Then ' Condição para executar este código, clave de Sol
@@ -294,8 +284,6 @@ L15:
 
         'IfBlock Controla Entre Item Clave de Sol e Prima versão
         '**********************************************************************************************************************
-
-L18:
 
         ' Names whose chars 6-7 are neither CS nor SS are still drawn into the background and
         ' snapshotted, but they are not recorded. Every SS drop first plays the same fixed
