@@ -296,146 +296,146 @@ LoadTooltipError:
         Next
         Dim Piano As String() = New String(ColCount - 1) {}
         Dim PianoInf As String() = New String(ColCount - 1) {}
-        ' CInt rounds half to even, so a height of 315 gives CountCols 10, not 11.
-        Dim CountCols As Integer = CInt(AlturaDaPauta / 30.0)
-        Dim CountRows As Integer = CInt(AlturaDaPauta / 3.0)
-        ' With AlturaDaPauta 300: CountCols 10, CountRows 100, and this base is 200 - 20 = 180.
-        Dim AlturaPautaMenosUmaOitava = CInt(2 * AlturaDaPauta / 3 - 2 * CountCols)
-        ' \ is applied after *, so this is AlturaDaPauta + CountCols \ 2; 300 gives 305.
-        Dim AlturaPautaInferior As Integer = AlturaDaPauta + 1 * CountCols \ 2
+        ' CInt rounds half to even, so a height of 315 gives EspaçoEntreLinhas 10, not 11.
+        Dim EspaçoEntreLinhas As Integer = CInt(AlturaDaPauta / 30.0)
+        Dim TopoDaPautaInferior As Integer = CInt(AlturaDaPauta / 3.0)
+        ' With AlturaDaPauta 300: EspaçoEntreLinhas 10, TopoDaPautaInferior 100, and this base is 200 - 20 = 180.
+        Dim AlturaPautaMenosUmaOitava = CInt(2 * AlturaDaPauta / 3 - 2 * EspaçoEntreLinhas)
+        ' \ is applied after *, so this is AlturaDaPauta + EspaçoEntreLinhas \ 2; 300 gives 305.
+        Dim AlturaPautaInferior As Integer = AlturaDaPauta + 1 * EspaçoEntreLinhas \ 2
 
-        Dim Changed() As Short = New Short(ColCount - 1) {}
+        Dim PosiçãoDaNotaNaPauta() As Short = New Short(ColCount - 1) {}
 
 
         For X = 1 To ColCount - 1
             ' This value is recomputed in whichever branch below matches. Before that, it uses the
             ' Nota left over from the previous column.
-            Dim Correction As Short = CShort((CountCols / 2) * (Nota - 1))
+            Dim Correction As Short = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
 
             ' The octave digit is read from the fourth character of the column name. It is one
             ' character further for a leading "#" or for "SOL", and two further for "#SOL".
             ' Renaming the entries of OrdemDasNotasComSustenidos moves where the digit must sit.
-            Dim O = Mid(OrdemDasNotasComSustenidos(X), 4, 1)
-            If Mid(OrdemDasNotasComSustenidos(X), 1, 1) = "#" Then O = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
-            If Mid(OrdemDasNotasComSustenidos(X), 1, 3) = "SOL" Then O = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
-            If Mid(OrdemDasNotasComSustenidos(X), 1, 4) = "#SOL" Then O = Mid(OrdemDasNotasComSustenidos(X), 6, 1)
+            Dim DígitoDaOitava = Mid(OrdemDasNotasComSustenidos(X), 4, 1)
+            If Mid(OrdemDasNotasComSustenidos(X), 1, 1) = "#" Then DígitoDaOitava = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
+            If Mid(OrdemDasNotasComSustenidos(X), 1, 3) = "SOL" Then DígitoDaOitava = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
+            If Mid(OrdemDasNotasComSustenidos(X), 1, 4) = "#SOL" Then DígitoDaOitava = Mid(OrdemDasNotasComSustenidos(X), 6, 1)
             ' Oitava is reassigned on every column. A character that is not a digit gives Val 0
             ' and Oitava -1, and then no branch below matches.
-            If IsNumeric(CInt(Val(O))) Then
+            If IsNumeric(CInt(Val(DígitoDaOitava))) Then
 
-                Oitava = CInt(Val(O)) - 1
+                Oitava = CInt(Val(DígitoDaOitava)) - 1
             End If
 
             ' Twelve columns per octave fold onto seven staff steps. Columns 1-2, 3-4, 6-7, 8-9
             ' and 10-11 each share a step, and 5 and 12 stand alone. Each step lifts the note by
-            ' CountCols/2 pixels. With AlturaDaPauta 300 (CountCols 10, base 180), column 5 of the
+            ' EspaçoEntreLinhas/2 pixels. With AlturaDaPauta 300 (EspaçoEntreLinhas 10, base 180), column 5 of the
             ' first octave gets Nota 3 and Y = 180 - 10 - CorrecçãoYPautaS. Column 13 (Oitava 1)
             ' gets Nota 8 and Y = 180 - 35 - CorrecçãoYPautaS.
             If X = 1 + 12 * Oitava Or X = 2 + 12 * Oitava Then
                 Nota = CShort(1 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
 
             If X = 3 + 12 * Oitava Or X = 4 + 12 * Oitava Then
                 Nota = CShort(2 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
 
             If X = 5 + 12 * Oitava Then
                 Nota = CShort(3 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
             If X = 6 + 12 * Oitava Or X = 7 + 12 * Oitava Then
                 Nota = CShort(4 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
 
             If X = 8 + 12 * Oitava Or X = 9 + 12 * Oitava Then
                 Nota = CShort(5 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
 
             If X = 10 + 12 * Oitava Or X = 11 + 12 * Oitava Then
                 Nota = CShort(6 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
             If X = 12 + 12 * Oitava Then
                 Nota = CShort(7 + 7 * Oitava)
-                Correction = CShort((CountCols / 2) * (Nota - 1))
-                Changed(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
+                Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaMenosUmaOitava - Correction - CorrecçãoYPautaS)
             End If
 
             ' Any Y outside 0 to AlturaPautaMenosUmaOitava is set to -5.
-            If Changed(X) < 0 Or Changed(X) > AlturaPautaMenosUmaOitava Then Changed(X) = -5
+            If PosiçãoDaNotaNaPauta(X) < 0 Or PosiçãoDaNotaNaPauta(X) > AlturaPautaMenosUmaOitava Then PosiçãoDaNotaNaPauta(X) = -5
 
-            Piano(X) = CStr(Changed(X))
+            Piano(X) = CStr(PosiçãoDaNotaNaPauta(X))
             ' Column 0 is the row label, which is why both loops start at X = 1.
             Piano(0) = "Piano Superior-#Y"
         Next
 
-        ' Changed is shared with the upper loop. A column that matches no branch here keeps the
+        ' PosiçãoDaNotaNaPauta is shared with the upper loop. A column that matches no branch here keeps the
         ' upper staff's value, which is then only tested against the range check below.
         For X = 1 To ColCount - 1
-            Dim Correction2 As Short = CShort((CountCols / 2) * (Nota2 - 1))
+            Dim Correction2 As Short = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
 
-            Dim O2 = Mid(OrdemDasNotasComSustenidos(X), 4, 1)
-            If Mid(OrdemDasNotasComSustenidos(X), 1, 1) = "#" Then O2 = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
-            If Mid(OrdemDasNotasComSustenidos(X), 1, 3) = "SOL" Then O2 = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
-            If Mid(OrdemDasNotasComSustenidos(X), 1, 4) = "#SOL" Then O2 = Mid(OrdemDasNotasComSustenidos(X), 6, 1)
-            If IsNumeric(CInt(Val(O2))) Then
+            Dim DígitoDaOitava2 = Mid(OrdemDasNotasComSustenidos(X), 4, 1)
+            If Mid(OrdemDasNotasComSustenidos(X), 1, 1) = "#" Then DígitoDaOitava2 = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
+            If Mid(OrdemDasNotasComSustenidos(X), 1, 3) = "SOL" Then DígitoDaOitava2 = Mid(OrdemDasNotasComSustenidos(X), 5, 1)
+            If Mid(OrdemDasNotasComSustenidos(X), 1, 4) = "#SOL" Then DígitoDaOitava2 = Mid(OrdemDasNotasComSustenidos(X), 6, 1)
+            If IsNumeric(CInt(Val(DígitoDaOitava2))) Then
 
-                Oitava2 = CInt(Val(O2)) - 1
+                Oitava2 = CInt(Val(DígitoDaOitava2)) - 1
             End If
 
             If X = 1 + 12 * Oitava2 Or X = 2 + 12 * Oitava2 Then
                 Nota2 = CShort(1 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
 
             If X = 3 + 12 * Oitava2 Or X = 4 + 12 * Oitava2 Then
                 Nota2 = CShort(2 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
 
             If X = 5 + 12 * Oitava2 Then
                 Nota2 = CShort(3 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
             If X = 6 + 12 * Oitava2 Or X = 7 + 12 * Oitava2 Then
                 Nota2 = CShort(4 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
             If X = 8 + 12 * Oitava2 Or X = 9 + 12 * Oitava2 Then
                 Nota2 = CShort(5 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
             If X = 10 + 12 * Oitava2 Or X = 11 + 12 * Oitava2 Then
                 Nota2 = CShort(6 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
             If X = 12 + 12 * Oitava2 Then
                 Nota2 = CShort(7 + 7 * Oitava2)
-                Correction2 = CShort((CountCols / 2) * (Nota2 - 1))
-                Changed(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
+                Correction2 = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
+                PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior - Correction2 - CorrecçãoYPautaI)
             End If
 
-            ' The lower staff accepts Y only between CountRows and AlturaDaPauta. Anything else
+            ' The lower staff accepts Y only between TopoDaPautaInferior and AlturaDaPauta. Anything else
             ' becomes AlturaPautaInferior + 5, for example 310 for a 300 pixel staff.
-            If Changed(X) < CountRows Or Changed(X) > AlturaDaPauta Then Changed(X) = CShort(AlturaPautaInferior + 5)
+            If PosiçãoDaNotaNaPauta(X) < TopoDaPautaInferior Or PosiçãoDaNotaNaPauta(X) > AlturaDaPauta Then PosiçãoDaNotaNaPauta(X) = CShort(AlturaPautaInferior + 5)
 
-            PianoInf(X) = CStr(Changed(X))
+            PianoInf(X) = CStr(PosiçãoDaNotaNaPauta(X))
             PianoInf(0) = "Piano Inferior-#Y"
         Next
 

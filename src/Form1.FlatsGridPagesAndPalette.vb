@@ -28,14 +28,14 @@ Partial Public Class Form1
 
         Dim ValoreS(ColCount - 1), ValoreI(ColCount - 1) As String
         ' "/" divides as Double and the Integer assignment rounds. With AlturaDaPauta 300 this
-        ' gives 10, AltoAInfiriorAdeclarar 100, AltoPiano 200 - 20 = 180 and BaseNota3InAdeclarar
+        ' gives 10, TopoDaPautaInferior 100, AltoPiano 200 - 20 = 180 and AlturaPautaInferior
         ' 300 + 5 = 305.
-        Dim AltoASupriorAdeclararCOMOcteto As Integer = AlturaDaPauta / 30
-        Dim AltoAInfiriorAdeclarar As Integer = AlturaDaPauta / 3
-        Dim AltoPiano As Integer = ((2 * AlturaDaPauta / 3) - (2 * AltoASupriorAdeclararCOMOcteto))
-        Dim BaseNota3InAdeclarar As Integer = AlturaDaPauta + (1 * AltoASupriorAdeclararCOMOcteto \ 2)
+        Dim EspaçoEntreLinhas As Integer = AlturaDaPauta / 30
+        Dim TopoDaPautaInferior As Integer = AlturaDaPauta / 3
+        Dim AltoPiano As Integer = ((2 * AlturaDaPauta / 3) - (2 * EspaçoEntreLinhas))
+        Dim AlturaPautaInferior As Integer = AlturaDaPauta + (1 * EspaçoEntreLinhas \ 2)
 
-        Dim ArrayCoordYSup(ColCount - 1) As Int16
+        Dim PosiçãoDaNotaNaPauta(ColCount - 1) As Int16
 
         Dim sc, sy As Short, octetos As String, a, b As Integer
 
@@ -43,7 +43,7 @@ Partial Public Class Form1
 
             ' This uses the sc left by the previous column, 0 on the first pass. A matching branch
             ' recomputes PauseNos before any Y is taken from it.
-            Dim PauseNos As Int16 = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1) 'Estas BAURETAS equivalem ao também ao máximo que a pausa cria'
+            Dim PauseNos As Int16 = EspaçoEntreLinhas / 2 * (sc - 1) 'Estas BAURETAS equivalem ao também ao máximo que a pausa cria'
             ' The octave digit sits at position 4 by default, at 5 for names starting with "b" or
             ' "SOL", and at 6 for "bSOL". The bSOL test must stay after the "b" test so that it
             ' overrides it.
@@ -54,7 +54,7 @@ Partial Public Class Form1
 
             ' CInt always yields a number, so this test passes for any text. Val returns 0 for a
             ' missing or non-digit character, which makes a = -1; then no branch below matches and
-            ' ArrayCoordYSup(k) keeps 0.
+            ' PosiçãoDaNotaNaPauta(k) keeps 0.
             If IsNumeric(CInt(Val(octetos))) Then
                 a = Val(octetos) - 1
             End If 'IsNumeric'
@@ -70,12 +70,12 @@ Partial Public Class Form1
                 ' steps: 1, 2-3, 4-5, 6, 7-8, 9-10, 11-12. Both columns of a pair get the same Y.
                 ' sc = step + 7a counts steps from the lowest one.
                 sc = 1 + (7 * a)
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
                 ' With AlturaDaPauta 300 the step is 10 and the half step 5, so AltoPiano is 180.
                 ' k=1 gives 180 - CorrecçãoYPautaS. k=14 with digit 2 gives sc 9, PauseNos 40 and
                 ' Y 140 - CorrecçãoYPautaS. A column only gets a Y when its octave digit agrees
                 ' with its group of twelve.
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
                 'NOKIA'DOB000'Pauta Central,DOCentr1,DOC2,DOC3,FAC4,BbC5,SIbC,DOAlt,FAAlt,SibAlt,FAAlt2'
                 'NOKIA bSOL000'Grave,DOB000'Pauta Central,DOCentr1,DOC2,DOC3,FAC4,BbC5,SIbC,DOAlt,FAAlt,SibAlt,FAAlt2'
                 ' NOKIA bSOL0,DOB0, Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
@@ -87,9 +87,9 @@ Partial Public Class Form1
                 ' With an odd step such as 11, the half step is 5.5, and storing into Int16 rounds
                 ' to even. So sc 2 gives 6 and sc 4 gives 16, and the spacing is not perfectly
                 ' even.
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
 
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
                 'NOKIA'DO0,Re0,N-Mi0,FA0,G-SOL0,Si0,1-DO1,Re1,N-Mi1,FA1,SOL1,Si1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA bSOL0,DOB0, DOC1,Re1,N-Mi1,FA1,G-SOL1,Si1,DOC2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
             End If 'CondiçãoK=2 ou K=3 um oito octeto 
@@ -97,9 +97,9 @@ Partial Public Class Form1
             '------------------------------------MI3,FA3-------------------------------------------------------
             If k = 4 + (12 * a) Or k = 5 + (12 * a) Then
                 sc = 3 + (7 * a)
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
 
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
                 'NOKIA 'DOBmOb0 ,Do1,Re1,N-Mi1,FA1,M-FA1,G-SOL1,G-SOL1,SI1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA bSOL0,DOB0, DOC1,Re1,N-Mi1,FA1,G-SOL1,Si1,DOC2,Re2,No-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
             End If 'Condição k =4 ou k=5  um oito octeto 
@@ -108,9 +108,9 @@ Partial Public Class Form1
 
             If k = 6 + (12 * a) Then
                 sc = 4 + (7 * a)
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
 
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
 
                 'NOKIA'DO1,Re1,N-Mi1,dB-FA1,M-FA1,G-SOL1,Si1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,Go-SOL6' 
                 ' bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
@@ -120,9 +120,9 @@ Partial Public Class Form1
 
             If k = 7 + (12 * a) Or k = 8 + (12 * a) Then
                 sc = 5 + (7 * a)
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
 
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
                 'NOKIA 'bDOB2,Dob2,Do1,Re1,N-Mi1,FA1,M-FA1,G-SOL1,m-SOL1,Si1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 ' bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
             End If 'Caso k=7 ou k= 8 da   5 oito oitava' 
@@ -130,9 +130,9 @@ Partial Public Class Form1
             '------------------------DOA6,N-Re6,M-mi6------------------------------------------------' SIb6,DOA6
             If k = 9 + (12 * a) Or k = 10 + (12 * a) Then
                 sc = 6 + (7 * a)
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
 
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
                 'NOKIA 'bDOB3,Dob3,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA NOKIA bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
             End If 'Condição k=9 ou k=10  da sexta oitava' 
@@ -140,20 +140,20 @@ Partial Public Class Form1
             '-----------------------SOL6 para  Re7--------------------------------------------------------------
             If k = 11 + (12 * a) Or k = 12 + (12 * a) Then
                 sc = 7 + (7 * a)
-                PauseNos = AltoASupriorAdeclararCOMOcteto / 2 * (sc - 1)
+                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
 
-                ArrayCoordYSup(k) = AltoPiano - PauseNos - CorrecçãoYPautaS 'SOL6       '
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS 'SOL6       '
                 'NOKIA 'bDOB4,Re7,SOL6'
                 ' bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
 
             End If 'Condição k =11 ou k=12 da última oitava   '
 
             ' -5 marks a column whose Y fell outside 0 to AltoPiano.
-            If ArrayCoordYSup(k) < 0 Or ArrayCoordYSup(k) > AltoPiano Then ' Alto piano corresponde á altura total da divisão 
-                ArrayCoordYSup(k) = -5
+            If PosiçãoDaNotaNaPauta(k) < 0 Or PosiçãoDaNotaNaPauta(k) > AltoPiano Then ' Alto piano corresponde á altura total da divisão 
+                PosiçãoDaNotaNaPauta(k) = -5
             End If
 
-            ValoreS(k) = ArrayCoordYSup(k)
+            ValoreS(k) = PosiçãoDaNotaNaPauta(k)
             ValoreS(0) = "Piano Superior-bY"
         Next k 'fecha  ciclo sub AdicionandoLinhasMemóriaPauta
 
@@ -162,7 +162,7 @@ Partial Public Class Form1
 
         For y = 1 To (ColCount - 1)
             '----------------------INICIO DE DESLOCAÇÃO---------------------------------------------
-            Dim PauseNotaY As Int16 = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
+            Dim PauseNotaY As Int16 = EspaçoEntreLinhas / 2 * (sy - 1)
             'NOTAS: 'dB-SOL000'Grave,DO000'Pauta Central,DOCentr1,DO2,DOC3,FAC4,bSOLC5,bSIC,bDOC6,bFAC,bSIbC,dbSOLC'
 
             octetos = Mid(OrdemDasNotasComBemóis(y), 4, 1)
@@ -176,7 +176,7 @@ Partial Public Class Form1
             'Substituição do valor da variável NS pelo valor das notas ,sendo este dado por Val(NS),equivale a 1 +(12* a)
 
             If IsNumeric(CInt(Val(octetos))) Then
-                ' b becomes -1 the same way. If no branch matches, ArrayCoordYSup(y) still holds
+                ' b becomes -1 the same way. If no branch matches, PosiçãoDaNotaNaPauta(y) still holds
                 ' the upper-staff value of that column, and only the range check below can change
                 ' it.
                 b = Val(octetos) - 1
@@ -199,16 +199,16 @@ Partial Public Class Form1
             ' -------------
 
             If y = 1 + (12 * b) Then
-                ' The lower staff reuses ArrayCoordYSup. The upper values are already copied into
+                ' The lower staff reuses PosiçãoDaNotaNaPauta. The upper values are already copied into
                 ' ValoreS, so overwriting them loses nothing this sub still
                 ' reads. The step mapping is the same as above, counted up from
-                ' BaseNota3InAdeclarar.
+                ' AlturaPautaInferior.
                 sy = 1 + (7 * b)
-                PauseNotaY = (AltoASupriorAdeclararCOMOcteto / 2) * (sy - 1)
+                PauseNotaY = (EspaçoEntreLinhas / 2) * (sy - 1)
 
                 ' With AlturaDaPauta 300 and CorrecçãoYPautaI 0, y=1 gives 305. That is above
                 ' AlturaDaPauta, so the range check below turns it into 310.
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI 'ATENÇÃO ESTAMOS NA PAUTA APARA INFERIOR'
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI 'ATENÇÃO ESTAMOS NA PAUTA APARA INFERIOR'
 
                 'NOKIA do dbSOL0 0---250,Do1---220  
                 'NOKIA_COM OBEMOL dbSOL0 0---250,b-DO1---220 , 
@@ -222,9 +222,9 @@ Partial Public Class Form1
 
             If y = 2 + (12 * b) Or y = 3 + (12 * b) Then
                 sy = 2 + (7 * b)
-                PauseNotaY = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
+                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
 
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
                 'NOKIA NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -236,8 +236,8 @@ Partial Public Class Form1
 
             If y = 4 + (12 * b) Or y = 5 + (12 * b) Then
                 sy = 3 + (7 * b)
-                PauseNotaY = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI
+                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
                 'NOKIA nokia  NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'Fim O bemol Ultimo 
             End If 'Condição k =4 ou k-5  um oito octeto 
 
@@ -247,9 +247,9 @@ Partial Public Class Form1
 
             If y = 6 + (12 * b) Then
                 sy = 4 + (7 * b)
-                PauseNotaY = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
+                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
 
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
                 ' NOKIA NOKIA_COM OBEMOL  dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
             End If 'condição k=6 do sistema de bemóis um oito octeto 
@@ -258,9 +258,9 @@ Partial Public Class Form1
             ' -------------
             If y = 7 + (12 * b) Or y = 8 + (12 * b) Then
                 sy = 5 + (7 * b)
-                PauseNotaY = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
+                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
 
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
                 'NOKIA NOKIA  dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -271,9 +271,9 @@ Partial Public Class Form1
             ' -------------
             If y = 9 + (12 * b) Or y = 10 + (12 * b) Then
                 sy = 6 + (7 * b)
-                PauseNotaY = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
+                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
 
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
                 ' NokIA NOKIA_COM OBEMOL  dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -285,9 +285,9 @@ Partial Public Class Form1
             ' -------------
             If y = 11 + (12 * b) Or y = 12 + (12 * b) Then
                 sy = 7 + (7 * b)
-                PauseNotaY = AltoASupriorAdeclararCOMOcteto / 2 * (sy - 1)
+                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
 
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
 
                 'NOKIA_COM OBEMOL   dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -300,13 +300,13 @@ Partial Public Class Form1
 
             'If = Principio da Verificação  se correcta a altura se está entre os extremos deste Piano I 
 
-            If ArrayCoordYSup(y) < AltoAInfiriorAdeclarar Or ArrayCoordYSup(y) > AlturaDaPauta Then ' Alto piano corresponde á altura total da divisão 
-                ' Values outside AlturaDaPauta/3 to AlturaDaPauta become BaseNota3InAdeclarar + 5,
+            If PosiçãoDaNotaNaPauta(y) < TopoDaPautaInferior Or PosiçãoDaNotaNaPauta(y) > AlturaDaPauta Then ' Alto piano corresponde á altura total da divisão 
+                ' Values outside AlturaDaPauta/3 to AlturaDaPauta become AlturaPautaInferior + 5,
                 ' which is 310 when AlturaDaPauta is 300.
-                ArrayCoordYSup(y) = BaseNota3InAdeclarar + 5
+                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior + 5
             End If 'If Fim da Verificação
 
-            ValoreI(y) = ArrayCoordYSup(y)
+            ValoreI(y) = PosiçãoDaNotaNaPauta(y)
 
         Next y '   Fecha o ciclo   For '
 
