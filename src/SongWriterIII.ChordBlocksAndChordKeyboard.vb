@@ -9,15 +9,6 @@ Partial Public Class SongWriterIII
         'Prepara as coordenadas em X , Y respectivas
         On Error GoTo er
 
-        ' The division is floating point and the Integer assignment rounds half to even: X = 100
-        ' gives 3, X = 110 gives 4 (3.5) and X = 130 gives 4 (4.5).
-        Dim MemDiv20 As Integer = (CoordenadaXInf - 40) / 20
-
-        Dim EspaçoEntreMemórias As Integer = EspassamentoEntreNotas * MemMáxima
-        Dim MemCiclosX As Integer = Int(CoordenadaXInf / EspaçoEntreMemórias)
-        Dim ResultCicloX As Integer = CoordenadaXInf - EspaçoEntreMemórias * MemCiclosX
-
-
         ' Column 0 and negative indices are rejected. The method returns False and nothing is
         ' drawn.
         If Quaternário1 > 0 And Quaternário2 > 0 And Quaternário3 > 0 And Quaternário4 > 0 Then
@@ -26,12 +17,6 @@ Partial Public Class SongWriterIII
                                           MemóriaPauta.Rows(2).Cells(Quaternário2).Value,
                                           MemóriaPauta.Rows(2).Cells(Quaternário3).Value,
                                           MemóriaPauta.Rows(2).Cells(Quaternário4).Value}
-
-
-            Dim SustenidoEGD() As Integer = {MemóriaPauta.Rows(5).Cells(Quaternário1).Value,
-                                            MemóriaPauta.Rows(5).Cells(Quaternário2).Value,
-                                            MemóriaPauta.Rows(5).Cells(Quaternário3).Value,
-                                            MemóriaPauta.Rows(5).Cells(Quaternário4).Value}
 
 
             Dim Nome() As String = {MemóriaPauta.Columns(Quaternário1).Name,
@@ -115,7 +100,6 @@ er:
         'Tamanho oficial do icon 32 X 24  Alterar este tamanho , das figuras coloadas na pauta
 
         Dim AlturaDoIconSemiBreve As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim LarguraDoIconSemiBreve As Integer = My.Resources._001nCSSemiBreve.Width
         Dim AlturaDoIconSus As Integer = My.Resources._000wSSSus.Height
 
         ' The Y value marks the centre of the note. Subtracting half the icon height puts the top
@@ -141,21 +125,15 @@ er:
         Dim mySizeSus As New Size(20, 20)
         Dim myImageRect As New Rectangle(LocCHords0, mySize)
         Dim myRectSus As New Rectangle(LocCHordsSus0, mySizeSus)
-        Dim myDrawingPoint0 As Point = myImageRect.Location
 
         Dim myImageRect1 As New Rectangle(LocCHords1, mySize)
         Dim myRectSus1 As New Rectangle(LocCHordsSus1, mySizeSus)
-        Dim myDrawingPoint1 As Point = myImageRect1.Location
 
         Dim myImageRect2 As New Rectangle(LocCHords2, mySize)
         Dim myRectSus2 As New Rectangle(LocCHordsSus2, mySizeSus)
-        Dim myDrawingPoint2 As Point = myImageRect2.Location
 
         ' e a Ultima memória do tempo anterior
         Dim MemDiv20 As Integer = (CoordenadaXInf - 40) / 20
-        Dim EspaçoEntreMemórias As Integer = EspassamentoEntreNotas * MemMáxima
-        Dim MemCiclosX As Integer = Int(CoordenadaXInf / EspaçoEntreMemórias)
-        Dim ResultCicloX As Integer = CoordenadaXInf - EspaçoEntreMemórias * MemCiclosX
         Dim BitmapExistente As New Bitmap(PautaPictureBox.BackgroundImage)
         Using gr As Graphics = Graphics.FromImage(BitmapExistente)
             With gr
@@ -278,7 +256,6 @@ er:
         'Tamanho oficial do icon 32 X 24  Alterar este tamanho , das figuras coloadas na pauta
 
         Dim AlturaDoIconSemiBreve As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim LarguraDoIconSemiBreve As Integer = My.Resources._001nCSSemiBreve.Width
         Dim AlturaDoIconSus As Integer = My.Resources._000wSSSus.Height
 
         Dim LocCHords0 As New System.Drawing.Point(CoordenadaXInf + EspassamentoEntreNotas,
@@ -304,26 +281,19 @@ er:
         Dim mySizeSus As New Size(20, 20)
         Dim myImageRect As New Rectangle(LocCHords0, mySize)
         Dim myRectSus As New Rectangle(LocCHordsSus0, mySizeSus)
-        Dim myDrawingPoint0 As Point = myImageRect.Location
 
         Dim myImageRect1 As New Rectangle(LocCHords1, mySize)
         Dim myRectSus1 As New Rectangle(LocCHordsSus1, mySizeSus)
-        Dim myDrawingPoint1 As Point = myImageRect1.Location
 
         Dim myImageRect2 As New Rectangle(LocCHords2, mySize)
         Dim myRectSus2 As New Rectangle(LocCHordsSus2, mySizeSus)
-        Dim myDrawingPoint2 As Point = myImageRect2.Location
 
 
         Dim myImageRect3 As New Rectangle(LocCHords3, mySize)
         Dim myRectSus3 As New Rectangle(LocCHordsSus3, mySizeSus)
-        Dim myDrawingPoint3 As Point = myImageRect3.Location
 
         ' e a Ultima memória do tempo anterior
         Dim MemDiv20 As Integer = (CoordenadaXInf - 40) / 20
-        Dim EspaçoEntreMemórias As Integer = EspassamentoEntreNotas * MemMáxima
-        Dim MemCiclosX As Integer = Int(CoordenadaXInf / EspaçoEntreMemórias)
-        Dim ResultCicloX As Integer = CoordenadaXInf - EspaçoEntreMemórias * MemCiclosX
         Dim BitmapExistente As New Bitmap(PautaPictureBox.BackgroundImage)
         Using gr As Graphics = Graphics.FromImage(BitmapExistente)
             With gr

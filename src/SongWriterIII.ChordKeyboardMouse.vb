@@ -452,7 +452,7 @@ Partial Public Class SongWriterIII
         ' Form client coordinates are used, so the range checks below are in form pixels.
         ' Comparing them with the label's Left assumes the labels' parent sits at the form's
         ' origin.
-        Dim ptMouse As New Point(Me.PointToClient(Cursor.Position).X, Me.PointToClient(Cursor.Position).Y)
+        Dim ptMouse As Point = Me.PointToClient(Cursor.Position)
         Dim xMouse As Integer
         Dim yMouse As Integer
 

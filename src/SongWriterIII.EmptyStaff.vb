@@ -13,18 +13,15 @@ Partial Public Class SongWriterIII
 
         On Error GoTo DesignaçãoDaNotaPianoInf_exit:
 
-        Dim Nt As Integer = PautaNoteSup
         Dim varColumn As Integer
-        Dim varNota As String = Nothing
 
         If Acidentes = "Sustenidos" Then
             'Designação da linha das Notas
             For Each cell As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 varColumn = cell.ColumnIndex
-                If varColumn = Nt Then
+                If varColumn = PautaNoteSup Then
                     ' Sharp names come from the column header.
-                    varNota = MemóriaPauta.Columns(varColumn).Name.ToString
-                    NotaChords = varNota
+                    NotaChords = MemóriaPauta.Columns(varColumn).Name.ToString
                     Return True
                 End If
 
@@ -36,10 +33,9 @@ Partial Public Class SongWriterIII
 
             For Each cell As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 varColumn = cell.ColumnIndex
-                If varColumn = Nt Then
+                If varColumn = PautaNoteSup Then
                     ' Flat names come from the cell text in row 3 of the same column.
-                    varNota = (MemóriaPauta.Rows(3).Cells(varColumn).Value.ToString)
-                    NotaChords = varNota
+                    NotaChords = MemóriaPauta.Rows(3).Cells(varColumn).Value.ToString
                     Return True
                 End If
 
@@ -133,13 +129,10 @@ DesignaçãoDaNotaPianoInfChords_exit:
                     ' fall past y = 320. Anything beyond the bitmap edge is clipped.
                     Dim largura As Integer = PautaPictureBox.Height / 6 / 5
                     Dim largura5 As Integer = PautaPictureBox.Height / 6 / 5
-                    Dim largurapauta As Integer = PautaPictureBox.Height / 6
-                    Dim meiaalturapicturebox As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim InicioColuna As Integer
                     Dim FinalColuna As Integer
                     Dim inicioxPauta As Integer
                     Dim finalxPauta As Integer
-                    Dim notas(100) As Decimal
                     Dim coord(30) As Integer
 
                     For i = 1 To 30
@@ -281,13 +274,10 @@ DesignaçãoDaNotaPianoInfChords_exit:
                 Try
                     Dim largura As Integer = PautaPictureBox.Height / 6 / 5
                     Dim largura5 As Integer = PautaPictureBox.Height / 6 / 5
-                    Dim largurapauta As Integer = PautaPictureBox.Height / 6
-                    Dim meiaalturapicturebox As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim InicioColuna As Integer
                     Dim FinalColuna As Integer
                     Dim inicioxPauta As Integer
                     Dim finalxPauta As Integer
-                    Dim notas(100) As Decimal
                     Dim coord(30) As Integer
 
 
@@ -412,13 +402,10 @@ DesignaçãoDaNotaPianoInfChords_exit:
                 Try
                     Dim largura As Integer = PautaPictureBox.Height / 6 / 5
                     Dim largura5 As Integer = PautaPictureBox.Height / 6 / 5
-                    Dim largurapauta As Integer = PautaPictureBox.Height / 6
-                    Dim meiaalturapicturebox As Integer = 2.5 * PautaPictureBox.Height / 6
                     Dim InicioColuna As Integer
                     Dim FinalColuna As Integer
                     Dim inicioxPauta As Integer
                     Dim finalxPauta As Integer
-                    Dim notas(100) As Decimal
                     Dim coord(30) As Integer
 
 

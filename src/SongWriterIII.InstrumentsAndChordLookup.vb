@@ -233,7 +233,6 @@ Partial Class SongWriterIII
 
                     ' The program number is the three-digit prefix, for example "024 Acoustic
                     ' guitar (nylon)" gives Val("024") = 24.
-                    Instrument1InMemory = Val(Mid(SoloComboBoxInstruments.Text.ToString, 1, 3))
                     StrSoloInstrument = SoloComboBoxInstruments.Text
                     Instrument1InMemory = CInt(Val(Mid(StrSoloInstrument, 1, 3)))
                     Call ChangeInstrument(Instrument1InMemory)
@@ -349,7 +348,6 @@ Partial Class SongWriterIII
 
                 If ChordsComboBoxInstruments.Text = ChordsComboBoxInstruments.Items.Item(i).ToString Then
 
-                    Instrument2InMemory = Val(Mid(ChordsComboBoxInstruments.Text.ToString, 1, 3))
                     StrInstrument = ChordsComboBoxInstruments.Text
                     Instrument2InMemory = CInt(Val(Mid(StrInstrument, 1, 3)))
                     ' The chord number goes to ChangeInstrumentChords, keeping the solo voice
@@ -379,20 +377,6 @@ Partial Class SongWriterIII
         ' Any runtime error, such as a bad cell or an out-of-range column, jumps to Erro and shows
         ' a message instead of propagating.
         On Error GoTo Erro
-        Dim PosiçãoEspécieX As Integer
-        Dim CoordenadaX2 As Integer
-        Dim Num26Grupos As Integer
-        Dim CoordenadaXNota As Integer
-
-        PosiçãoEspécieX = (CoordenadaXInf - 40) / 20
-        ' Width of one full group, for example spacing 20 times memory 26 gives 520.
-        CoordenadaX2 = EspassamentoEntreNotas * MemMáxima
-        ' With x 1100 and a 520 group, Int(2.11) gives 2 whole groups. If either factor is 0 the
-        ' division yields infinity or NaN, and converting that to Integer raises an overflow
-        ' handled at Erro.
-        Num26Grupos = Int(CoordenadaXInf / CoordenadaX2)
-        ' Remainder inside the current group: 1100 - 520 * 2 = 60.
-        CoordenadaXNota = CoordenadaXInf - CoordenadaX2 * Num26Grupos
 
         ' Column 0 and negative indexes are never used; if any of the three is 0 or less, nothing
         ' is placed.
@@ -403,10 +387,6 @@ Partial Class SongWriterIII
             Dim OutraNotaTernário1 As Integer = MemóriaPauta.Rows(2).Cells(Ternário1).Value
             Dim OutraNotaTernário2 As Integer = MemóriaPauta.Rows(2).Cells(Ternário2).Value
             Dim OutraNotaTernário3 As Integer = MemóriaPauta.Rows(2).Cells(Ternário3).Value
-
-            Dim BeMoleTernário1 As Integer = MemóriaPauta.Rows(5).Cells(Ternário1).Value
-            Dim BeMoleTernário2 As Integer = MemóriaPauta.Rows(5).Cells(Ternário2).Value
-            Dim BeMoleTernário3 As Integer = MemóriaPauta.Rows(5).Cells(Ternário3).Value
 
             Dim SustenidoTernário1 As String = MemóriaPauta.Columns(Ternário1).Name
             Dim SustenidoTernário2 As String = MemóriaPauta.Columns(Ternário2).Name

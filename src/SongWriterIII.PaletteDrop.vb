@@ -159,7 +159,6 @@ Partial Public Class SongWriterIII
         If Not e.Data.GetDataPresent(GetType(Bitmap)) Then
             e.Effect = DragDropEffects.None
         ElseIf e.Effect = DragDropEffects.Move Then
-            Dim point1 As Point = PautaPictureBox.PointToClient(New Point(e.X - 5, e.Y - 16))
             Dim point2 As Point = PautaPictureBox.PointToClient(New Point(e.X + 20, e.Y))
             Dim point3 As Point = PautaPictureBox.PointToClient(New Point(e.X + 20, e.Y - 6)) '##posição+ alta
             ' Only Y matters for the pitch; the X offset of point2 does not change it.
@@ -336,13 +335,12 @@ ErrorHandler:
 
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         'OBTEM A COORDENADA  do DRAG DROP (Y)
-        Dim CoordenadaIRL As Integer = NewPoint.Y
         ' The sign of Desvio does not change the rounding: a remainder above 2 rounds Y up to the
         ' next multiple of 5 and anything else rounds it down. For example, 123 becomes 125 and
         ' 122 becomes 120. A Desvio of zero leaves Y unrounded.
         Dim Resto As Integer = NewPoint.Y Mod 5
 
-        Dim Desvio As Integer = CoordenadaIRL - Me.ColocaçãoGuiadaDaNota
+        Dim Desvio As Integer = NewPoint.Y - Me.ColocaçãoGuiadaDaNota
         If Desvio > 0 And Resto > 2 Then
             NewPoint.Y = NewPoint.Y + (5 - Resto)
         ElseIf Desvio > 0 And Resto <= 2 Then
@@ -533,9 +531,7 @@ ErrorHandler:
     Public Function DesignaçãoDaNotaPianoSup(ByVal PautaNoteSup As Byte) As Boolean
 
         On Error GoTo ErrorHandler  ' Em caso improvável de o click nao estar cabimbado numa coluna existente
-        Dim PianoNote As Byte = CInt(PautaNoteSup)
         Dim PianoColIndex As Integer
-        Dim PautaNote As String = Nothing
 
 
         If Acidentes = "Sustenidos" Then
@@ -543,9 +539,8 @@ ErrorHandler:
 
                 PianoColIndex = MyDgvCell.ColumnIndex
 
-                If PianoColIndex = PianoNote Then
-                    PautaNote = MemóriaPauta.Columns(PianoColIndex).Name.ToString
-                    Me.NotaSolo = PautaNote
+                If PianoColIndex = PautaNoteSup Then
+                    Me.NotaSolo = MemóriaPauta.Columns(PianoColIndex).Name.ToString
                     Return True
                 End If
             Next MyDgvCell
@@ -556,9 +551,8 @@ ErrorHandler:
             For Each MyDgvCell As DataGridViewCell In Me.MemóriaPauta.Rows(0).Cells
                 PianoColIndex = MyDgvCell.ColumnIndex
 
-                If PianoColIndex = PianoNote Then
-                    PautaNote = MemóriaPauta.Rows(3).Cells(PianoColIndex).Value.ToString  'LINHA 3 Bemois Default
-                    Me.NotaSolo = PautaNote
+                If PianoColIndex = PautaNoteSup Then
+                    Me.NotaSolo = MemóriaPauta.Rows(3).Cells(PianoColIndex).Value.ToString  'LINHA 3 Bemois Default
                     Return True
                 End If
             Next MyDgvCell

@@ -406,11 +406,9 @@ Partial Public Class SongWriterIII
     Private Sub lblMuscKey_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
 
         Dim Indice As Integer = Array.IndexOf(lblMuscKey, sender)
-        Dim position As Point
         ' Labels are direct children of the form, so form client coordinates compare directly with
         ' lblMuscKey(Indice).Left.
-        position.X = PointToClient(Cursor.Position).X
-        position.Y = PointToClient(Cursor.Position).Y
+        Dim position As Point = PointToClient(Cursor.Position)
         Dim CoordenadaX As Integer = position.X
         Dim CoordenadaY As Integer = position.Y
 

@@ -44,7 +44,7 @@ Partial Public Class SongWriterIII
             ' In VB a Dim inside a loop body without an initializer keeps its value between
             ' iterations. If no digit is found, j keeps the octave of the previous column.
             Dim n$
-            Dim NrOitava, j As Integer
+            Dim j As Integer
             PosiçãoDaNotaNaPautaFX = (((AlturaDoCompasso) / 2) * (PosiçãoDaNotaNaPautaLX - 1))
             ' The octave digit is read by character position: the 4th character, or the 5th when
             ' the name starts with "#" or "SOL", or the 6th when it starts with "#SOL". Names laid
@@ -59,7 +59,7 @@ Partial Public Class SongWriterIII
             If (Mid$(Me.OrdemDasNotasComSustenidos(i), 1, 4) = "#SOL") Then
                 n$ = Mid$(Me.OrdemDasNotasComSustenidos(i), 6, 1)
             End If
-            If IsNumeric(n$) Then NrOitava = Val(n$) : j = NrOitava - 1
+            If IsNumeric(n$) Then j = Val(n$) - 1
             ' Each octave j covers columns 1+12j to 12+12j. A natural and the sharp after it share
             ' one staff step, so 12 columns fall onto 7 steps: 1-2, 3-4, 5, 6-7, 8-9, 10-11, 12.
             If (i = 1 + 12 * j) Or (i = 2 + 12 * j) Then
@@ -115,7 +115,7 @@ Partial Public Class SongWriterIII
         ' that matches no branch keeps its upper-staff value until the range check below.
         For i = 1 To (ColCount - 1)
             Dim n$
-            Dim NrOitava, j As Integer
+            Dim j As Integer
             PosiçãoDaNotaNaPautaFX = ((AlturaDoCompasso) / 2) * (PosiçãoDaNotaNaPautaLX - 1)
             n$ = Mid$(Me.OrdemDasNotasComSustenidos(i), 4, 1)
             If (Mid$(Me.OrdemDasNotasComSustenidos(i), 1, 1) = "#") Then
@@ -127,7 +127,7 @@ Partial Public Class SongWriterIII
             If (Mid$(Me.OrdemDasNotasComSustenidos(i), 1, 4) = "#SOL") Then
                 n$ = Mid$(Me.OrdemDasNotasComSustenidos(i), 6, 1)
             End If
-            If IsNumeric(n$) Then NrOitava = Val(n$) : j = NrOitava - 1
+            If IsNumeric(n$) Then j = Val(n$) - 1
             If (i = 1 + 12 * j) Or (i = 2 + 12 * j) Then
                 PosiçãoDaNotaNaPautaLX = 1 + 7 * j
                 PosiçãoDaNotaNaPautaFX = (((AlturaDoCompasso) / 2) * (PosiçãoDaNotaNaPautaLX - 1))
@@ -242,7 +242,7 @@ Erro_Detectado:
         '-------------------------------Cálculos para amarzenar na memória-----------------------------------------------------
         For i = 1 To (ColCount - 1)
             Dim n$
-            Dim NrOitava, j As Integer
+            Dim j As Integer
             PosiçãoDaNotaNaPautaFX = (((AlturaDoCompasso) / 2) * (PosiçãoDaNotaNaPautaLX - 1))
             ' Octave digit read as in the sharp version, with "b" in place of "#".
             n$ = Mid$(Me.OrdemDasNotasComBemóis(i), 4, 1)
@@ -255,7 +255,7 @@ Erro_Detectado:
             If (Mid$(Me.OrdemDasNotasComBemóis(i), 1, 4) = "bSOL") Then
                 n$ = Mid$(Me.OrdemDasNotasComBemóis(i), 6, 1)
             End If
-            If IsNumeric(n$) Then NrOitava = Val(n$) : j = NrOitava - 1
+            If IsNumeric(n$) Then j = Val(n$) - 1
             ' With flats, each flat shares the step of the natural above it: columns 1, 2-3, 4-5,
             ' 6, 7-8, 9-10, 11-12.
             If (i = 1 + 12 * j) Then
@@ -302,7 +302,7 @@ Erro_Detectado:
         ' PosiçãoDaNotaNaPauta still holds the upper-staff values here, as in the sharp version.
         For i = 1 To (ColCount - 1)
             Dim n$
-            Dim NrOitava, j As Integer
+            Dim j As Integer
             PosiçãoDaNotaNaPautaFX = ((AlturaDoCompasso) / 2) * (PosiçãoDaNotaNaPautaLX - 1)
             n$ = Mid$(Me.OrdemDasNotasComBemóis(i), 4, 1)
             If (Mid$(Me.OrdemDasNotasComBemóis(i), 1, 1) = "b") Then
@@ -314,7 +314,7 @@ Erro_Detectado:
             If (Mid$(Me.OrdemDasNotasComBemóis(i), 1, 4) = "bSOL") Then
                 n$ = Mid$(Me.OrdemDasNotasComBemóis(i), 6, 1)
             End If
-            If IsNumeric(n$) Then NrOitava = Val(n$) : j = NrOitava - 1
+            If IsNumeric(n$) Then j = Val(n$) - 1
             If (i = 1 + 12 * j) Then
                 PosiçãoDaNotaNaPautaLX = 1 + 7 * j
                 PosiçãoDaNotaNaPautaFX = (((AlturaDoCompasso) / 2) * (PosiçãoDaNotaNaPautaLX - 1))

@@ -9,10 +9,6 @@ Partial Public Class SongWriterIII
 
     Sub CriarPautaSuperiorBitmap(Sender As Object, e As System.EventArgs)
 
-        Dim RectPauta As Rectangle = New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height)
-        Dim RectPautaSuperior As Rectangle = New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y, PautaPictureBox.Width, PautaPictureBox.Height / 2)
-        Dim RectPautaInferior As Rectangle = New Rectangle(PautaPictureBox.Location.X, PautaPictureBox.Location.Y + PautaPictureBox.Height / 2, PautaPictureBox.Width, PautaPictureBox.Height / 2)
-
         Dim BitmapReduzidoAoTamanhoDaPauta As Bitmap = New Bitmap(PautaPictureBox.BackgroundImage, ComprimentoDaPauta, AlturaDaPauta / 2)
         Dim PictureBmpG As Bitmap = New Bitmap(ComprimentoDaPauta, AlturaDaPauta, Imaging.PixelFormat.Format32bppArgb)
 
@@ -28,15 +24,10 @@ Partial Public Class SongWriterIII
                 Dim EspassamentoPautaCoordX As Integer = PautaPictureBox.Height / 6 / 5
                 Dim EspassamentoPautaCoordY As Integer = PautaPictureBox.Height / 6 / 5
 
-                Dim DiferenciaçãoitPauta As Integer = PautaPictureBox.Height / 6
-                Dim DiferenciaçãoiPauta As Integer = 2.5 * PautaPictureBox.Height / 6
-
                 Dim XInicioPauta As Integer
                 Dim XFimPauta As Integer
                 Dim y As Integer
-                Dim YInicioPauta As Integer
                 Dim YFimPauta As Integer
-                Dim MapaPautaY As Decimal(,) = New Decimal(100, 2) {}
                 Dim MapaPautaX As Integer(,) = New Integer(30, 1) {}
 
                 'Desenho das Linhas Da Pauta Inferir+Superior+Canonica
@@ -51,7 +42,6 @@ Partial Public Class SongWriterIII
 
                     If i <= 5 Then
                         y = i * EspassamentoPautaCoordX
-                        YInicioPauta = y
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
@@ -60,7 +50,6 @@ Partial Public Class SongWriterIII
 
                     ElseIf i > 5 And i <= 10 Then
                         y = i * EspassamentoPautaCoordX
-                        YInicioPauta = y
                         YFimPauta = y
 
                         .DrawLine(Pens.Black, XInicioPauta, y, XFimPauta, YFimPauta)
@@ -69,7 +58,6 @@ Partial Public Class SongWriterIII
 
                     ElseIf i > 10 And i <= 15 Then
                         y = i * EspassamentoPautaCoordX
-                        YInicioPauta = y
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
@@ -79,7 +67,6 @@ Partial Public Class SongWriterIII
                         'Pauta Inferior'
                     ElseIf i > 15 And i <= 20 Then
                         y = i * EspassamentoPautaCoordY
-                        YInicioPauta = y
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
@@ -88,7 +75,6 @@ Partial Public Class SongWriterIII
 
                     ElseIf i > 20 And i <= 25 Then
                         y = i * EspassamentoPautaCoordY
-                        YInicioPauta = y
                         YFimPauta = y
 
                         .DrawLine(Pens.Black, XInicioPauta, y, XFimPauta, YFimPauta)
@@ -96,7 +82,6 @@ Partial Public Class SongWriterIII
                         MapaPautaX(i, 1) = y
                     ElseIf i > 25 And i <= 30 Then
                         y = i * EspassamentoPautaCoordY
-                        YInicioPauta = y
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
@@ -404,7 +389,6 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
     Sub ColocaçãoEmPautaWithPictureBoxPSup(CoordenadaXSup As Integer, CoordenadaY1 As Integer, AcidSustenido As Boolean, AcidBemol As Boolean)
 
         Dim AlturaNotaberm As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim ComprimentoNotaberm As Integer = My.Resources._001nCSSemiBreve.Width
         Dim AlturaNotaSus As Integer = My.Resources._000wSSSus.Height
 
         'Definição dos pontos e das dimensões da Nota Semibreve
@@ -418,16 +402,10 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
         Dim RectCoordenadaXY As Rectangle = New Rectangle(PontoPosiçãoSemibreve, TamanhoNota)
 
         Dim RectSus As Rectangle = New Rectangle(PontoPosiçãoSus, TamanhoNotaSus)
-        Dim PontoSus As Point = RectCoordenadaXY.Location
 
         ' This is the snapshot slot. VB rounds to even when converting to Integer: X = 20 gives -1
         ' and X = 50 gives 0, so neither is stored. X = 60 gives slot 1.
         Dim ItSup As Integer = (CoordenadaXSup - 40) / 20 ' O X já é um ponto de origem
-        ' If EspassamentoEntreNotas * MemMáxima is zero, the Double division below gives Infinity
-        ' or NaN, and the conversion to Integer throws outside the Try.
-        Dim LimitePagina As Integer = EspassamentoEntreNotas * MemMáxima
-        Dim NPaginaActual As Integer = Floor(CoordenadaXSup / LimitePagina)
-        Dim PontoXSup As Integer = CoordenadaXSup - LimitePagina * NPaginaActual
 
         ' The new bitmap copies the current background, so earlier notes stay under the new one.
         Dim PictureBoxSuperiorG As Bitmap = New Bitmap(PautaPictureBox.BackgroundImage) 'Como Se executa a criação sobre a anterior o Picture Anterior precisa ser o fundo
@@ -540,7 +518,6 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
     Sub ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf As Integer, CoordenadaY2 As Integer, AcidSustenido As Boolean, AcidBemol As Boolean)
 
         Dim AlturaNotaberm As Integer = My.Resources._001nCSSemiBreve.Height
-        Dim ComprimentoNotaberm As Integer = My.Resources._001nCSSemiBreve.Width
         Dim AlturaNotaSus As Integer = My.Resources._000wSSSus.Height
 
         'Definição dos pontos e das dimensões da Nota Semibreve
@@ -554,14 +531,10 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
         Dim RectCoordenadaXY As Rectangle = New Rectangle(PontoPosiçãoSemibreve, TamanhoNota)
 
         Dim RectSus As Rectangle = New Rectangle(PontoPosiçãoSus, TamanhoNotaSus)
-        Dim PontoSus As Point = RectCoordenadaXY.Location
 
 
         ' Same slot rule as the upper staff: X = 60 gives slot 1.
         Dim ItInf As Integer = (CoordenadaXInf - 40) / 20 ' O X já é um ponto de origem
-        Dim LimitePagina As Integer = EspassamentoEntreNotas * MemMáxima
-        Dim NPaginaActual As Integer = Floor(CoordenadaXInf / LimitePagina)
-        Dim PontoXInf As Integer = CoordenadaXInf - LimitePagina * NPaginaActual
 
 
         Dim PictureBoxInferiorG As Bitmap = New Bitmap(PautaPictureBox.BackgroundImage) 'Como Se executa a criação sobre a anterior o Picture Anterior precisa ser o fundo
