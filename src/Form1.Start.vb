@@ -323,7 +323,7 @@ Partial Public Class Form1
             End With
             BonecoFlLayPanel.Controls.Add(BonecoLabel(i))
             ' Every figure label shares one handler; Tag holds its index.
-            AddHandler BonecoLabel(i).MouseDown, AddressOf BonecoFlLayPanel_MouseDown
+            AddHandler BonecoLabel(i).MouseDown, AddressOf BonecoLabel_MouseDown
         Next
     End Sub
 
@@ -479,9 +479,9 @@ Partial Public Class Form1
     End Sub
 
     ' A click on a figure makes it the image shown beside the pointer while a palette icon is dragged.
-    Private Sub BonecoFlLayPanel_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
-        MyIndexII = CInt(DirectCast(sender, Label).Tag)
-        ImgBonecoCurrente = New Bitmap(BonecoList(MyIndexII))
+    Private Sub BonecoLabel_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        BonecoIndex = CInt(DirectCast(sender, Label).Tag)
+        ImgBonecoCurrente = New Bitmap(BonecoList(BonecoIndex))
     End Sub
 
     Private Sub SongWriter_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed

@@ -225,7 +225,7 @@ Partial Public Class Form1
     Dim BonecoList As List(Of System.Drawing.Image)
     Dim BonecoLabel() As Label
     Dim ImgBonecoCurrente As Bitmap
-    Dim MyIndexII As Integer
+    Dim BonecoIndex As Integer
     Dim ttip As ToolTip
     Dim ttip2 As ToolTip
     Dim ttip3 As ToolTip

@@ -120,7 +120,7 @@ Partial Class SongWriterIII
     Private BonecoList As System.Collections.Generic.List(Of System.Drawing.Image)
     Private BonecoLabel() As System.Windows.Forms.Label
     Private ImgBonecoCurrente As System.Drawing.Bitmap
-    Private MyIndexII As Integer
+    Private BonecoIndex As Integer
 
     Private ttip As System.Windows.Forms.ToolTip
     Private ttip2 As System.Windows.Forms.ToolTip
