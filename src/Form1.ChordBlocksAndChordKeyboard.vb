@@ -29,27 +29,27 @@ Partial Public Class Form1
                                                    ByVal CoordenadaYSusChords2 As Integer,
                                                    ByVal AcidSus2 As Boolean, ByVal AcidBem2 As Boolean)
         Dim ContRight As Integer
-        Dim alturaSş As Integer = My.Resources._001nCSSemiBreve.Height
+        Dim alturaSemiBreve As Integer = My.Resources._001nCSSemiBreve.Height
         Dim alturaSus As Integer = My.Resources._000wSSSus.Height
         ' Each Y is the centre of the note's line or space, and the top-left corner is raised by
         ' half the resource's height. For example, Y 120 with a height of 32 gives a top of 104.
         ' The notehead sits one EspassamentoEntreNotas right of the given X, and the accidental
         ' sits 5 px left of the notehead.
-        Dim PontoSş0 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords0 - alturaSş / 2))
+        Dim PontoSemiBreve0 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords0 - alturaSemiBreve / 2))
         Dim PontoSus0 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords0 - alturaSus / 2))
-        Dim PontoSş1 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords1 - alturaSş / 2))
+        Dim PontoSemiBreve1 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords1 - alturaSemiBreve / 2))
         Dim PontoSus1 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords1 - alturaSus / 2))
-        Dim PontoSş2 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords2 - alturaSş / 2))
+        Dim PontoSemiBreve2 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords2 - alturaSemiBreve / 2))
         Dim PontoSus2 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords2 - alturaSus / 2))
         ' DrawIcon scales each icon into these rectangles. The drawn size is therefore fixed at
         ' 24x32 for notes and 20x20 for accidentals, whatever the resource size.
-        Dim msSizeSş As New Size(24, 32)
+        Dim msSizeSemiBreve As New Size(24, 32)
         Dim msSizeSus As New Size(20, 20)
-        Dim rectSş0 As New Rectangle(PontoSş0, msSizeSş)
+        Dim rectSemiBreve0 As New Rectangle(PontoSemiBreve0, msSizeSemiBreve)
         Dim rectSus0 As New Rectangle(PontoSus0, msSizeSus)
-        Dim rectSş1 As New Rectangle(PontoSş1, msSizeSş)
+        Dim rectSemiBreve1 As New Rectangle(PontoSemiBreve1, msSizeSemiBreve)
         Dim rectSus1 As New Rectangle(PontoSus1, msSizeSus)
-        Dim rectSş2 As New Rectangle(PontoSş2, msSizeSş)
+        Dim rectSemiBreve2 As New Rectangle(PontoSemiBreve2, msSizeSemiBreve)
         Dim rectSus2 As New Rectangle(PontoSus2, msSizeSus)
         ' Maps X to a memory slot, one slot per 20 px after the first 40. CInt rounds half to
         ' even: X 100 gives 3, X 50 gives 0 (0.5) and X 70 gives 2 (1.5). A slot of 0 or less
@@ -69,31 +69,31 @@ Partial Public Class Form1
                     ' accidental is drawn before the notehead, so the notehead covers any overlap.
                     If AcidSus0 = True And AcidBem0 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus0)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş0)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve0)
                     ElseIf AcidSus0 = False And AcidBem0 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus0)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş0)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve0)
                     ElseIf AcidSus0 = False And AcidBem0 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş0)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve0)
                     End If
 
                     If AcidSus1 = True And AcidBem1 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus1)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş1)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve1)
                     ElseIf AcidSus1 = False And AcidBem1 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus1)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş1)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve1)
                     ElseIf AcidSus1 = False And AcidBem1 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş1)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve1)
                     End If
                     If AcidSus2 = True And AcidBem2 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus2)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş2)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve2)
                     ElseIf AcidSus2 = False And AcidBem2 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus2)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş2)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve2)
                     ElseIf AcidSus2 = False And AcidBem2 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş2)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve2)
                     End If
                     PautaPictureBox.BackgroundImage = bmp
                     ' BitmapMemPautaInf needs at least MemMáxima elements, and lblChords needs an
@@ -168,25 +168,25 @@ Partial Public Class Form1
                                                       ByVal CoordenadaYSusChords3 As Integer,
                                                       ByVal AcidSus3 As Boolean, ByVal AcidBem3 As Boolean)
         Dim ContRight As Integer
-        Dim alturaSş As Integer = My.Resources._001nCSSemiBreve.Height
+        Dim alturaSemiBreve As Integer = My.Resources._001nCSSemiBreve.Height
         Dim alturaSus As Integer = My.Resources._000wSSSus.Height
-        Dim PontoSş0 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords0 - alturaSş / 2))
+        Dim PontoSemiBreve0 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords0 - alturaSemiBreve / 2))
         Dim PontoSus0 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords0 - alturaSus / 2))
-        Dim PontoSş1 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords1 - alturaSş / 2))
+        Dim PontoSemiBreve1 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords1 - alturaSemiBreve / 2))
         Dim PontoSus1 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords1 - alturaSus / 2))
-        Dim PontoSş2 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords2 - alturaSş / 2))
+        Dim PontoSemiBreve2 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords2 - alturaSemiBreve / 2))
         Dim PontoSus2 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords2 - alturaSus / 2))
-        Dim PontoSş3 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords3 - alturaSş / 2))
+        Dim PontoSemiBreve3 As New Point(CoordenadaXInf + EspassamentoEntreNotas, CInt(CoordenadaYSusChords3 - alturaSemiBreve / 2))
         Dim PontoSus3 As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CInt(CoordenadaYSusChords3 - alturaSus / 2))
-        Dim msSizeSş As New Size(24, 32)
+        Dim msSizeSemiBreve As New Size(24, 32)
         Dim msSizeSus As New Size(20, 20)
-        Dim rectSş0 As New Rectangle(PontoSş0, msSizeSş)
+        Dim rectSemiBreve0 As New Rectangle(PontoSemiBreve0, msSizeSemiBreve)
         Dim rectSus0 As New Rectangle(PontoSus0, msSizeSus)
-        Dim rectSş1 As New Rectangle(PontoSş1, msSizeSş)
+        Dim rectSemiBreve1 As New Rectangle(PontoSemiBreve1, msSizeSemiBreve)
         Dim rectSus1 As New Rectangle(PontoSus1, msSizeSus)
-        Dim rectSş2 As New Rectangle(PontoSş2, msSizeSş)
+        Dim rectSemiBreve2 As New Rectangle(PontoSemiBreve2, msSizeSemiBreve)
         Dim rectSus2 As New Rectangle(PontoSus2, msSizeSus)
-        Dim rectSş3 As New Rectangle(PontoSş3, msSizeSş)
+        Dim rectSemiBreve3 As New Rectangle(PontoSemiBreve3, msSizeSemiBreve)
         Dim rectSus3 As New Rectangle(PontoSus3, msSizeSus)
         ' Same mapping as the ternary method: X 100 gives slot 3, and X 50 gives 0.
         ContRight = CInt((CoordenadaXInf - 40) / 20)
@@ -198,39 +198,39 @@ Partial Public Class Form1
                     .CompositingQuality = CompositingQuality.HighQuality
                     If AcidSus0 = True And AcidBem0 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus0)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş0)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve0)
                     ElseIf AcidSus0 = False And AcidBem0 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus0)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş0)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve0)
                     ElseIf AcidSus0 = False And AcidBem0 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş0)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve0)
                     End If
                     If AcidSus1 = True And AcidBem1 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus1)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş1)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve1)
                     ElseIf AcidSus1 = False And AcidBem1 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus1)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş1)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve1)
                     ElseIf AcidSus1 = False And AcidBem1 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş1)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve1)
                     End If
                     If AcidSus2 = True And AcidBem2 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus2)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş2)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve2)
                     ElseIf AcidSus2 = False And AcidBem2 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus2)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş2)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve2)
                     ElseIf AcidSus2 = False And AcidBem2 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş2)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve2)
                     End If
                     If AcidSus3 = True And AcidBem3 = False Then
                         GrafPont.DrawIcon(My.Resources._000wSSSus, rectSus3)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş3)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve3)
                     ElseIf AcidSus3 = False And AcidBem3 = True Then
                         GrafPont.DrawIcon(My.Resources._000wSSBem, rectSus3)
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş3)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve3)
                     ElseIf AcidSus3 = False And AcidBem3 = False Then
-                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSş3)
+                        GrafPont.DrawIcon(My.Resources._001nCSSemiBreve, rectSemiBreve3)
                     End If
                     PautaPictureBox.BackgroundImage = bmp
                     If ContRight > 0 Then

@@ -38,13 +38,13 @@ Partial Public Class Form1
                         Dim XPontaPauta As Integer = 15
                         ' This value is passed to DrawLine as the right-end x. Each row therefore
                         ' runs from x = 15 to 15 px short of the box width.
-                        Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
+                        Dim XFimPauta As Integer = PautaPictureBox.Width - 15
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             ' Str(Abs(Val(i - 16))) labels each row by its distance from row 16,
                             ' so row 1 reads 15, row 16 reads 0 and row 30 reads 14. Str always
                             ' adds a leading space here because Abs never returns a negative. The
@@ -56,31 +56,31 @@ Partial Public Class Form1
                         ElseIf i > 5 And i <= 10 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 10 And i <= 15 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 15 And i <= 20 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 20 And i <= 25 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 25 And i <= 30 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
@@ -170,43 +170,43 @@ Partial Public Class Form1
                     i = 1
                     Do
                         Dim XPontaPauta As Integer = 15
-                        Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
+                        Dim XFimPauta As Integer = PautaPictureBox.Width - 15
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 5 And i <= 10 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 10 And i <= 15 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 15 And i <= 20 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 20 And i <= 25 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 25 And i <= 30 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
@@ -271,43 +271,43 @@ Partial Public Class Form1
                     i = 1
                     Do
                         Dim XPontaPauta As Integer = 15
-                        Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
+                        Dim XFimPauta As Integer = PautaPictureBox.Width - 15
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 5 And i <= 10 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 10 And i <= 15 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 15 And i <= 20 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 20 And i <= 25 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 25 And i <= 30 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If
@@ -383,43 +383,43 @@ Partial Public Class Form1
                     i = 1
                     Do
                         Dim XPontaPauta As Integer = 15
-                        Dim YPontaPauta As Integer = PautaPictureBox.Width - 15
+                        Dim XFimPauta As Integer = PautaPictureBox.Width - 15
                         Dim Font As New Font("Arial", 6, FontStyle.Regular)
                         Dim FontHeight As Integer = Font.Height
                         If i <= 5 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 5 And i <= 10 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 10 And i <= 15 Then
                             Dim YPontaPauta1 As Integer = i * EspaçoEntreLinhas
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 15 And i <= 20 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 20 And i <= 25 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.Black, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         ElseIf i > 25 And i <= 30 Then
                             Dim YPontaPauta1 As Integer = i * ResolucaoDoTom
                             Dim YPontaPauta2 As Integer = YPontaPauta1
-                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, YPontaPauta, YPontaPauta2)
+                            Graphic.DrawLine(Pens.WhiteSmoke, XPontaPauta, YPontaPauta1, XFimPauta, YPontaPauta2)
                             .DrawString(Str(Abs(Val(i - 16))), Font, System.Drawing.Brushes.Brown, -1, CInt(YPontaPauta1 - (FontHeight / 2)))
                             VetorLinhasPerpendiculares(i) = YPontaPauta1
                         End If

@@ -129,7 +129,7 @@ Partial Public Class Form1
     End Sub
     Private Sub SoloComboBoxInstruments_TextChanged(sender As Object, e As EventArgs)
         Dim TextoDeAjuda As String = "Solo Instrument List"
-        Dim ValorVerdadeiro As Boolean = False
+        Dim InstrumentoEncontrado As Boolean = False
         If SoloComboBoxInstruments.Text <> TextoDeAjuda Then
             For i = 0 To Me.SoloComboBoxInstruments.Items.Count - 1
                 ' Only an exact match with a whole list entry changes the sound. Partial typing
@@ -143,11 +143,11 @@ Partial Public Class Form1
                     ' changed last.
                     LblInstrumInfo.Text = StrSoloInstrument
                     LblcomboInfo.Text = Instrument1InMemory.ToString
-                    ValorVerdadeiro = True
+                    InstrumentoEncontrado = True
                 End If
             Next
         Else
-            If Not ValorVerdadeiro Then SoloComboBoxInstruments.Text = TextoDeAjuda
+            If Not InstrumentoEncontrado Then SoloComboBoxInstruments.Text = TextoDeAjuda
         End If
     End Sub
     ''' <summary>
@@ -246,7 +246,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ChordsComboBoxInstruments_TextChanged(sender As Object, e As EventArgs)
         Dim TextoDeAjuda As String = "Chords Instrument List"
-        Dim ValorVerdadeiro As Boolean = False
+        Dim InstrumentoEncontrado As Boolean = False
         If ChordsComboBoxInstruments.Text <> TextoDeAjuda Then
             For i = 0 To Me.ChordsComboBoxInstruments.Items.Count - 1
                 If ChordsComboBoxInstruments.Text = Me.ChordsComboBoxInstruments.Items(i).ToString Then
@@ -255,11 +255,11 @@ Partial Public Class Form1
                     ChangeInstrumentChords(Instrument2InMemory)
                     LblInstrumInfo.Text = StrInstrument
                     LblcomboInfo.Text = Instrument2InMemory.ToString
-                    ValorVerdadeiro = True
+                    InstrumentoEncontrado = True
                 End If
             Next
         Else
-            If Not ValorVerdadeiro Then ChordsComboBoxInstruments.Text = TextoDeAjuda
+            If Not InstrumentoEncontrado Then ChordsComboBoxInstruments.Text = TextoDeAjuda
         End If
     End Sub
 
@@ -277,7 +277,7 @@ Partial Public Class Form1
                                                          , MemóriaPauta.Rows(2).Cells(Ternário3).Value}
             Dim TabDosAcidentesTernários() As String = {MemóriaPauta.Columns(Ternário1).Name, MemóriaPauta.Columns(Ternário2).Name _
                                                         , MemóriaPauta.Columns(Ternário3).Name}
-            Dim TabDasÂnoriasTernárias() As String = {MemóriaPauta.Rows(3).Cells(Ternário1).Value.ToString, MemóriaPauta.Rows(3).Cells(Ternário2).Value.ToString _
+            Dim TabDasNotasComBemóisTernárias() As String = {MemóriaPauta.Rows(3).Cells(Ternário1).Value.ToString, MemóriaPauta.Rows(3).Cells(Ternário2).Value.ToString _
                                                       , MemóriaPauta.Rows(3).Cells(Ternário3).Value.ToString}
 
             Dim Acidente(2) As Boolean ' Sustenido
@@ -285,7 +285,7 @@ Partial Public Class Form1
             ' character of the row 3 text. An empty name or text gives no accidental.
             Acidente = {Mid(TabDosAcidentesTernários(0), 1, 1) = "#", Mid(TabDosAcidentesTernários(1), 1, 1) = "#", Mid(TabDosAcidentesTernários(2), 1, 1) = "#"}
             Dim Acidente1(2) As Boolean ' Bemol
-            Acidente1 = {Mid(TabDasÂnoriasTernárias(0), 1, 1) = "b", Mid(TabDasÂnoriasTernárias(1), 1, 1) = "b", Mid(TabDasÂnoriasTernárias(2), 1, 1) = "b"}
+            Acidente1 = {Mid(TabDasNotasComBemóisTernárias(0), 1, 1) = "b", Mid(TabDasNotasComBemóisTernárias(1), 1, 1) = "b", Mid(TabDasNotasComBemóisTernárias(2), 1, 1) = "b"}
             ' An unset Acidentes counts as "" here, so it is treated like "Sustenidos": only
             ' sharps are kept and all flats are cleared.
             If Acidentes = "Sustenidos" Or Acidentes = "" Then
@@ -293,7 +293,7 @@ Partial Public Class Form1
                 Acidente1 = {False, False, False}
             End If
             If Acidentes = "Bemóis" Then
-                Acidente1 = {Mid(TabDasÂnoriasTernárias(0), 1, 1) = "b", Mid(TabDasÂnoriasTernárias(1), 1, 1) = "b", Mid(TabDasÂnoriasTernárias(2), 1, 1) = "b"}
+                Acidente1 = {Mid(TabDasNotasComBemóisTernárias(0), 1, 1) = "b", Mid(TabDasNotasComBemóisTernárias(1), 1, 1) = "b", Mid(TabDasNotasComBemóisTernárias(2), 1, 1) = "b"}
                 Acidente = {False, False, False}
             End If
             ' Any other mode only shows this message. Placement still goes ahead with the flags
@@ -324,19 +324,19 @@ TrataErro:
                                                             , MemóriaPauta.Rows(2).Cells(Quaternário3).Value, MemóriaPauta.Rows(2).Cells(Quaternário4).Value}
             Dim TabDosAcidentesQuaternários() As String = {MemóriaPauta.Columns(Quaternário1).Name, MemóriaPauta.Columns(Quaternário2).Name _
                                                            , MemóriaPauta.Columns(Quaternário3).Name, MemóriaPauta.Columns(Quaternário4).Name}
-            Dim TabDasÂnoriasQuaternárias() As String = {MemóriaPauta.Rows(3).Cells(Quaternário1).Value.ToString, MemóriaPauta.Rows(3).Cells(Quaternário2).Value.ToString _
+            Dim TabDasNotasComBemóisQuaternárias() As String = {MemóriaPauta.Rows(3).Cells(Quaternário1).Value.ToString, MemóriaPauta.Rows(3).Cells(Quaternário2).Value.ToString _
                                                          , MemóriaPauta.Rows(3).Cells(Quaternário3).Value.ToString, MemóriaPauta.Rows(3).Cells(Quaternário4).Value.ToString}
 
             Dim Acidente(3) As Boolean ' Sustenido
             Acidente = {Mid(TabDosAcidentesQuaternários(0), 1, 1) = "#", Mid(TabDosAcidentesQuaternários(1), 1, 1) = "#", Mid(TabDosAcidentesQuaternários(2), 1, 1) = "#", Mid(TabDosAcidentesQuaternários(3), 1, 1) = "#"}
             Dim Acidente1(3) As Boolean ' Bemol
-            Acidente1 = {Mid(TabDasÂnoriasQuaternárias(0), 1, 1) = "b", Mid(TabDasÂnoriasQuaternárias(1), 1, 1) = "b", Mid(TabDasÂnoriasQuaternárias(2), 1, 1) = "b", Mid(TabDasÂnoriasQuaternárias(3), 1, 1) = "b"}
+            Acidente1 = {Mid(TabDasNotasComBemóisQuaternárias(0), 1, 1) = "b", Mid(TabDasNotasComBemóisQuaternárias(1), 1, 1) = "b", Mid(TabDasNotasComBemóisQuaternárias(2), 1, 1) = "b", Mid(TabDasNotasComBemóisQuaternárias(3), 1, 1) = "b"}
             If Acidentes = "Sustenidos" Or Acidentes = "" Then
                 Acidente = {Mid(TabDosAcidentesQuaternários(0), 1, 1) = "#", Mid(TabDosAcidentesQuaternários(1), 1, 1) = "#", Mid(TabDosAcidentesQuaternários(2), 1, 1) = "#", Mid(TabDosAcidentesQuaternários(3), 1, 1) = "#"}
                 Acidente1 = {False, False, False, False}
             End If
             If Acidentes = "Bemóis" Then
-                Acidente1 = {Mid(TabDasÂnoriasQuaternárias(0), 1, 1) = "b", Mid(TabDasÂnoriasQuaternárias(1), 1, 1) = "b", Mid(TabDasÂnoriasQuaternárias(2), 1, 1) = "b", Mid(TabDasÂnoriasQuaternárias(3), 1, 1) = "b"}
+                Acidente1 = {Mid(TabDasNotasComBemóisQuaternárias(0), 1, 1) = "b", Mid(TabDasNotasComBemóisQuaternárias(1), 1, 1) = "b", Mid(TabDasNotasComBemóisQuaternárias(2), 1, 1) = "b", Mid(TabDasNotasComBemóisQuaternárias(3), 1, 1) = "b"}
                 Acidente = {False, False, False, False}
             End If
             If Acidentes <> "Bemóis" And Acidentes <> "Sustenidos" And Acidentes <> "" Then

@@ -184,7 +184,7 @@ Here:
         Dim Target As New Bitmap(PautaPictureBox.BackgroundImage)
 
         'Assume que vamos desenhar diretamente
-        Dim T As Graphics = Graphics.FromImage(Target)    'T é o Bitmap(Menos a Imagem)
+        Dim TargetGraphics As Graphics = Graphics.FromImage(Target)    'TargetGraphics é o Bitmap(Menos a Imagem)
         '**********************************************************************************************************************
         ' Drawing through g goes straight to the screen and is not kept. A repaint removes it, and
         ' only Target survives as the new background.
@@ -194,49 +194,49 @@ Here:
         Dim Figure As Bitmap = DirectCast(CharLabel(MyIndex).Image, Bitmap) 'MyIndex é o valor do Index MyCharName
         '***********************************************************************************************************************
         'Já bem perto, precisamos de obter os pontos para onde a endereçar a MyCharName não feche com um label
-        Dim ScreenPoint As Point = PautaPictureBox.PointToClient(New Point(e.X - 5, e.Y))
+        Dim PontoNaPauta As Point = PautaPictureBox.PointToClient(New Point(e.X - 5, e.Y))
         '***********************************************************************************************************************
         'Correção da referência do ponto com base  na coordenada
         'Deve corrigir no eixo dos Y para onde de facto devem cair
-        Dim MODY As Integer = ScreenPoint.Y Mod 5
+        Dim MODY As Integer = PontoNaPauta.Y Mod 5
         ' DiferençaY only decides whether rounding happens. When the drop Y equals
         ' ColocaçãoGuiadaDaNota no branch runs and Y is kept as it is.
-        Dim DiferençaY As Integer = ScreenPoint.Y - ColocaçãoGuiadaDaNota
+        Dim DiferençaY As Integer = PontoNaPauta.Y - ColocaçãoGuiadaDaNota
 
         ' This rounds the drop Y to the nearest multiple of 5: a remainder of 3 or 4 rounds up, 0
         ' to 2 rounds down. For example, 123 becomes 125 and 122 becomes 120. Both signs of
         ' DiferençaY round the same way.
         If DiferençaY > 0 And MODY > 2 Then
-            ScreenPoint.Y = ScreenPoint.Y + (5 - MODY)
+            PontoNaPauta.Y = PontoNaPauta.Y + (5 - MODY)
         ElseIf DiferençaY > 0 And MODY <= 2 Then
-            ScreenPoint.Y = ScreenPoint.Y - MODY
+            PontoNaPauta.Y = PontoNaPauta.Y - MODY
         ElseIf DiferençaY < 0 And MODY <= 2 Then
-            ScreenPoint.Y = ScreenPoint.Y - MODY
+            PontoNaPauta.Y = PontoNaPauta.Y - MODY
         ElseIf DiferençaY < 0 And MODY > 2 Then
-            ScreenPoint.Y = ScreenPoint.Y + (5 - MODY)
+            PontoNaPauta.Y = PontoNaPauta.Y + (5 - MODY)
         End If
 
         ' The fixed offset of 16 is applied after rounding, so a drop rounded to 125 is drawn and
         ' stored at Y 109.
-        ScreenPoint.Y = ScreenPoint.Y - 16    ' algoritmo de correção do y
+        PontoNaPauta.Y = PontoNaPauta.Y - 16    ' algoritmo de correção do y
         '************************************************************************************************************************
         ' CopyFromScreen reads screen coordinates, so the same snapped point is converted back to
         ' screen space here.
-        Dim V As Point = PautaPictureBox.PointToScreen(ScreenPoint)
+        Dim PontoNoEcrã As Point = PautaPictureBox.PointToScreen(PontoNaPauta)
         '***********************************************************************************************************************
         'Aqui o que é feito é um desenho rápido da nota na Pauta 
         With g
-            .DrawImage(Figure, ScreenPoint)          'Isto desenha a imagem da figura (electrão , nota,pausa,Acelerar,Desacelerar) 
+            .DrawImage(Figure, PontoNaPauta)          'Isto desenha a imagem da figura (electrão , nota,pausa,Acelerar,Desacelerar) 
                                                     'na PictPauta ,Coordenadas da Pict nas Coordenadas X ,Y (Sem alterar a imagem )
             Application.DoEvents()                  ' Dá tempo para o controlo da pictBox refrescar,depois de reentrância
             g.Clip.Dispose()
         End With
         '************************************************************************************************************************
         Try
-            ' The stored image gets the figure only by copying screen pixels at V. These are the
+            ' The stored image gets the figure only by copying screen pixels at PontoNoEcrã. These are the
             ' pixels just drawn through g, so the drop area must be showing on screen when this
             ' runs.
-            T.CopyFromScreen(V, ScreenPoint, Figure.Size)
+            TargetGraphics.CopyFromScreen(PontoNoEcrã, PontoNaPauta, Figure.Size)
             g.Dispose()
             'This is a possible way to set the isClicked to false.
             IsClicked = False
@@ -253,9 +253,9 @@ Here:
             MsgBox("Erro Detectado na  Sub " & "CharLabel_DragDrop..." & ex.Message)
             Exit Sub
         Finally
-            ' T is disposed on both paths. Target itself is kept as the background, so it must not
+            ' TargetGraphics is disposed on both paths. Target itself is kept as the background, so it must not
             ' be disposed.
-            T.Dispose()
+            TargetGraphics.Dispose()
         End Try
 
         '************************************************************************************************************************
@@ -274,7 +274,7 @@ Here:
             ' The count goes up before recording, so the first recorded item is number 1 and each
             ' item gets the next number.
             NumItensAdicionados = NumItensAdicionados + 1
-            MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
+            MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, PontoNaPauta, NumItensAdicionados, MyIndex)
             ' A CS drop skips the SS block below and, like every drop, reaches the undo snapshot
             ' at the end of this sub.
 
@@ -305,7 +305,7 @@ Here:
                 ' Compasso was just set from chars 8-9 of the name. A non-numeric pair throws
                 ' there, and since this sub has no handler, the drop is not recorded.
                 NumItensAdicionados = NumItensAdicionados + 1
-                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
+                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, PontoNaPauta, NumItensAdicionados, MyIndex)
             End If
             '*********************************************************************************************************************
 
@@ -320,14 +320,14 @@ Here:
                 OpçãoLigação = True
                 ' Only this line sets OpçãoLigação, and nothing in this sub sets it back to False.
                 NumItensAdicionados = NumItensAdicionados + 1
-                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
+                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, PontoNaPauta, NumItensAdicionados, MyIndex)
             End If
 
             '*********************************************************************************************************************
 
             'Acidentes end 
             '*********************************************************************************************************************
-            If Mid(MyCharName, 5, 1) = "w" And (ScreenPoint.X <= EspaçoAcidentes) Then  'Somente para AT Permanentes
+            If Mid(MyCharName, 5, 1) = "w" And (PontoNaPauta.X <= EspaçoAcidentes) Then  'Somente para AT Permanentes
                 ' Permanent accidentals are taken only at or left of EspaçoAcidentes and only
                 ' accept Bem or Sus. Beq is read only for isolated accidentals.
                 If Mid(MyCharName, 8, 3) = "Bem" = True Then AcidentePermanente = "Bemól" 'Somelier de ATypeNumber 11
@@ -335,9 +335,9 @@ Here:
                 'Função Memória  do item Inscrição na Instrutions
 
                 NumItensAdicionados = NumItensAdicionados + 1
-                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
+                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, PontoNaPauta, NumItensAdicionados, MyIndex)
 
-            ElseIf Mid(MyCharName, 5, 1) = "w" And (ScreenPoint.X > EspaçoAcidentes) Then  'Somente para AT Isolados
+            ElseIf Mid(MyCharName, 5, 1) = "w" And (PontoNaPauta.X > EspaçoAcidentes) Then  'Somente para AT Isolados
                 'Somelier de ATypeNumber 
                 If Mid(MyCharName, 8, 3) = "Bem" = True Then AcidenteIsolado = "Bemól"
                 If Mid(MyCharName, 8, 3) = "Sus" = True Then AcidenteIsolado = "Sustenido"
@@ -346,7 +346,7 @@ Here:
                 NumItensAdicionados = NumItensAdicionados + 1
                 ' If chars 8-10 match none of the three codes, AcidenteIsolado keeps its previous
                 ' value, yet the item is still recorded.
-                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
+                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, PontoNaPauta, NumItensAdicionados, MyIndex)
                 'Ocorreu um evento  de DRAGDROP de Acidente Isolado ou Permanente e que foi Adicionado à MatrizDasNotasAdicionadasManualmente
             End If
             'Fim de Func  AT
@@ -363,7 +363,7 @@ Here:
                 '*************************************************************************************************************
                 TemporizaçãoDaPausa(NotaFinalNoDrop, MyCharName)
                 NumItensAdicionados = NumItensAdicionados + 1
-                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, ScreenPoint, NumItensAdicionados, MyIndex)
+                MatrizDasNotasAdicionadasManualmente(MyCharName, NotaFinalNoDrop, PontoNaPauta, NumItensAdicionados, MyIndex)
                 '*************************************************************************************************************
             End If
             'IF block END  Controla Entre Arrastar
@@ -522,7 +522,7 @@ Here:
 
     End Function
 
-    Public Function DesignaçãoDaNotaPianoInf(ByVal PautaNoteSup As Byte) As Boolean
+    Public Function DesignaçãoDaNotaPianoInf(ByVal PautaNoteInf As Byte) As Boolean
         On Error GoTo Here
         Dim CellNumberCol As Integer
 
@@ -533,7 +533,7 @@ Here:
             For Each cell As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 CellNumberCol = cell.ColumnIndex
 
-                If CellNumberCol = PautaNoteSup Then
+                If CellNumberCol = PautaNoteInf Then
                     NotaChords = MemóriaPauta.Columns(CellNumberCol).Name.ToString
                     Return True
                 End If
@@ -545,7 +545,7 @@ Here:
                 CellNumberCol = cell.ColumnIndex
 
 
-                If CellNumberCol = PautaNoteSup Then
+                If CellNumberCol = PautaNoteInf Then
                     NotaChords = MemóriaPauta.Rows(3).Cells(CellNumberCol).Value.ToString
                     Return True
                 End If

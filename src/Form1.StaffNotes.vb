@@ -242,22 +242,22 @@ Partial Public Class Form1
                                 (CoordenadaXSup As Integer, CoordenadaY1 As Integer,
                                 AcidSustenido As Boolean, AcidBemol As Boolean)
         'Coloca o bitmap do PictureBoxSup na PautaPictureBox
-        Dim PautaHeightSup As Integer = 48
-        Dim PautaWidthSup As Integer = 24
+        Dim AlturaDaNota As Integer = 48
+        Dim LarguraDaNota As Integer = 24
         Dim AcidentHeight As Integer = My.Resources._000wSSSus.Height
         ' This centres the 48-pixel-high icon on CoordenadaY1 and moves it right by
         ' EspassamentoEntreNotas. With X=100, Y1=80 and spacing 20, the top-left is (120, 56).
-        Dim PointPictureBoxBemóis As New Point(CoordenadaXSup + EspassamentoEntreNotas,
-                                               CoordenadaY1 - PautaHeightSup / 2)
+        Dim PointNota As New Point(CoordenadaXSup + EspassamentoEntreNotas,
+                                               CoordenadaY1 - AlturaDaNota / 2)
         ' The accidental sits 5 pixels left of the note icon. If the icon height is odd, the
         ' half is a .5 Double and is rounded to even when the Point takes it.
         Dim PointBmpAcid As New Point(CoordenadaXSup + EspassamentoEntreNotas - 5,
                                       CoordenadaY1 - AcidentHeight / 2)
-        Dim SizeIconSize As New Size(PautaWidthSup, PautaHeightSup)
+        Dim SizeIconSize As New Size(LarguraDaNota, AlturaDaNota)
         Dim SizeBmpAcid As New Size(20, 20)
 
         'Localização dum rectangle a usar como zona a pintar
-        Dim RectPictureBoxPauta As New Rectangle(PointPictureBoxBemóis, SizeIconSize)
+        Dim RectPictureBoxPauta As New Rectangle(PointNota, SizeIconSize)
         Dim RectBitMapAcid As New Rectangle(PointBmpAcid, SizeBmpAcid)
         ' VarIndice is the buffer slot for this X. The Double result is rounded to even when
         ' stored in an Integer, so X=100 gives 3, X=70 gives 2 (1.5 rounds up) and X=50 gives
@@ -294,7 +294,7 @@ Partial Public Class Form1
                         g.DrawIcon(IconsTeclasCollection.Item(Indíce), RectPictureBoxPauta)
                     End If
                     ' Shows X+20 and the icon's top edge. X=100 and Y1=80 show "120X56".
-                    LabelInfo2.Text = CStr(CoordenadaXSup + EspassamentoEntreNotas) + "X" + CStr(CoordenadaY1 - PautaHeightSup / 2)
+                    LabelInfo2.Text = CStr(CoordenadaXSup + EspassamentoEntreNotas) + "X" + CStr(CoordenadaY1 - AlturaDaNota / 2)
                     PautaPictureBox.BackgroundImage = Bm
                     ' The buffer only changes when VarIndice is above zero. With MemMáxima =
                     ' 10, X=100 saves into slot 3. Any X giving 9 or more writes to the slot
@@ -357,16 +357,16 @@ Partial Public Class Form1
                                 (CoordenadaXInf As Integer, CoordenadaY2 As Integer,
                                 AcidSustenido As Boolean, AcidBemol As Boolean)
         'Coloca o bitmap do PictureBoxBémois na PautaPictureBox
-        Dim PautaHeightInf As Integer = My.Resources._001nCSSemiBreve.Height                    'ALTURA TOTAL DA COLCHEIA
+        Dim AlturaDaNota As Integer = My.Resources._001nCSSemiBreve.Height                    'ALTURA TOTAL DA COLCHEIA
         Dim AcidentHeight As Integer = My.Resources._000wSSSus.Height
         ' The offset uses the icon's own height, but the icon is drawn into the fixed 24x32
         ' rectangle below and is scaled to fit it.
-        Dim PointPictureBoxBemóis As New Point(CoordenadaXInf + EspassamentoEntreNotas, CoordenadaY2 - PautaHeightInf / 2)   'POSIÇÃO DA COLCHEIA
+        Dim PointNota As New Point(CoordenadaXInf + EspassamentoEntreNotas, CoordenadaY2 - AlturaDaNota / 2)   'POSIÇÃO DA COLCHEIA
         Dim PointBmpAcid As New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CoordenadaY2 - AcidentHeight / 2)         'POSIÇÃO DO ACIDENTE
         Dim SizeIconSize As New Size(24, 32)
         Dim SizeBmpAcid As New Size(20, 20)
         'Le-LOCALIZAÇÃO de um rectangle a usar como zona de seleção de bitmap a colar na pauta cada conteúdo 
-        Dim RectPictureBoxPauta As New Rectangle(PointPictureBoxBemóis, SizeIconSize)                                           'DEFINE RECTÂNGULO DA COLCHEIA
+        Dim RectPictureBoxPauta As New Rectangle(PointNota, SizeIconSize)                                           'DEFINE RECTÂNGULO DA COLCHEIA
         Dim RectBitMapAcid As New Rectangle(PointBmpAcid, SizeBmpAcid)                                                          'DEFINE RECTÂNGULO DO ACIDENTE
 
         ' Same slot rule as the upper staff: (X - 40) / 20 rounded to even, so X=90 gives 2
@@ -397,7 +397,7 @@ Partial Public Class Form1
                         g.DrawIcon(My.Resources._001nCSSemiBreve, RectPictureBoxPauta)
                     End If
                     ' The top edge here uses the semibreve icon's height, not a fixed 48.
-                    LabelInfo2.Text = CStr(CoordenadaXInf + EspassamentoEntreNotas) + "X" + CStr(CoordenadaY2 - PautaHeightInf / 2)
+                    LabelInfo2.Text = CStr(CoordenadaXInf + EspassamentoEntreNotas) + "X" + CStr(CoordenadaY2 - AlturaDaNota / 2)
                     PautaPictureBox.BackgroundImage = Bm                                                                    'FIM DE EDIÇÃO DO FICHEIRO
                     'gere em circle BUFFER DE MEMORIZAÇÃO 
                     If VarIndice > 0 Then
@@ -476,7 +476,7 @@ Partial Public Class Form1
         Next i
         ' Each name's three-digit prefix is its General MIDI program number, which equals its
         ' array index.
-        Dim InstrMidiChannel2000() As String = New String() {
+        Dim InstrumentsList() As String = New String() {
             "000 Acoustic grand piano", "001 Bright acoustic piano",
             "002 Electric grand piano",
             "003 Honky-tonk piano", "004 Rhodes(piano)", "005 Chorused(piano)",
@@ -520,7 +520,7 @@ Partial Public Class Form1
             "121 Breath noise", "122 Seashore", "123 Bird tweet",
             "124 Telephone ring", "125 Helicopter", "126 Applause", "127 Gunshot"}
         For i = 0 To 127
-            lblInstruments(i).Text = InstrMidiChannel2000(i)
+            lblInstruments(i).Text = InstrumentsList(i)
         Next i
         ' DECLARATION OF THE EVENT MouseDownInstrument
         For i As Integer = 0 To lblInstruments.Count - 1 Step 1
