@@ -13,7 +13,7 @@ Partial Public Class SongWriterIII
         ' drawn.
         If Quaternário1 > 0 And Quaternário2 > 0 And Quaternário3 > 0 And Quaternário4 > 0 Then
             ' Row 2 of each chosen column holds the note's Y coordinate on the staff.
-            Dim MemPnaInf() As Integer = {MemóriaPauta.Rows(2).Cells(Quaternário1).Value,
+            Dim TabMemóriaNúcleoQuaternário() As Integer = {MemóriaPauta.Rows(2).Cells(Quaternário1).Value,
                                           MemóriaPauta.Rows(2).Cells(Quaternário2).Value,
                                           MemóriaPauta.Rows(2).Cells(Quaternário3).Value,
                                           MemóriaPauta.Rows(2).Cells(Quaternário4).Value}
@@ -71,10 +71,10 @@ Partial Public Class SongWriterIII
 
             ' Uses the field CoordenadaXInf as the chord's X position.
             ColocaçãoEmBlocoDosAcordesQuaternários(CoordenadaXInf,
-                              MemPnaInf(0), AcidentadoSustenidos(0), AcidentadoBemois(0),
-                              MemPnaInf(1), AcidentadoSustenidos(1), AcidentadoBemois(1),
-                              MemPnaInf(2), AcidentadoSustenidos(2), AcidentadoBemois(2),
-                              MemPnaInf(3), AcidentadoSustenidos(3), AcidentadoBemois(3))
+                              TabMemóriaNúcleoQuaternário(0), AcidentadoSustenidos(0), AcidentadoBemois(0),
+                              TabMemóriaNúcleoQuaternário(1), AcidentadoSustenidos(1), AcidentadoBemois(1),
+                              TabMemóriaNúcleoQuaternário(2), AcidentadoSustenidos(2), AcidentadoBemois(2),
+                              TabMemóriaNúcleoQuaternário(3), AcidentadoSustenidos(3), AcidentadoBemois(3))
 
         Else
             Return False
@@ -407,9 +407,9 @@ er:
         Dim MySize As New Point(22, 80)
         Dim MyBlack As New Point(12, 50)
 
-        Dim MyWhite As New Point(30, 400)
+        Dim LocCKey As New Point(30, 400)
 
-        Dim My2White As New Point(25, 400)
+        Dim LocBKey As New Point(25, 400)
 
         Dim Deslocamento As Integer
 
@@ -425,7 +425,7 @@ er:
                 If numKeysWhite.Contains(g) Then
                     .Size = New Size(MySize)
                     .BackColor = Color.White
-                    .Location = New Point(MyWhite.X + Deslocamento, MyWhite.Y + 300)
+                    .Location = New Point(LocCKey.X + Deslocamento, LocCKey.Y + 300)
                     Deslocamento += 21
                     .SendToBack()
                 End If
@@ -436,7 +436,7 @@ er:
                 If numKeysBlack.Contains(g) Then
                     .BackColor = Color.Black
                     .Size = New Size(MyBlack)
-                    .Location = New Point(My2White.X + Deslocamento, My2White.Y + 300)
+                    .Location = New Point(LocBKey.X + Deslocamento, LocBKey.Y + 300)
 
                 End If
 

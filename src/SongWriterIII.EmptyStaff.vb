@@ -8,7 +8,7 @@ Partial Public Class SongWriterIII
     ''' number. With no match, an unknown Acidentes or an error, it returns False and NotaChords
     ''' keeps its last value. A Byte argument can reach only columns 0 to 255.
     ''' </summary>
-    Public Function DesignaçãoDaNotaPianoInf(ByVal PautaNoteSup As Byte) As Boolean
+    Public Function DesignaçãoDaNotaPianoInf(ByVal PautaNoteInf As Byte) As Boolean
         'Designação da Nota atingida ao tocar no Piano!!!!
 
         On Error GoTo DesignaçãoDaNotaPianoInf_exit:
@@ -19,7 +19,7 @@ Partial Public Class SongWriterIII
             'Designação da linha das Notas
             For Each cell As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 varColumn = cell.ColumnIndex
-                If varColumn = PautaNoteSup Then
+                If varColumn = PautaNoteInf Then
                     ' Sharp names come from the column header.
                     NotaChords = MemóriaPauta.Columns(varColumn).Name.ToString
                     Return True
@@ -33,7 +33,7 @@ Partial Public Class SongWriterIII
 
             For Each cell As DataGridViewCell In MemóriaPauta.Rows(2).Cells
                 varColumn = cell.ColumnIndex
-                If varColumn = PautaNoteSup Then
+                If varColumn = PautaNoteInf Then
                     ' Flat names come from the cell text in row 3 of the same column.
                     NotaChords = MemóriaPauta.Rows(3).Cells(varColumn).Value.ToString
                     Return True

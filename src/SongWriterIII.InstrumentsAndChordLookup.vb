@@ -46,7 +46,7 @@ Partial Class SongWriterIII
         Next
         '_____Para transmitir os Nomes dos Instrumentos do vetor para o vetor dos labels______________________________________________________________________________________________________________________________________
 
-        Dim lblInstrumentsList() As String = New String() {"000 Acoustic grand piano", "001 Bright acoustic piano", "002 Electric grand piano", "003 Honky-tonk piano", "004 Rhodes(piano)",
+        Dim InstrumentsList() As String = New String() {"000 Acoustic grand piano", "001 Bright acoustic piano", "002 Electric grand piano", "003 Honky-tonk piano", "004 Rhodes(piano)",
 "005 Chorused(piano)", "006 Harpsichord",
 "007 Clavinet", "008 Celesta", "009 Glockenspiel", "010 Music(box)", "011 Vibraphone", "012 Marimba",
 "013 Xylophone", "014 Tubular(bells)", "015 Dulcimer", "016 Hammond(organ)", "017 Percussive(organ)", "018 Rock(organ)",
@@ -72,7 +72,7 @@ Partial Class SongWriterIII
 
         ' Text index follows label index, so label i always shows entry i of the list.
         For i = 0 To 127
-            lblInstruments(i).Text = lblInstrumentsList(i)
+            lblInstruments(i).Text = InstrumentsList(i)
         Next
         'Add the handler
         For h As Integer = 0 To lblInstruments.Count - 1

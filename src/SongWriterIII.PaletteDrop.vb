@@ -330,7 +330,7 @@ ErrorHandler:
         Dim theGraphic = PautaPictureBox.CreateGraphics()
         ' This local hides the field of the same name. The drop always draws the palette icon at
         ' MyIndex, while the DragOver preview uses the field.
-        Dim ImgBonecoCurrente As Bitmap = CharLabel(MyIndex).Image
+        Dim Figure As Bitmap = CharLabel(MyIndex).Image
         Dim NewPoint = PautaPictureBox.PointToClient(New Point((e.X - 5), e.Y))
 
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -355,7 +355,7 @@ ErrorHandler:
 
         Dim DropPoint As System.Drawing.Point = PautaPictureBox.PointToScreen(New System.Drawing.Point(NewPoint.X, NewPoint.Y))
 
-        theGraphic.DrawImage(ImgBonecoCurrente, NewPoint)  ''DrawImage o Desenho da nota musical ###
+        theGraphic.DrawImage(Figure, NewPoint)  ''DrawImage o Desenho da nota musical ###
         ' Lets the note drawn through CreateGraphics reach the screen before CopyFromScreen reads
         ' it back into the bitmap.
         Application.DoEvents()
@@ -367,7 +367,7 @@ ErrorHandler:
                 ' must already be visible and nothing may cover the staff. Client coordinates are
                 ' reused as bitmap coordinates, which only line up while the background image is
                 ' drawn unscaled from the control's origin.
-                .CopyFromScreen(DropPoint, NewPoint, ImgBonecoCurrente.Size)
+                .CopyFromScreen(DropPoint, NewPoint, Figure.Size)
                 theGraphic.Dispose()
                 '''####################################################################################
                 Me.IsClicked = False

@@ -21,14 +21,14 @@ Partial Public Class SongWriterIII
 
                 ' This spacing splits the height into 30 line steps. For example, Height 600 gives
                 ' 600 / 6 / 5 = 20, so lines fall at y = 20 to 600.
-                Dim EspassamentoPautaCoordX As Integer = PautaPictureBox.Height / 6 / 5
-                Dim EspassamentoPautaCoordY As Integer = PautaPictureBox.Height / 6 / 5
+                Dim EspaçoEntreLinhas As Integer = PautaPictureBox.Height / 6 / 5
+                Dim ResolucaoDoTom As Integer = PautaPictureBox.Height / 6 / 5
 
                 Dim XInicioPauta As Integer
                 Dim XFimPauta As Integer
                 Dim y As Integer
                 Dim YFimPauta As Integer
-                Dim MapaPautaX As Integer(,) = New Integer(30, 1) {}
+                Dim MapaPautaY As Integer(,) = New Integer(30, 1) {}
 
                 'Desenho das Linhas Da Pauta Inferir+Superior+Canonica
 
@@ -41,52 +41,52 @@ Partial Public Class SongWriterIII
                     Dim Alt As Integer = F.Height
 
                     If i <= 5 Then
-                        y = i * EspassamentoPautaCoordX
+                        y = i * EspaçoEntreLinhas
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
-                        MapaPautaX(i, 1) = y
+                        MapaPautaY(i, 1) = y
 
                     ElseIf i > 5 And i <= 10 Then
-                        y = i * EspassamentoPautaCoordX
+                        y = i * EspaçoEntreLinhas
                         YFimPauta = y
 
                         .DrawLine(Pens.Black, XInicioPauta, y, XFimPauta, YFimPauta)
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
-                        MapaPautaX(i, 1) = y
+                        MapaPautaY(i, 1) = y
 
                     ElseIf i > 10 And i <= 15 Then
-                        y = i * EspassamentoPautaCoordX
+                        y = i * EspaçoEntreLinhas
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
-                        MapaPautaX(i, 1) = y
+                        MapaPautaY(i, 1) = y
 
                         'Pauta Inferior'
                     ElseIf i > 15 And i <= 20 Then
-                        y = i * EspassamentoPautaCoordY
+                        y = i * ResolucaoDoTom
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
-                        MapaPautaX(i, 1) = y
+                        MapaPautaY(i, 1) = y
 
                     ElseIf i > 20 And i <= 25 Then
-                        y = i * EspassamentoPautaCoordY
+                        y = i * ResolucaoDoTom
                         YFimPauta = y
 
                         .DrawLine(Pens.Black, XInicioPauta, y, XFimPauta, YFimPauta)
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
-                        MapaPautaX(i, 1) = y
+                        MapaPautaY(i, 1) = y
                     ElseIf i > 25 And i <= 30 Then
-                        y = i * EspassamentoPautaCoordY
+                        y = i * ResolucaoDoTom
                         YFimPauta = y
 
                         .DrawLine(Pens.WhiteSmoke, XInicioPauta, y, XFimPauta, YFimPauta)
                         .DrawString(Str(Abs(Val(i - 16))), F, Brushes.Brown, -1, y - Alt / 2)
-                        MapaPautaX(i, 1) = y
+                        MapaPautaY(i, 1) = y
                     End If
                     F.Dispose()
 
@@ -101,8 +101,8 @@ Partial Public Class SongWriterIII
                     XBarraPauta = 15 + n
                     ' Bars run from the top treble line (6) to the bottom bass line (25), one
                     ' every 200 pixels starting at x = 15.
-                    YBarraPauta1 = MapaPautaX(6, 1)
-                    YBarraPauta2 = MapaPautaX(25, 1)
+                    YBarraPauta1 = MapaPautaY(6, 1)
+                    YBarraPauta2 = MapaPautaY(25, 1)
 
                     ' The doubled line is drawn at n = 0. A doubled closing bar appears only when
                     ' Width is an exact multiple of 200, because n steps by 200.
@@ -124,12 +124,12 @@ Partial Public Class SongWriterIII
                 Dim AlturaClaveFa As Integer = My.Resources._000xSSClaveDeFa.Height
                 Dim ComprimentoClaveFa As Integer = My.Resources._000xSSClaveDeFa.Width
 
-                Dim PontoPosiçãoClaveSol = New Point(15, MapaPautaX(9, 1) - AlturaClaveSol / 2)
+                Dim PontoPosiçãoClaveSol = New Point(15, MapaPautaY(9, 1) - AlturaClaveSol / 2)
                 Dim TamanhoPosiçãoClaveSol = New Size(ComprimentoClaveSol, AlturaClaveSol)
                 Dim RectPosiçãoClaveSol As Rectangle = New Rectangle(PontoPosiçãoClaveSol, TamanhoPosiçãoClaveSol)
                 .DrawIcon(My.Resources._000xSSClaveDeSol24x48, RectPosiçãoClaveSol)
 
-                Dim PontoPosiçãoClaveFa = New Point(15, MapaPautaX(22, 1) - AlturaClaveFa / 2)
+                Dim PontoPosiçãoClaveFa = New Point(15, MapaPautaY(22, 1) - AlturaClaveFa / 2)
                 Dim TamanhoPosiçãoClaveFa = New Size(ComprimentoClaveFa, AlturaClaveFa)
                 Dim RectPosiçãoClaveFa As Rectangle = New Rectangle(PontoPosiçãoClaveFa, TamanhoPosiçãoClaveFa)
                 .DrawIcon(My.Resources._000xSSClaveDeFa, RectPosiçãoClaveFa)
@@ -388,11 +388,11 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
     End Function
     Sub ColocaçãoEmPautaWithPictureBoxPSup(CoordenadaXSup As Integer, CoordenadaY1 As Integer, AcidSustenido As Boolean, AcidBemol As Boolean)
 
-        Dim AlturaNotaberm As Integer = My.Resources._001nCSSemiBreve.Height
+        Dim AlturaDaNota As Integer = My.Resources._001nCSSemiBreve.Height
         Dim AlturaNotaSus As Integer = My.Resources._000wSSSus.Height
 
         'Definição dos pontos e das dimensões da Nota Semibreve
-        Dim PontoPosiçãoSemibreve = New Point(CoordenadaXSup + EspassamentoEntreNotas, CoordenadaY1 - AlturaNotaberm / 2)
+        Dim PontoPosiçãoSemibreve = New Point(CoordenadaXSup + EspassamentoEntreNotas, CoordenadaY1 - AlturaDaNota / 2)
         ' The accidental sits 5 pixels left of the note head.
         Dim PontoPosiçãoSus = New Point(CoordenadaXSup + EspassamentoEntreNotas - 5, CoordenadaY1 - AlturaNotaSus / 2)
 
@@ -442,7 +442,7 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
                 End If
 
                 ' The label shows X + 20 and the top of the head.
-                LabelInfo2.Text = CoordenadaXSup + EspassamentoEntreNotas & "X" & CoordenadaY1 - AlturaNotaberm / 2
+                LabelInfo2.Text = CoordenadaXSup + EspassamentoEntreNotas & "X" & CoordenadaY1 - AlturaDaNota / 2
 
                 ' The same Bitmap becomes the background and may also become a snapshot slot, so
                 ' it must stay undisposed while either holds it. The previous background is not
@@ -517,11 +517,11 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
 
     Sub ColocaçãoEmPautaWithPictureBoxPInf(CoordenadaXInf As Integer, CoordenadaY2 As Integer, AcidSustenido As Boolean, AcidBemol As Boolean)
 
-        Dim AlturaNotaberm As Integer = My.Resources._001nCSSemiBreve.Height
+        Dim AlturaDaNota As Integer = My.Resources._001nCSSemiBreve.Height
         Dim AlturaNotaSus As Integer = My.Resources._000wSSSus.Height
 
         'Definição dos pontos e das dimensões da Nota Semibreve
-        Dim PontoPosiçãoSemibreve = New Point(CoordenadaXInf + EspassamentoEntreNotas, CoordenadaY2 - AlturaNotaberm / 2)
+        Dim PontoPosiçãoSemibreve = New Point(CoordenadaXInf + EspassamentoEntreNotas, CoordenadaY2 - AlturaDaNota / 2)
 
         Dim PontoPosiçãoSus = New Point(CoordenadaXInf + EspassamentoEntreNotas - 5, CoordenadaY2 - AlturaNotaSus / 2)
 
@@ -566,7 +566,7 @@ PontoDeParagemObtençãoCoordenadaYInfChords:
                     .DrawIcon(My.Resources._001nCSSemiBreve, RectCoordenadaXY)
                 End If
 
-                LabelInfo2.Text = CoordenadaXInf + EspassamentoEntreNotas & "X" & CoordenadaY2 - AlturaNotaberm / 2
+                LabelInfo2.Text = CoordenadaXInf + EspassamentoEntreNotas & "X" & CoordenadaY2 - AlturaDaNota / 2
 
                 ' This Bitmap is shared between the background and the snapshot array, so it must
                 ' not be disposed.
