@@ -337,22 +337,22 @@ Partial Public Class Form1
         CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
         ' IndexOf returns -1 for a sender not in the array. The next line then fails and is
         ' skipped.
-        Dim l As Integer = Array.IndexOf(lblChordscKey, sender)
-        lblChordscKey(l).BackColor = Color.Gray
+        Dim TeclaInf As Integer = Array.IndexOf(lblChordscKey, sender)
+        lblChordscKey(TeclaInf).BackColor = Color.Gray
         ' RelevantNotesN is the key N-1 places above the pressed one, counting black and white
-        ' keys together; for example, RelevantNotes5 = l + 4.
-        RelevantNotes1 = l
-        RelevantNotes2 = l + 1
-        RelevantNotes3 = l + 2
-        RelevantNotes4 = l + 3
-        RelevantNotes5 = l + 4
-        RelevantNotes6 = l + 5
-        RelevantNotes7 = l + 6
-        RelevantNotes8 = l + 7
-        RelevantNotes9 = l + 8
-        RelevantNotes10 = l + 9
-        RelevantNotes11 = l + 10
-        RelevantNotes12 = l + 11
+        ' keys together; for example, RelevantNotes5 = TeclaInf + 4.
+        RelevantNotes1 = TeclaInf
+        RelevantNotes2 = TeclaInf + 1
+        RelevantNotes3 = TeclaInf + 2
+        RelevantNotes4 = TeclaInf + 3
+        RelevantNotes5 = TeclaInf + 4
+        RelevantNotes6 = TeclaInf + 5
+        RelevantNotes7 = TeclaInf + 6
+        RelevantNotes8 = TeclaInf + 7
+        RelevantNotes9 = TeclaInf + 8
+        RelevantNotes10 = TeclaInf + 9
+        RelevantNotes11 = TeclaInf + 10
+        RelevantNotes12 = TeclaInf + 11
         If VerifyChordsExist = True Then
             ' With VerifyChordsExist True, each Case compares True with ChordsName =
             ' NamedChords(n), so the first entry equal to ChordsName wins. NamedChords needs
@@ -451,9 +451,9 @@ Partial Public Class Form1
         ElseIf VerifyChordsExist = False Then
             ' With no chord chosen only the pressed key sounds, and it is drawn at the already
             ' advanced X.
-            DesignaçãoDaNotaPianoInf(CByte(l))
+            DesignaçãoDaNotaPianoInf(CByte(TeclaInf))
             ObtençãoCoordenadaYInf(NotaChords, CoordenadaXInf)
-            PlayMusicalChords(CByte(l), VolumeKey, Octave)
+            PlayMusicalChords(CByte(TeclaInf), VolumeKey, Octave)
         End If
 
         ' Set even when an earlier statement failed, because errors are resumed.

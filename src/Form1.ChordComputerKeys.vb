@@ -25,25 +25,25 @@ Partial Public Class Form1
         On Error Resume Next
         ' IndexOf returns -1 when sender is not one of the key labels. The offsets below are then
         ' counted from -1.
-        Dim l As Integer = Array.IndexOf(lblChordscKey, sender)
-        RelevantNotes1 = l
-        RelevantNotes2 = l + 1
-        RelevantNotes3 = l + 2
-        RelevantNotes4 = l + 3
-        RelevantNotes5 = l + 4
-        RelevantNotes6 = l + 5
-        RelevantNotes7 = l + 6
-        RelevantNotes8 = l + 7
-        RelevantNotes9 = l + 8
-        RelevantNotes10 = l + 9
-        RelevantNotes11 = l + 10
-        RelevantNotes12 = l + 11
+        Dim TeclaInf As Integer = Array.IndexOf(lblChordscKey, sender)
+        RelevantNotes1 = TeclaInf
+        RelevantNotes2 = TeclaInf + 1
+        RelevantNotes3 = TeclaInf + 2
+        RelevantNotes4 = TeclaInf + 3
+        RelevantNotes5 = TeclaInf + 4
+        RelevantNotes6 = TeclaInf + 5
+        RelevantNotes7 = TeclaInf + 6
+        RelevantNotes8 = TeclaInf + 7
+        RelevantNotes9 = TeclaInf + 8
+        RelevantNotes10 = TeclaInf + 9
+        RelevantNotes11 = TeclaInf + 10
+        RelevantNotes12 = TeclaInf + 11
         If VerifyChordsExist Then
             ' VerifyChordsExist is True here, so the first Case whose comparison is True runs.
             ' Order decides between duplicate names. If ChordsName matches none of entries 1 to
             ' 10, no key is restored.
             Select Case VerifyChordsExist
-                ' Offsets 0, 4, 7. With l = 12, keys 12, 16 and 19 are restored.
+                ' Offsets 0, 4, 7. With TeclaInf = 12, keys 12, 16 and 19 are restored.
                 Case ChordsName = NamedChords(1)
                     If numKeysWhite.Contains(RelevantNotes1) Then
                         lblChordscKey(RelevantNotes1).BackColor = Color.White
@@ -236,10 +236,10 @@ Partial Public Class Form1
             End Select
         ElseIf Not VerifyChordsExist Then
             ' Single-note mode restores only the key the pointer left.
-            If numKeysWhite.Contains(l) Then
-                lblChordscKey(l).BackColor = Color.White
+            If numKeysWhite.Contains(TeclaInf) Then
+                lblChordscKey(TeclaInf).BackColor = Color.White
             Else
-                lblChordscKey(l).BackColor = Color.Black
+                lblChordscKey(TeclaInf).BackColor = Color.Black
             End If
         End If
     End Sub
@@ -255,29 +255,29 @@ Partial Public Class Form1
         ' Applied before any note, so every note of this press uses Instrument2InMemory.
         ChangeInstrumentChords(Instrument2InMemory)
         CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
-        ' CByte accepts only 0 to 255. If the conversion fails, l keeps its initial 0 and the
+        ' CByte accepts only 0 to 255. If the conversion fails, ChordPositionIndex keeps its initial 0 and the
         ' press is built on key 0.
-        Dim l As Integer = CByte(KeyChords(e.KeyCode))
+        Dim ChordPositionIndex As Integer = CByte(KeyChords(e.KeyCode))
         ' RelevantNotes2, 3 and 12 are set but no chord below reads them.
-        RelevantNotes1 = l
-        RelevantNotes2 = l + 1
-        RelevantNotes3 = l + 2
-        RelevantNotes4 = l + 3
-        RelevantNotes5 = l + 4
-        RelevantNotes6 = l + 5
-        RelevantNotes7 = l + 6
-        RelevantNotes8 = l + 7
-        RelevantNotes9 = l + 8
-        RelevantNotes10 = l + 9
-        RelevantNotes11 = l + 10
-        RelevantNotes12 = l + 11
+        RelevantNotes1 = ChordPositionIndex
+        RelevantNotes2 = ChordPositionIndex + 1
+        RelevantNotes3 = ChordPositionIndex + 2
+        RelevantNotes4 = ChordPositionIndex + 3
+        RelevantNotes5 = ChordPositionIndex + 4
+        RelevantNotes6 = ChordPositionIndex + 5
+        RelevantNotes7 = ChordPositionIndex + 6
+        RelevantNotes8 = ChordPositionIndex + 7
+        RelevantNotes9 = ChordPositionIndex + 8
+        RelevantNotes10 = ChordPositionIndex + 9
+        RelevantNotes11 = ChordPositionIndex + 10
+        RelevantNotes12 = ChordPositionIndex + 11
         If VerifyChordsExist Then
             ' Same first-match rule as in the MouseLeave handler. If ChordsName matches none of
             ' entries 1 to 10, nothing is played, greyed or written.
             Select Case VerifyChordsExist
                 Case ChordsName = NamedChords(1)
                     ' Each chord plays its notes, greys the same keys, then writes them to the
-                    ' staff. With l = 12 this entry uses keys 12, 16 and 19.
+                    ' staff. With ChordPositionIndex = 12 this entry uses keys 12, 16 and 19.
                     PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
                     PlayMusicalChords(CByte(RelevantNotes5), VolumeKey, Octave)
                     PlayMusicalChords(CByte(RelevantNotes8), VolumeKey, Octave)
@@ -305,7 +305,7 @@ Partial Public Class Form1
                     lblChordscKey(RelevantNotes5).BackColor = Color.Gray
                     lblChordscKey(RelevantNotes7).BackColor = Color.Gray
                     AfixaçãoEmPautaAcordesTernáriosEmBloco(RelevantNotes1, RelevantNotes5, RelevantNotes7)
-                ' Offsets 0, 4, 7, 9. With l = 12, keys 12, 16, 19 and 21.
+                ' Offsets 0, 4, 7, 9. With ChordPositionIndex = 12, keys 12, 16, 19 and 21.
                 Case ChordsName = NamedChords(4)
                     PlayMusicalChords(CByte(RelevantNotes1), VolumeKey, Octave)
                     PlayMusicalChords(CByte(RelevantNotes5), VolumeKey, Octave)
@@ -379,7 +379,7 @@ Partial Public Class Form1
             End Select
         ElseIf Not VerifyChordsExist Then
             ' A single note is neither greyed nor written to the staff.
-            PlayMusicalChords(CByte(l), VolumeKey, Octave)
+            PlayMusicalChords(CByte(ChordPositionIndex), VolumeKey, Octave)
         End If
         ' Runs after every press: chord, single note, or an unmatched chord name.
         Memória.TimerTim1(sender, e)

@@ -13,29 +13,29 @@ Partial Public Class Form1
         ' An index past the end of lblChordscKey raises an error here. The error is skipped and
         ' the next statement runs, so the rest of the chord is still released.
         On Error Resume Next
-        Dim aux1 As Integer = CByte(KeyChords(e.KeyCode))
-        RelevantNotes1 = aux1
-        RelevantNotes2 = aux1 + 1
-        RelevantNotes3 = aux1 + 2
-        RelevantNotes4 = aux1 + 3
-        RelevantNotes5 = aux1 + 4
-        RelevantNotes6 = aux1 + 5
-        RelevantNotes7 = aux1 + 6
-        RelevantNotes8 = aux1 + 7
-        RelevantNotes9 = aux1 + 8
-        RelevantNotes10 = aux1 + 9
-        RelevantNotes11 = aux1 + 10
-        RelevantNotes12 = aux1 + 11
+        Dim ChordPositionIndex As Integer = CByte(KeyChords(e.KeyCode))
+        RelevantNotes1 = ChordPositionIndex
+        RelevantNotes2 = ChordPositionIndex + 1
+        RelevantNotes3 = ChordPositionIndex + 2
+        RelevantNotes4 = ChordPositionIndex + 3
+        RelevantNotes5 = ChordPositionIndex + 4
+        RelevantNotes6 = ChordPositionIndex + 5
+        RelevantNotes7 = ChordPositionIndex + 6
+        RelevantNotes8 = ChordPositionIndex + 7
+        RelevantNotes9 = ChordPositionIndex + 8
+        RelevantNotes10 = ChordPositionIndex + 9
+        RelevantNotes11 = ChordPositionIndex + 10
+        RelevantNotes12 = ChordPositionIndex + 11
         ' The True branch is empty on purpose. Control falls through to the Select Case below, and
         ' the single-note path exits early.
         If VerifyChordsExist = True Then
         Else
             If VerifyChordsExist = False Then
-                OffMusicalNoteChords(aux1, Octave)
-                If numKeysWhite.Contains(aux1) Then
-                    lblChordscKey(aux1).BackColor = Color.White
+                OffMusicalNoteChords(ChordPositionIndex, Octave)
+                If numKeysWhite.Contains(ChordPositionIndex) Then
+                    lblChordscKey(ChordPositionIndex).BackColor = Color.White
                 Else
-                    lblChordscKey(aux1).BackColor = Color.Black
+                    lblChordscKey(ChordPositionIndex).BackColor = Color.Black
                 End If
             End If
             Exit Sub
@@ -271,8 +271,8 @@ Partial Public Class Form1
     Private Sub CreateMusicalKeyBoard()
         Dim SizeDoKeyWhite As New Point(22, 80)
         Dim SizeDoKeyBlack As New Point(12, 50)
-        Dim Pnt As New Point(30, 300)
-        Dim Pnt2 As New Point(25, 300)
+        Dim LocCKey As New Point(30, 300)
+        Dim LocBKey As New Point(25, 300)
         Dim ContadorDeX As Integer
 
         For i As Integer = 1 To lblMuscKey.Count - 1
@@ -282,7 +282,7 @@ Partial Public Class Form1
                 If numKeysWhite.Contains(i) Then
                     .Size = New Size(SizeDoKeyWhite)
                     .BackColor = Color.White
-                    .Location = New Point(Pnt.X + ContadorDeX, Pnt.Y + 300)
+                    .Location = New Point(LocCKey.X + ContadorDeX, LocCKey.Y + 300)
                     ' The step is 21 for a 22-pixel key, so neighbouring white borders overlap by
                     ' one pixel.
                     ContadorDeX = ContadorDeX + 21
@@ -291,10 +291,10 @@ Partial Public Class Form1
                 If numKeysBlack.Contains(i) Then
                     .BackColor = Color.Black
                     .Size = New Size(SizeDoKeyBlack)
-                    ' ContadorDeX has already moved past the white key to the left. Pnt2.X is 5
-                    ' less than Pnt.X, so the black key starts 5 pixels before the next white key
+                    ' ContadorDeX has already moved past the white key to the left. LocBKey.X is 5
+                    ' less than LocCKey.X, so the black key starts 5 pixels before the next white key
                     ' and straddles the boundary.
-                    .Location = New Point(Pnt2.X + ContadorDeX, Pnt2.Y + 300)
+                    .Location = New Point(LocBKey.X + ContadorDeX, LocBKey.Y + 300)
                 End If
                 Me.Controls.Add(lblMuscKey(i))
                 ' Black keys are brought in front after being added, so they lie over the white
@@ -454,28 +454,28 @@ Partial Public Class Form1
     ''' numKeysWhite therefore needs at least 36 entries and numKeysBlack at least 15.
     ''' </summary>
     Public Function Key(ByVal keycode As Integer) As Integer
-        Dim Keys1 As Keys() = {Keys.W, Keys.E, Keys.T, Keys.Y, Keys.U}
-        Dim Keys2 As Keys() = {Keys.A, Keys.S, Keys.D, Keys.F, Keys.G, Keys.H, Keys.J, Keys.K}
-        Dim Keys3 As Keys() = {Keys.Z, Keys.X, Keys.C, Keys.V, Keys.B, Keys.N, Keys.M, Keys.Oemcomma}
-        Dim Keys4 As Keys() = {Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7, Keys.D8}
-        If Keys1.Contains(CType(keycode, Keys)) Or Keys2.Contains(CType(keycode, Keys)) Or Keys3.Contains(CType(keycode, Keys)) Or Keys4.Contains(CType(keycode, Keys)) Then
+        Dim KeysMusc As Keys() = {Keys.W, Keys.E, Keys.T, Keys.Y, Keys.U}
+        Dim KeysNotes As Keys() = {Keys.A, Keys.S, Keys.D, Keys.F, Keys.G, Keys.H, Keys.J, Keys.K}
+        Dim KeysNumBass As Keys() = {Keys.Z, Keys.X, Keys.C, Keys.V, Keys.B, Keys.N, Keys.M, Keys.Oemcomma}
+        Dim KeysNumUp As Keys() = {Keys.D1, Keys.D2, Keys.D3, Keys.D4, Keys.D5, Keys.D6, Keys.D7, Keys.D8}
+        If KeysMusc.Contains(CType(keycode, Keys)) Or KeysNotes.Contains(CType(keycode, Keys)) Or KeysNumBass.Contains(CType(keycode, Keys)) Or KeysNumUp.Contains(CType(keycode, Keys)) Then
             For i As Integer = 10 To 14
-                If keycode = Keys1(i - 10) Then
+                If keycode = KeysMusc(i - 10) Then
                     Msg.NoteTest = numKeysBlack(i)
                 End If
             Next
             For i As Integer = 14 To 21
-                If keycode = Keys2(i - 14) Then
+                If keycode = KeysNotes(i - 14) Then
                     Msg.NoteTest = numKeysWhite(i)
                 End If
             Next
             For i As Integer = 0 To 7
-                If keycode = Keys3(i) Then
+                If keycode = KeysNumBass(i) Then
                     Msg.NoteTest = numKeysWhite(i)
                 End If
             Next
             For i As Integer = 28 To 35
-                If keycode = Keys4(i - 28) Then
+                If keycode = KeysNumUp(i - 28) Then
                     Msg.NoteTest = numKeysWhite(i)
                 End If
             Next

@@ -10,20 +10,19 @@ Partial Public Class SongWriterIII
         ' is skipped and the remaining releases still run.
         On Error Resume Next
 
-        Dim teste As Integer = KeyChords(e.KeyCode)
-        Dim teste1 As Byte = CByte(teste)
-        RelevantNotes1 = teste1
-        RelevantNotes2 = teste1 + 1
-        RelevantNotes3 = teste1 + 2
-        RelevantNotes4 = teste1 + 3
-        RelevantNotes5 = teste1 + 4
-        RelevantNotes6 = teste1 + 5
-        RelevantNotes7 = teste1 + 6
-        RelevantNotes8 = teste1 + 7
-        RelevantNotes9 = teste1 + 8
-        RelevantNotes10 = teste1 + 9
-        RelevantNotes11 = teste1 + 10
-        RelevantNotes12 = teste1 + 11
+        Dim ChordPositionIndex As Integer = CByte(KeyChords(e.KeyCode))
+        RelevantNotes1 = ChordPositionIndex
+        RelevantNotes2 = ChordPositionIndex + 1
+        RelevantNotes3 = ChordPositionIndex + 2
+        RelevantNotes4 = ChordPositionIndex + 3
+        RelevantNotes5 = ChordPositionIndex + 4
+        RelevantNotes6 = ChordPositionIndex + 5
+        RelevantNotes7 = ChordPositionIndex + 6
+        RelevantNotes8 = ChordPositionIndex + 7
+        RelevantNotes9 = ChordPositionIndex + 8
+        RelevantNotes10 = ChordPositionIndex + 9
+        RelevantNotes11 = ChordPositionIndex + 10
+        RelevantNotes12 = ChordPositionIndex + 11
 
         If VerifyChordsExist = True Then
             ' VerifyChordsExist is already True here, so each Case compares True with the result
@@ -274,12 +273,12 @@ Partial Public Class SongWriterIII
         ElseIf VerifyChordsExist = False Then
             ' Without a named chord only the single key is released, using the chord instrument
             ' path.
-            OffMusicalNoteChords(teste, Octave)
+            OffMusicalNoteChords(ChordPositionIndex, Octave)
 
-            If numKeysWhite.Contains(teste) Then
-                lblChordscKey(teste).BackColor = Color.White
+            If numKeysWhite.Contains(ChordPositionIndex) Then
+                lblChordscKey(ChordPositionIndex).BackColor = Color.White
             Else
-                lblChordscKey(teste).BackColor = Color.Black
+                lblChordscKey(ChordPositionIndex).BackColor = Color.Black
             End If
         End If
     End Sub
