@@ -299,7 +299,8 @@ LoadTooltipError:
         ' CInt rounds half to even, so a height of 315 gives EspaçoEntreLinhas 10, not 11.
         Dim EspaçoEntreLinhas As Integer = CInt(AlturaDaPauta / 30.0)
         Dim TopoDaPautaInferior As Integer = CInt(AlturaDaPauta / 3.0)
-        ' With AlturaDaPauta 300: EspaçoEntreLinhas 10, TopoDaPautaInferior 100, and this base is 200 - 20 = 180.
+        ' With AlturaDaPauta 300: EspaçoEntreLinhas 10, TopoDaPautaInferior 100, and this base is
+        ' 200 - 20 = 180.
         Dim AlturaPautaMenosUmaOitava = CInt(2 * AlturaDaPauta / 3 - 2 * EspaçoEntreLinhas)
         ' \ is applied after *, so this is AlturaDaPauta + EspaçoEntreLinhas \ 2; 300 gives 305.
         Dim AlturaPautaInferior As Integer = AlturaDaPauta + 1 * EspaçoEntreLinhas \ 2
@@ -326,11 +327,11 @@ LoadTooltipError:
                 Oitava = CInt(Val(DígitoDaOitava)) - 1
             End If
 
-            ' Twelve columns per octave fold onto seven staff steps. Columns 1-2, 3-4, 6-7, 8-9
-            ' and 10-11 each share a step, and 5 and 12 stand alone. Each step lifts the note by
-            ' EspaçoEntreLinhas/2 pixels. With AlturaDaPauta 300 (EspaçoEntreLinhas 10, base 180), column 5 of the
-            ' first octave gets Nota 3 and Y = 180 - 10 - CorrecçãoYPautaS. Column 13 (Oitava 1)
-            ' gets Nota 8 and Y = 180 - 35 - CorrecçãoYPautaS.
+            ' Twelve columns per octave fold onto seven staff steps. Columns 1-2, 3-4, 6-7, 8-9 and
+            ' 10-11 each share a step, and 5 and 12 stand alone. Each step lifts the note by
+            ' EspaçoEntreLinhas/2 pixels. With AlturaDaPauta 300 (EspaçoEntreLinhas 10, base 180),
+            ' column 5 of the first octave gets Nota 3 and Y = 180 - 10 - CorrecçãoYPautaS. Column
+            ' 13 (Oitava 1) gets Nota 8 and Y = 180 - 35 - CorrecçãoYPautaS.
             If X = 1 + 12 * Oitava Or X = 2 + 12 * Oitava Then
                 Nota = CShort(1 + 7 * Oitava)
                 Correction = CShort((EspaçoEntreLinhas / 2) * (Nota - 1))
@@ -379,8 +380,8 @@ LoadTooltipError:
             Piano(0) = "Piano Superior-#Y"
         Next
 
-        ' PosiçãoDaNotaNaPauta is shared with the upper loop. A column that matches no branch here keeps the
-        ' upper staff's value, which is then only tested against the range check below.
+        ' PosiçãoDaNotaNaPauta is shared with the upper loop. A column that matches no branch here
+        ' keeps the upper staff's value, which is then only tested against the range check below.
         For X = 1 To ColCount - 1
             Dim Correction2 As Short = CShort((EspaçoEntreLinhas / 2) * (Nota2 - 1))
 

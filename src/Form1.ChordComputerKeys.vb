@@ -255,8 +255,8 @@ Partial Public Class Form1
         ' Applied before any note, so every note of this press uses Instrument2InMemory.
         ChangeInstrumentChords(Instrument2InMemory)
         CoordenadaXInf = CoordenadaXInf + EspassamentoEntreNotas
-        ' CByte accepts only 0 to 255. If the conversion fails, ChordPositionIndex keeps its initial 0 and the
-        ' press is built on key 0.
+        ' CByte accepts only 0 to 255. If the conversion fails, ChordPositionIndex keeps its initial
+        ' 0 and the press is built on key 0.
         Dim ChordPositionIndex As Integer = CByte(KeyChords(e.KeyCode))
         ' RelevantNotes2, 3 and 12 are set but no chord below reads them.
         RelevantNotes1 = ChordPositionIndex

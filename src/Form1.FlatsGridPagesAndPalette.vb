@@ -199,10 +199,9 @@ Partial Public Class Form1
             ' -------------
 
             If y = 1 + (12 * b) Then
-                ' The lower staff reuses PosiçãoDaNotaNaPauta. The upper values are already copied into
-                ' ValoreS, so overwriting them loses nothing this sub still
-                ' reads. The step mapping is the same as above, counted up from
-                ' AlturaPautaInferior.
+                ' The lower staff reuses PosiçãoDaNotaNaPauta. The upper values are already copied
+                ' into ValoreS, so overwriting them loses nothing this sub still reads. The step
+                ' mapping is the same as above, counted up from AlturaPautaInferior.
                 sy = 1 + (7 * b)
                 PauseNotaY = (EspaçoEntreLinhas / 2) * (sy - 1)
 

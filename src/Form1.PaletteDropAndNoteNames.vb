@@ -233,9 +233,9 @@ Here:
         End With
         '************************************************************************************************************************
         Try
-            ' The stored image gets the figure only by copying screen pixels at PontoNoEcrã. These are the
-            ' pixels just drawn through g, so the drop area must be showing on screen when this
-            ' runs.
+            ' The stored image gets the figure only by copying screen pixels at PontoNoEcrã. These
+            ' are the pixels just drawn through g, so the drop area must be showing on screen when
+            ' this runs.
             TargetGraphics.CopyFromScreen(PontoNoEcrã, PontoNaPauta, Figure.Size)
             g.Dispose()
             'This is a possible way to set the isClicked to false.
@@ -253,8 +253,8 @@ Here:
             MsgBox("Erro Detectado na  Sub " & "CharLabel_DragDrop..." & ex.Message)
             Exit Sub
         Finally
-            ' TargetGraphics is disposed on both paths. Target itself is kept as the background, so it must not
-            ' be disposed.
+            ' TargetGraphics is disposed on both paths. Target itself is kept as the background, so
+            ' it must not be disposed.
             TargetGraphics.Dispose()
         End Try
 
