@@ -37,13 +37,13 @@ Partial Public Class Form1
 
         Dim PosiçãoDaNotaNaPauta(ColCount - 1) As Int16
 
-        Dim sc, sy As Short, octetos As String, a, b As Integer
+        Dim Nota, Nota2 As Short, octetos As String, Oitava, Oitava2 As Integer
 
         For k = 1 To (ColCount - 1) ' Refere-se ao Piano Superior por isso começa em Sol correspondente ao i=1  
 
-            ' This uses the sc left by the previous column, 0 on the first pass. A matching branch
-            ' recomputes PauseNos before any Y is taken from it.
-            Dim PauseNos As Int16 = EspaçoEntreLinhas / 2 * (sc - 1) 'Estas BAURETAS equivalem ao também ao máximo que a pausa cria'
+            ' This uses the Nota left by the previous column, 0 on the first pass. A matching branch
+            ' recomputes Correction before any Y is taken from it.
+            Dim Correction As Int16 = EspaçoEntreLinhas / 2 * (Nota - 1) 'Estas BAURETAS equivalem ao também ao máximo que a pausa cria'
             ' The octave digit sits at position 4 by default, at 5 for names starting with "b" or
             ' "SOL", and at 6 for "bSOL". The bSOL test must stay after the "b" test so that it
             ' overrides it.
@@ -53,10 +53,10 @@ Partial Public Class Form1
             If Mid(OrdemDasNotasComBemóis(k), 1, 4) = "bSOL" Then octetos = Mid(OrdemDasNotasComBemóis(k), 6, 1)
 
             ' CInt always yields a number, so this test passes for any text. Val returns 0 for a
-            ' missing or non-digit character, which makes a = -1; then no branch below matches and
-            ' PosiçãoDaNotaNaPauta(k) keeps 0.
+            ' missing or non-digit character, which makes Oitava = -1; then no branch below matches
+            ' and PosiçãoDaNotaNaPauta(k) keeps 0.
             If IsNumeric(CInt(Val(octetos))) Then
-                a = Val(octetos) - 1
+                Oitava = Val(octetos) - 1
             End If 'IsNumeric'
 
             'as escavações no teclado são mais lentas porque são ajustados mais independentemente BEMÓIS-Piano Superior'
@@ -65,52 +65,52 @@ Partial Public Class Form1
             'NOTAS:'bSOL000'Grave,DOB000'Pauta Central,DOCentr1,DOC2,DOC3,FAC4,BbC5,SIbC,DOAlt,FAAlt,SibAlt,FAAlt2  '
 
             '-------------------------------------------------------------------------------BbC5,SIbC---------------
-            If k = 1 + (12 * a) Then
-                ' Octave a covers the twelve columns k = 12a+1 to 12a+12, mapped onto seven staff
-                ' steps: 1, 2-3, 4-5, 6, 7-8, 9-10, 11-12. Both columns of a pair get the same Y.
-                ' sc = step + 7a counts steps from the lowest one.
-                sc = 1 + (7 * a)
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+            If k = 1 + (12 * Oitava) Then
+                ' Octave Oitava covers the twelve columns k = 12·Oitava+1 to 12·Oitava+12, mapped
+                ' onto seven staff steps: 1, 2-3, 4-5, 6, 7-8, 9-10, 11-12. Both columns of a pair
+                ' get the same Y. Nota = step + 7·Oitava counts steps from the lowest one.
+                Nota = 1 + (7 * Oitava)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
                 ' With AlturaDaPauta 300 the step is 10 and the half step 5, so AltoPiano is 180.
-                ' k=1 gives 180 - CorrecçãoYPautaS. k=14 with digit 2 gives sc 9, PauseNos 40 and
+                ' k=1 gives 180 - CorrecçãoYPautaS. k=14 with digit 2 gives Nota 9, Correction 40 and
                 ' Y 140 - CorrecçãoYPautaS. A column only gets a Y when its octave digit agrees
                 ' with its group of twelve.
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS
                 'NOKIA'DOB000'Pauta Central,DOCentr1,DOC2,DOC3,FAC4,BbC5,SIbC,DOAlt,FAAlt,SibAlt,FAAlt2'
                 'NOKIA bSOL000'Grave,DOB000'Pauta Central,DOCentr1,DOC2,DOC3,FAC4,BbC5,SIbC,DOAlt,FAAlt,SibAlt,FAAlt2'
                 ' NOKIA bSOL0,DOB0, Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
-            End If 'Condição k=1+(12*a) um oito octeto  
+            End If 'Condição k=1+(12*Oitava) um oito octeto  
 
             '-----------------------DOC2,Re2,N-Mi2,FA2,SOL2,SiB2------------------------------------------------'
-            If k = 2 + (12 * a) Or k = 3 + (12 * a) Then
-                sc = 2 + (7 * a)
+            If k = 2 + (12 * Oitava) Or k = 3 + (12 * Oitava) Then
+                Nota = 2 + (7 * Oitava)
                 ' With an odd step such as 11, the half step is 5.5, and storing into Int16 rounds
-                ' to even. So sc 2 gives 6 and sc 4 gives 16, and the spacing is not perfectly
+                ' to even. So Nota 2 gives 6 and Nota 4 gives 16, and the spacing is not perfectly
                 ' even.
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
 
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS
                 'NOKIA'DO0,Re0,N-Mi0,FA0,G-SOL0,Si0,1-DO1,Re1,N-Mi1,FA1,SOL1,Si1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA bSOL0,DOB0, DOC1,Re1,N-Mi1,FA1,G-SOL1,Si1,DOC2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
             End If 'CondiçãoK=2 ou K=3 um oito octeto 
 
             '------------------------------------MI3,FA3-------------------------------------------------------
-            If k = 4 + (12 * a) Or k = 5 + (12 * a) Then
-                sc = 3 + (7 * a)
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+            If k = 4 + (12 * Oitava) Or k = 5 + (12 * Oitava) Then
+                Nota = 3 + (7 * Oitava)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
 
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS
                 'NOKIA 'DOBmOb0 ,Do1,Re1,N-Mi1,FA1,M-FA1,G-SOL1,G-SOL1,SI1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA bSOL0,DOB0, DOC1,Re1,N-Mi1,FA1,G-SOL1,Si1,DOC2,Re2,No-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
             End If 'Condição k =4 ou k=5  um oito octeto 
 
             '----------------------------------------FAb4-----------------------------------------------
 
-            If k = 6 + (12 * a) Then
-                sc = 4 + (7 * a)
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+            If k = 6 + (12 * Oitava) Then
+                Nota = 4 + (7 * Oitava)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
 
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS
 
                 'NOKIA'DO1,Re1,N-Mi1,dB-FA1,M-FA1,G-SOL1,Si1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,Go-SOL6' 
                 ' bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
@@ -118,31 +118,31 @@ Partial Public Class Form1
 
             'SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'  DÓ6
 
-            If k = 7 + (12 * a) Or k = 8 + (12 * a) Then
-                sc = 5 + (7 * a)
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+            If k = 7 + (12 * Oitava) Or k = 8 + (12 * Oitava) Then
+                Nota = 5 + (7 * Oitava)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
 
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS
                 'NOKIA 'bDOB2,Dob2,Do1,Re1,N-Mi1,FA1,M-FA1,G-SOL1,m-SOL1,Si1,DO2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 ' bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
             End If 'Caso k=7 ou k= 8 da   5 oito oitava' 
 
             '------------------------DOA6,N-Re6,M-mi6------------------------------------------------' SIb6,DOA6
-            If k = 9 + (12 * a) Or k = 10 + (12 * a) Then
-                sc = 6 + (7 * a)
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+            If k = 9 + (12 * Oitava) Or k = 10 + (12 * Oitava) Then
+                Nota = 6 + (7 * Oitava)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
 
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS
                 'NOKIA 'bDOB3,Dob3,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA NOKIA bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
             End If 'Condição k=9 ou k=10  da sexta oitava' 
 
             '-----------------------SOL6 para  Re7--------------------------------------------------------------
-            If k = 11 + (12 * a) Or k = 12 + (12 * a) Then
-                sc = 7 + (7 * a)
-                PauseNos = EspaçoEntreLinhas / 2 * (sc - 1)
+            If k = 11 + (12 * Oitava) Or k = 12 + (12 * Oitava) Then
+                Nota = 7 + (7 * Oitava)
+                Correction = EspaçoEntreLinhas / 2 * (Nota - 1)
 
-                PosiçãoDaNotaNaPauta(k) = AltoPiano - PauseNos - CorrecçãoYPautaS 'SOL6       '
+                PosiçãoDaNotaNaPauta(k) = AltoPiano - Correction - CorrecçãoYPautaS 'SOL6       '
                 'NOKIA 'bDOB4,Re7,SOL6'
                 ' bSOL0, DOB0, DOC1, Re1, N-Mi1, FA1, G-SOL1, Si1, DOC2, Re2, No-Mi2, FA2, SOL2, SiB2, DOA3, Re3, No-Mi3, FA3, No-SOL3, SiB3, DoA4, FA4, dB-SOL4, SOL4, SiB4, DoA5, M-FA5, dB-SOL5, m-SOL5, SiB5, DOA6, N-Re6, M-mi6, M-FA6, Go-SOL6'
 
@@ -160,26 +160,26 @@ Partial Public Class Form1
         'PIANO INFERIOR AS NOTAS GERADAS PARA CADA POSIÇÃO  K REPETEM SE DE 2 em2 ou 3/5 para gerar os tons '
         'repetindo as notas a mesma observação se aplica ao piano inferior '
 
-        For y = 1 To (ColCount - 1)
+        For k = 1 To (ColCount - 1)
             '----------------------INICIO DE DESLOCAÇÃO---------------------------------------------
-            Dim PauseNotaY As Int16 = EspaçoEntreLinhas / 2 * (sy - 1)
+            Dim Correction2 As Int16 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
             'NOTAS: 'dB-SOL000'Grave,DO000'Pauta Central,DOCentr1,DO2,DOC3,FAC4,bSOLC5,bSIC,bDOC6,bFAC,bSIbC,dbSOLC'
 
-            octetos = Mid(OrdemDasNotasComBemóis(y), 4, 1)
+            octetos = Mid(OrdemDasNotasComBemóis(k), 4, 1)
             'dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
-            If Mid(OrdemDasNotasComBemóis(y), 1, 1) = "b" Then octetos = Mid(OrdemDasNotasComBemóis(y), 5, 1)
+            If Mid(OrdemDasNotasComBemóis(k), 1, 1) = "b" Then octetos = Mid(OrdemDasNotasComBemóis(k), 5, 1)
 
-            If Mid(OrdemDasNotasComBemóis(y), 1, 3) = "SOL" Then octetos = Mid(OrdemDasNotasComBemóis(y), 5, 1)
-            If Mid(OrdemDasNotasComBemóis(y), 1, 4) = "bSOL" Then octetos = Mid(OrdemDasNotasComBemóis(y), 6, 1)
+            If Mid(OrdemDasNotasComBemóis(k), 1, 3) = "SOL" Then octetos = Mid(OrdemDasNotasComBemóis(k), 5, 1)
+            If Mid(OrdemDasNotasComBemóis(k), 1, 4) = "bSOL" Then octetos = Mid(OrdemDasNotasComBemóis(k), 6, 1)
 
             'Substituição do valor da variável NS pelo valor das notas ,sendo este dado por Val(NS),equivale a 1 +(12* a)
 
             If IsNumeric(CInt(Val(octetos))) Then
-                ' b becomes -1 the same way. If no branch matches, PosiçãoDaNotaNaPauta(y) still holds
-                ' the upper-staff value of that column, and only the range check below can change
-                ' it.
-                b = Val(octetos) - 1
+                ' Oitava2 becomes -1 the same way. If no branch matches, PosiçãoDaNotaNaPauta(k)
+                ' still holds the upper-staff value of that column, and only the range check below
+                ' can change it.
+                Oitava2 = Val(octetos) - 1
             End If 'Isnumeric'
 
             'as escavações no teclado são mais lentas porque são ajustados  independentemente  Piano Inferior'
@@ -198,16 +198,16 @@ Partial Public Class Form1
             ' ------------------------------------------dB-SOL0 para Do1-------------------------------
             ' -------------
 
-            If y = 1 + (12 * b) Then
+            If k = 1 + (12 * Oitava2) Then
                 ' The lower staff reuses PosiçãoDaNotaNaPauta. The upper values are already copied
                 ' into ValoreS, so overwriting them loses nothing this sub still reads. The step
                 ' mapping is the same as above, counted up from AlturaPautaInferior.
-                sy = 1 + (7 * b)
-                PauseNotaY = (EspaçoEntreLinhas / 2) * (sy - 1)
+                Nota2 = 1 + (7 * Oitava2)
+                Correction2 = (EspaçoEntreLinhas / 2) * (Nota2 - 1)
 
-                ' With AlturaDaPauta 300 and CorrecçãoYPautaI 0, y=1 gives 305. That is above
+                ' With AlturaDaPauta 300 and CorrecçãoYPautaI 0, k=1 gives 305. That is above
                 ' AlturaDaPauta, so the range check below turns it into 310.
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI 'ATENÇÃO ESTAMOS NA PAUTA APARA INFERIOR'
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI 'ATENÇÃO ESTAMOS NA PAUTA APARA INFERIOR'
 
                 'NOKIA do dbSOL0 0---250,Do1---220  
                 'NOKIA_COM OBEMOL dbSOL0 0---250,b-DO1---220 , 
@@ -219,11 +219,11 @@ Partial Public Class Form1
             '---------------------------------------DO2, Dbr2, Re2, N-Mi2, FA2, G-SOL2, SIb2 -------------------------------------------------
             ' -------------
 
-            If y = 2 + (12 * b) Or y = 3 + (12 * b) Then
-                sy = 2 + (7 * b)
-                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
+            If k = 2 + (12 * Oitava2) Or k = 3 + (12 * Oitava2) Then
+                Nota2 = 2 + (7 * Oitava2)
+                Correction2 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
 
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI
                 'NOKIA NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -233,10 +233,10 @@ Partial Public Class Form1
             '-------------------------------------------CONTINUAÇÃOO _ MI2,FA2-----------------------------------------------
             ' -------------
 
-            If y = 4 + (12 * b) Or y = 5 + (12 * b) Then
-                sy = 3 + (7 * b)
-                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
+            If k = 4 + (12 * Oitava2) Or k = 5 + (12 * Oitava2) Then
+                Nota2 = 3 + (7 * Oitava2)
+                Correction2 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI
                 'NOKIA nokia  NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'Fim O bemol Ultimo 
             End If 'Condição k =4 ou k-5  um oito octeto 
 
@@ -244,22 +244,22 @@ Partial Public Class Form1
             '-------------------------------------------------------------FAb3------------------------------------------
             ' -------------
 
-            If y = 6 + (12 * b) Then
-                sy = 4 + (7 * b)
-                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
+            If k = 6 + (12 * Oitava2) Then
+                Nota2 = 4 + (7 * Oitava2)
+                Correction2 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
 
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI
                 ' NOKIA NOKIA_COM OBEMOL  dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
             End If 'condição k=6 do sistema de bemóis um oito octeto 
             ' -------------
             '--------------------------------------SOL4 e SIb4---------------------------------------------
             ' -------------
-            If y = 7 + (12 * b) Or y = 8 + (12 * b) Then
-                sy = 5 + (7 * b)
-                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
+            If k = 7 + (12 * Oitava2) Or k = 8 + (12 * Oitava2) Then
+                Nota2 = 5 + (7 * Oitava2)
+                Correction2 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
 
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI
                 'NOKIA NOKIA  dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -268,11 +268,11 @@ Partial Public Class Form1
             ' -------------
             '------------------------DOA6,N-Re6,M-mi6------------------------------------------------
             ' -------------
-            If y = 9 + (12 * b) Or y = 10 + (12 * b) Then
-                sy = 6 + (7 * b)
-                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
+            If k = 9 + (12 * Oitava2) Or k = 10 + (12 * Oitava2) Then
+                Nota2 = 6 + (7 * Oitava2)
+                Correction2 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
 
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI
                 ' NokIA NOKIA_COM OBEMOL  dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
                 'NOKIA_COM OBEMOL dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -282,11 +282,11 @@ Partial Public Class Form1
             ' -------------
             '---------------------------------------SOL6 ------------------------------------
             ' -------------
-            If y = 11 + (12 * b) Or y = 12 + (12 * b) Then
-                sy = 7 + (7 * b)
-                PauseNotaY = EspaçoEntreLinhas / 2 * (sy - 1)
+            If k = 11 + (12 * Oitava2) Or k = 12 + (12 * Oitava2) Then
+                Nota2 = 7 + (7 * Oitava2)
+                Correction2 = EspaçoEntreLinhas / 2 * (Nota2 - 1)
 
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior - PauseNotaY - CorrecçãoYPautaI
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior - Correction2 - CorrecçãoYPautaI
 
                 'NOKIA_COM OBEMOL   dbSOL0,DO0,Do0,Re0,Mi0,m-FA0,FA0,dB-SOL0,SOL0,SiB0,DOA1,Re1,Mi1,M-FA1,dB-SOL1,m-SOL1,SiB1,DOA2,Re2,N-Mi2,FA2,SOL2,SiB2,DOA3,Re3,No-Mi3,FA3,No-SOL3,SiB3,DoA4,FA4,dB-SOL4,SOL4,SiB4,DoA5,M-FA5,dB-SOL5,m-SOL5,SiB5,DOA6,N-Re6,M-mi6,M-FA6,SOL6'
 
@@ -299,15 +299,15 @@ Partial Public Class Form1
 
             'If = Principio da Verificação  se correcta a altura se está entre os extremos deste Piano I 
 
-            If PosiçãoDaNotaNaPauta(y) < TopoDaPautaInferior Or PosiçãoDaNotaNaPauta(y) > AlturaDaPauta Then ' Alto piano corresponde á altura total da divisão 
+            If PosiçãoDaNotaNaPauta(k) < TopoDaPautaInferior Or PosiçãoDaNotaNaPauta(k) > AlturaDaPauta Then ' Alto piano corresponde á altura total da divisão 
                 ' Values outside AlturaDaPauta/3 to AlturaDaPauta become AlturaPautaInferior + 5,
                 ' which is 310 when AlturaDaPauta is 300.
-                PosiçãoDaNotaNaPauta(y) = AlturaPautaInferior + 5
+                PosiçãoDaNotaNaPauta(k) = AlturaPautaInferior + 5
             End If 'If Fim da Verificação
 
-            ValoreI(y) = PosiçãoDaNotaNaPauta(y)
+            ValoreI(k) = PosiçãoDaNotaNaPauta(k)
 
-        Next y '   Fecha o ciclo   For '
+        Next k '   Fecha o ciclo   For '
 
         ValoreI(0) = "Piano Inferior-bY" 'Isto evita que o Valore (0) permaneça vazio dado que não pode ficar pois  tem de ser preenchido para constar da primeira coluna  '
 
